@@ -1,0 +1,20 @@
+Imports System.Data.OleDb
+Imports System.Math
+Imports System.Net.Mail
+Imports dalriRa.ExcelReferences
+Imports dalriRa.DataFiles
+Imports dalriRa.IBTrade
+Imports dalriRa.MO
+Imports dalriRa.GlobalConstants
+Imports dalriRa.SharedDeclarations
+Imports dalriRa.AutoTrade
+Imports dalriRa.IBTWS
+Imports dalriRa.ExcelFO
+Imports dalriRa.NaturalLang
+Imports dalriRa.ConditionalOrders
+Imports dalriRa.ActionsTickers
+Imports dalriRa.TWMessages
+Imports dalriRa.TWFrmw
+Partial Public Class frmClient
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,53 @@
+Partial Class frmClient
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents ToolStripTop As System.Windows.Forms.ToolStrip
+    Friend WithEvents toolBtnLeftArrow As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolBtnRightArrow As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolBtnStop As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolCmbURL As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents splitMain As System.Windows.Forms.SplitContainer
+    Friend WithEvents splitLeft As System.Windows.Forms.SplitContainer
+    Friend WithEvents toolBtnRefresh As System.Windows.Forms.ToolStripButton
+    Friend WithEvents splitRight As System.Windows.Forms.SplitContainer
+    Friend WithEvents splitLeftTop As System.Windows.Forms.SplitContainer
+    Friend WithEvents browserTop As System.Windows.Forms.WebBrowser
+    Friend WithEvents lblTime As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents lblTradeStatus As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tabBrowsers As System.Windows.Forms.TabControl
+    Friend WithEvents tabVT As System.Windows.Forms.TabPage
+    Friend WithEvents tabSupportBrowser As System.Windows.Forms.TabPage
+    Friend WithEvents lblLogo As System.Windows.Forms.Label
+    Friend WithEvents MenuStrip2 As System.Windows.Forms.MenuStrip
+    Friend WithEvents OptionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripDropDownButton1 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ViewMenuToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HideMenuBarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents lblMsg As System.Windows.Forms.Label
+    Friend WithEvents btnLogoClose As System.Windows.Forms.Button
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents ViewSecurityDefinitionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewTickerDefinitionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewSecurityDefinitionsToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewTickerDefinitionsToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblGlobalValue As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents HelpToolStripMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RealTimeTraderHelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripDropDownButton2 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents CopySelectionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyAllToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tabTraderBrowser As System.Windows.Forms.TabPage
+    Friend WithEvents btnHelp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tabTrader As System.Windows.Forms.TabControl
+    Friend WithEvents tabPortfolio As System.Windows.Forms.TabPage
+    Friend WithEvents pBoxPortfolio As System.Windows.Forms.PictureBox
+    Friend WithEvents tabTrade As System.Windows.Forms.TabPage
+    Friend WithEvents splitTrade As System.Windows.Forms.SplitContainer
+    Friend WithEvents lblSecTraded As System.Windows.Forms.Label
+    Friend WithEvents cmbOrderType As System.Windows.Forms.ComboBox
+    Friend WithEvents cmdSubmitOrder As System.Windows.Forms.Button
+End Class
