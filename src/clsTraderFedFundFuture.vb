@@ -10,9 +10,9 @@ Public Class clsTraderFedFundFuture
         Dim secObject As clsTraderSecurity
 
         finalArray(0) = myName
-        ' The double negative exits when no security is stored under myName, returning only
-        ' element 0 filled and the rest Nothing.
-        If Not securities(myName) IsNot Nothing Then
+        ' Exits when no security is stored under myName, returning only element 0 filled and the
+        ' rest Nothing.
+        If Not securities(myName) Then
             showAnalytics = finalArray
             Exit Function
         End If
@@ -98,7 +98,7 @@ Public Class clsTraderFedFundFuture
     Public Overrides Sub overrideSupport()
         'override stub rate if we are updating it manually
         Dim secObject As clsTraderSecurity
-        If Not securities(myName) Is Nothing Then
+        If securities(myName) Then
             secObject = securities.Item(myName)
             ' myStubRate is passed ByRef and is changed only when an override for "StubRate" is
             ' stored and overriding is switched on.

@@ -51,7 +51,7 @@ Public Class clsTraderCurrencyFuture
     ''' </summary>
     Public Overrides Sub overrideSupport()
         If securities(myName) Then
-            With DirectCast(securities.get_item(myName), clsTraderSecurity)
+            With DirectCast(securities.item(myName), clsTraderSecurity)
                 .getSupportItem("RiskFreeRate", myRiskFree)
                 .getSupportItem("DivYield", myDivYld)
                 ' Both DivYield and ForeignRate are read into myDivYld, and ForeignRate is read
@@ -79,7 +79,7 @@ Public Class clsTraderCurrencyFuture
             showAnalytics = sAnalytics
             Exit Function
         End If
-        mySecClass = DirectCast(securities.get_item(myName), clsTraderSecurity)
+        mySecClass = DirectCast(securities.item(myName), clsTraderSecurity)
 
         Dim strBasis As String
         Dim strSecKeyName As String
@@ -117,7 +117,7 @@ Public Class clsTraderCurrencyFuture
                 ' The underlying must be registered in securities and have a positive ticker row.
                 ' Otherwise only the name, basis and last price are returned.
                 If securities(strSecKeyName) Then
-                    i = DirectCast(securities.get_item(strSecKeyName), clsTraderSecurity).MMTickerRow
+                    i = DirectCast(securities.item(strSecKeyName), clsTraderSecurity).MMTickerRow
                 Else
                     'do nothing
                     showAnalytics = sAnalytics
@@ -364,7 +364,7 @@ Public Class clsTraderCurrencyOption
         'override option VOLATILITY
         'override RISK FREE
         If securities(myName) Then
-            With DirectCast(securities.get_item(myName), clsTraderSecurity)
+            With DirectCast(securities.item(myName), clsTraderSecurity)
                 .getSupportItem("Volatility", myVol)
                 .getSupportItem("RiskFreeRate", myRiskFree)
 
@@ -426,7 +426,7 @@ Public Class clsTraderCommodityFuture
             showAnalytics = sAnalytics
             Exit Function
         End If
-        mySecClass = DirectCast(securities.get_item(myName), clsTraderSecurity)
+        mySecClass = DirectCast(securities.item(myName), clsTraderSecurity)
 
 #If DEBUG Then
                 ' In debug builds, boolHideLast is cleared before the showLast calls below.
@@ -462,13 +462,13 @@ Public Class clsTraderCommodityFuture
                 ' then shortestMaturity if it is non-empty, otherwise exit. Either source must
                 ' have a positive ticker row.
                 If securities(strSecKeyName) Then
-                    iUnderLastRow = DirectCast(securities.get_item(strSecKeyName), clsTraderSecurity).MMTickerRow
+                    iUnderLastRow = DirectCast(securities.item(strSecKeyName), clsTraderSecurity).MMTickerRow
                     If iUnderLastRow <= 0 Then
                         showAnalytics = sAnalytics
                         Exit Function
                     End If
                 ElseIf shortestMaturity <> "" Then
-                    iUnderLastRow = DirectCast(securities.get_item(shortestMaturity), clsTraderSecurity).MMTickerRow
+                    iUnderLastRow = DirectCast(securities.item(shortestMaturity), clsTraderSecurity).MMTickerRow
                     If iUnderLastRow <= 0 Then
                         showAnalytics = sAnalytics
                         Exit Function
@@ -667,7 +667,7 @@ Public Class clsTraderCommodityFuture
     ''' </summary>
     Public Overrides Sub overrideSupport()
         If securities(myName) Then
-            With DirectCast(securities.get_item(myName), clsTraderSecurity)
+            With DirectCast(securities.item(myName), clsTraderSecurity)
                 .getSupportItem("RiskFreeRate", myRiskFree)
                 .getSupportItem("StorageCost", myStorageCost)
                 .getSupportItem("ConvYield", myDivYld)
@@ -717,7 +717,7 @@ Public Class clsTraderCommodityOption
     ''' </summary>
     Public Overrides Sub overrideSupport()
         If securities(myName) Then
-            With DirectCast(securities.get_item(myName), clsTraderSecurity)
+            With DirectCast(securities.item(myName), clsTraderSecurity)
                 .getSupportItem("Volatility", myVol)
                 .getSupportItem("RiskFreeRate", myRiskFree)
                 .getSupportItem("ConvYield", myDivYld)

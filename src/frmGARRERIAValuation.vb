@@ -145,14 +145,14 @@ Public Class frmGARRERIAValuation
     Private Sub setupGrid()
         If stockNames Is Nothing Then Exit Sub
         If stockNames.Count = 0 Then Exit Sub
-        If stockNames(cmbStocks.Text) Is Nothing Then Exit Sub
+        If Not stockNames(cmbStocks.Text) Then Exit Sub
 
         Try
             ' A new model is built for each selection or model change, so inputs and results from
             ' the previous stock are dropped.
             cFCFmodel = New fcfModel
             Dim stock As clsTraderStock
-            stock = stockNames(cmbStocks.Text)
+            stock = stockNames.item(cmbStocks.Text)
             If boolDivModel Then cFCFmodel.boolFCFModel = False Else cFCFmodel.boolFCFModel = True
 
             If chkOneStage.CheckState = CheckState.Checked Then cFCFmodel.boolOneStage = True Else cFCFmodel.boolOneStage = False

@@ -52,7 +52,7 @@ Public Class frmModeratorHistory
         ' Earlier windows are looked up by the lower-cased name, so names that differ only in case
         ' share one entry.
         If Not studentHistory Is Nothing Then
-            If studentHistory.item(trx.ToLower) Then
+            If studentHistory(trx.ToLower) Then
                 ' No reuses the existing window, showing it if hidden or restoring it to Normal
                 ' otherwise; Yes falls through and requests the history again.
                 If MsgBox("You have already downloaded the history of " & trx & " Click Yes to download the history again, No to view the previously downloaded history", MsgBoxStyle.YesNo) = MsgBoxResult.No Then

@@ -71,10 +71,8 @@ Module garreriaCommon1
         ' Any clipboard failure is swallowed silently, and the clipboard may already have been
         ' cleared.
         Try
-            With Windows.Forms.Clipboard
-                .Clear()
-                .SetText(grd.clip)
-            End With
+            Clipboard.Clear()
+            Clipboard.SetText(grd.clip)
         Catch ex As Exception
 
         End Try
@@ -83,15 +81,13 @@ Module garreriaCommon1
     Public Sub GridCopyAll(ByVal grd As AxMSFlexGridLib.AxMSFlexGrid)
 
         Try
-            With Windows.Forms.Clipboard
-                .Clear()
-                ' Selecting from cell 0,0 to the last row and column makes clip return the whole
-                ' grid; the selection stays changed afterwards.
-                grd.Row = 0 : grd.Col = 0
-                grd.RowSel = grd.Rows - 1
-                grd.ColSel = grd.Cols - 1
-                .SetText(grd.clip)
-            End With
+            Clipboard.Clear()
+            ' Selecting from cell 0,0 to the last row and column makes clip return the whole
+            ' grid; the selection stays changed afterwards.
+            grd.Row = 0 : grd.Col = 0
+            grd.RowSel = grd.Rows - 1
+            grd.ColSel = grd.Cols - 1
+            Clipboard.SetText(grd.clip)
         Catch ex As Exception
 
         End Try

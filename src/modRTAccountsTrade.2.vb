@@ -12,11 +12,6 @@ Module modRTAccountsTrade
     ''' </summary>
     Public boolDontResetTradeWindow As Boolean
 
-    ''' <summary>
-    ''' Chooses where tickerSelected takes the first support link from: True uses the first child of
-    ''' the first tree node, False uses the top-left cell of dgvSupport.
-    ''' </summary>
-    Public boolVerticalSupport As Boolean
 
 
     ''' <summary>

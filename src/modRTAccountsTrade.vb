@@ -16,6 +16,10 @@ Partial Module modRTAccountsTrade
     ''' </summary>
     Friend strTradeConfirmMessage As String
     Friend clrTradeConfirmColor As System.Drawing.Color
+    ''' <summary>
+    ''' Chooses where tickerSelected takes the first support link from: True uses the first child of
+    ''' the first tree node, False uses the top-left cell of dgvSupport.
+    ''' </summary>
     Friend boolVerticalSupport As Boolean = True
     Friend boolRedisplay As Boolean
 
@@ -409,7 +413,7 @@ Partial Module modRTAccountsTrade
     ''' Runs two passes over mtrxTickers: exact matches first, then case-insensitive substring
     ''' matches. Every match adds the ticker from column 1, tagged with its row.
     ''' </summary>
-    Friend Function searchForTicker(ByVal strTicker As String, ByVal webClick As Boolean) As Boolean
+    Friend Function searchForTicker(ByVal strTicker As String, Optional ByVal webClick As Boolean = False) As Boolean
         Dim k As Integer, itemType As Integer
         'the whole idea is to capture the matches from the exact ones
         Dim foundList() As Integer, nTickers As Integer
