@@ -96,9 +96,9 @@ Public Class frmOPCalc
             Exit Sub
         End If
 
-        optionCalculator(myCalc).initialize(50)
         optionCalculator(myCalc).strikePrice = myToSingle(txtStrikePrice.Text)
         optionCalculator(myCalc).riskFree = myToSingle(txtInterestRate.Text)
+        optionCalculator(myCalc).initialize(50)
         optionCalculator(myCalc).divYld = myToSingle(txtDivYield.Text)
 
         optionCalculator(myCalc).volatility = myToSingle(txtVolatility.Text)
