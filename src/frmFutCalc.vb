@@ -52,7 +52,7 @@ Public Class frmFutCalc
                 lblStorageCost.Enabled = False
                 txtStorageCost.Enabled = False
                 lblDivYld.Text = "Foreign Interest Rate"
-                lblStorageCost.Text = "Implied Foreign Rate"
+                lblImpDiv.Text = "Implied Foreign Rate"
         End Select
 
     End Sub
@@ -79,7 +79,38 @@ Public Class frmFutCalc
         ' the disabled box still holds text.
         If cmbUndType.Text <> strSecNames(cTypeCommodityFuture) Then storageCost = 0
 
+        ' Cost of carry compounded continuously over the maturity in years, as the futures
+        ' analytics do for the "Continuous" basis: F = S * exp((rate + storage - yield) * T),
+        ' where the yield is the dividend, convenience or foreign rate of the selected type.
+        showResult(lblTheorVal, FormatNumber(underlying * Math.Exp((interestRate + storageCost - dividendYield) * maturity), 4))
 
+        ' The market price gives the carry rate ln(F/S)/T, and from it each of the rate, the yield
+        ' and the storage cost with the other two as typed. For example S 50, F 51 and T 0.5 give
+        ' a carry of 0.0396, so with yield 0.02 and storage 0.01 the implied rate is 0.0496.
+        Dim futPrice As Single = myToSingle(txtOptionPrice.Text)
+        Dim carry As Double
+        If futPrice > 0 And underlying > 0 And maturity > 0 Then
+            carry = Math.Log(futPrice / underlying) / maturity
+            showResult(lblImpliedInt, FormatNumber((carry + dividendYield - storageCost) * 100, 4) & "%")
+            showResult(lblImpDiv, FormatNumber((interestRate + storageCost - carry) * 100, 4) & "%")
+            If cmbUndType.Text = strSecNames(cTypeCommodityFuture) Then
+                showResult(lblImpStorage, FormatNumber((carry + dividendYield - interestRate) * 100, 4) & "%")
+            Else
+                showResult(lblImpStorage, "N/A")
+            End If
+        Else
+            showResult(lblImpliedInt, "N/A")
+            showResult(lblImpDiv, "N/A")
+            showResult(lblImpStorage, "N/A")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes a result after the caption of its label, the text before any ":", so calculating
+    ''' again replaces the old result, e.g. "Implied Interest Rate: 4.9605%".
+    ''' </summary>
+    Private Sub showResult(ByVal lbl As Label, ByVal strValue As String)
+        lbl.Text = Split(lbl.Text, ":")(0) & ": " & strValue
     End Sub
 
     Private Sub cmbFut_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFut.SelectedIndexChanged
