@@ -92,7 +92,13 @@ Public Class clsGARRERIAExcel
         rtptr = Nothing
         ctptr = Nothing
         'Enumerate the running object table
-        Win32API.GetRunningObjectTable(0, rtptr)
+        Try
+            Win32API.GetRunningObjectTable(0, rtptr)
+        Catch ex As DllNotFoundException
+            ' Without ole32 (not Windows) there is no running object table, so no running Excel
+            ' is found and the caller offers to open a file.
+            Return False
+        End Try
         ' The enumerator hands back one moniker per registered COM object; Reset starts the walk
         ' from the first entry.
         rtptr.EnumRunning(ctptr)
