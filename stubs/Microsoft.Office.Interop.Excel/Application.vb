@@ -51,19 +51,20 @@ Namespace Microsoft.Office.Interop.Excel
             Do
                 n += 1
             Loop While Directory.Exists(Path.Combine(strRoot, "Book" & n))
-            Dim wb As Workbook = Open(Directory.CreateDirectory(Path.Combine(strRoot, "Book" & n)).FullName)
-            wb.Worksheets.Add()
-            Return wb
+            Dim strFolder As String = Directory.CreateDirectory(Path.Combine(strRoot, "Book" & n)).FullName
+            File.WriteAllText(Path.Combine(strFolder, "Sheet1.csv"), "")
+            Return Open(strFolder)
         End Function
 
         ''' <summary>
         ''' Opens the workbook folder Filename, or the folder holding the file Filename (a file
-        ''' dialog can only pick files).
+        ''' dialog can only pick files). A workbook has at least one sheet.
         ''' </summary>
         Public Function Open(ByVal Filename As String) As Workbook
             Dim strFolder As String = If(File.Exists(Filename), Path.GetDirectoryName(Path.GetFullPath(Filename)), Filename)
             If Not Directory.Exists(strFolder) Then Throw New FileNotFoundException("'" & Filename & "' could not be found.")
             Dim wb As New Workbook(Path.GetFullPath(strFolder).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar))
+            If wb.Worksheets.Count = 0 Then Throw New IOException("'" & Filename & "' is not a workbook: its folder holds no sheets (CSV files).")
             lstBooks.Add(wb)
             Return wb
         End Function
@@ -130,7 +131,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' Adds an empty sheet SheetN (a new empty file SheetN.csv).
         ''' </summary>
         Public Function Add() As Object
-            Dim n As Integer = lstSheets.Count
+            Dim n As Integer = 0
             Do
                 n += 1
             Loop While File.Exists(Path.Combine(strFolder, "Sheet" & n & ".csv"))
