@@ -21,6 +21,14 @@ Public Class clsSettings
     ''' Nothing until a font has been chosen.
     ''' </summary>
     Public defFont As Font = Nothing
+    ''' <summary>
+    ''' The configuration web host that frmClient_Load reads the cases from, ending with "/".
+    ''' </summary>
+    Public webHost As String = "http://www.tradermodules.example/"
+    ''' <summary>
+    ''' The mail server of the support requests.
+    ''' </summary>
+    Public smtpHost As String = "smtp.gmail.com"
 
     Private values As New Dictionary(Of String, String)
 
@@ -41,6 +49,8 @@ Public Class clsSettings
         language = CInt(getValue("language", language))
         IEProxy = CBool(getValue("IEProxy", IEProxy))
         defFont = stringToFont(getValue("defFont", fontToString(defFont)))
+        webHost = getValue("webHost", webHost)
+        smtpHost = getValue("smtpHost", smtpHost)
     End Sub
 
     Public Sub save()
@@ -49,6 +59,8 @@ Public Class clsSettings
         values("language") = CStr(language)
         values("IEProxy") = CStr(IEProxy)
         values("defFont") = fontToString(defFont)
+        values("webHost") = webHost
+        values("smtpHost") = smtpHost
 
         Directory.CreateDirectory(Path.GetDirectoryName(fileName()))
         File.WriteAllLines(fileName(), values.Select(Function(kv) kv.Key & "=" & kv.Value).ToArray())

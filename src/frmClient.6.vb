@@ -123,7 +123,7 @@ Partial Public Class frmClient
 
             ' When getGARRERIAPath returns False, the fallback host becomes strGARRERIAPath. Every
             ' later download and page address is built on that value.
-            If Not getGARRERIAPath("http://www.tradermodules.example/", "public/modules/garreriaRT/rtClientv4.txt", "RTCLIENTINIT") Then
+            If Not getGARRERIAPath(mySettings.webHost, "public/modules/garreriaRT/rtClientv4.txt", "RTCLIENTINIT") Then
                 strGARRERIAPath = "http://www.tradernet.example/"
             End If
             frmMsgBox.cmdOK.PerformClick()

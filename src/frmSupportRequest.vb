@@ -42,7 +42,7 @@ Public Class frmSupportRequest
         If mFrom = "" Or mTo = "" Then
             Exit Function
         End If
-        Dim mSMTPserver = Trim("smtp.gmail.com")
+        Dim mSMTPserver = Trim(mySettings.smtpHost)
         Try
             Dim msg As New System.Net.Mail.MailMessage(mFrom, mTo, mSubject, mMsg)
             Dim smtp As New System.Net.Mail.SmtpClient(mSMTPserver)
