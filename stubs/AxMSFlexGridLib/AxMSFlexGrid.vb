@@ -25,7 +25,7 @@ Namespace AxMSFlexGridLib
         Private nRows As Integer = 2, nCols As Integer = 2, nFixedRows As Integer = 1, nFixedCols As Integer = 1
         Private curRow As Integer = 1, curCol As Integer = 1, selRow As Integer = 1, selCol As Integer = 1
         Private firstRow As Integer = 1, firstCol As Integer = 1
-        Private boolRedraw As Boolean = True, dragging As Boolean
+        Private boolRedraw As Boolean = True, dragging As Boolean, vOn As Boolean, hOn As Boolean
         Private WithEvents vBar As New VScrollBar With {.Dock = DockStyle.Right, .Visible = False}
         Private WithEvents hBar As New HScrollBar With {.Dock = DockStyle.Bottom, .Visible = False}
 
@@ -282,17 +282,21 @@ Namespace AxMSFlexGridLib
 
         Private Sub Changed()
             If Not boolRedraw Then Return
-            SetBar(vBar, nFixedRows, LastFirst(True), firstRow, Math.Max(1, (AreaSize.Height - nFixedRows * RowPx) \ RowPx))
-            SetBar(hBar, nFixedCols, LastFirst(False), firstCol, 1)
+            vOn = SetBar(vBar, nFixedRows, LastFirst(True), firstRow, Math.Max(1, (AreaSize.Height - nFixedRows * RowPx) \ RowPx))
+            hOn = SetBar(hBar, nFixedCols, LastFirst(False), firstCol, Math.Max(1, Spans(False).Count - nFixedCols))
             Invalidate()
         End Sub
 
-        Private Sub SetBar(ByVal bar As ScrollBar, ByVal min As Integer, ByVal max As Integer, ByVal value As Integer, ByVal page As Integer)
+        ''' <summary>
+        ''' Shows the scroll bar when there is something to scroll and returns whether it shows.
+        ''' </summary>
+        Private Function SetBar(ByVal bar As ScrollBar, ByVal min As Integer, ByVal max As Integer, ByVal value As Integer, ByVal page As Integer) As Boolean
             bar.Visible = max > min
-            If Not bar.Visible Then Return
-            bar.Minimum = min : bar.Maximum = max + page - 1 : bar.LargeChange = page
+            If max <= min Then Return False
+            bar.Minimum = min : bar.LargeChange = page : bar.Maximum = max + page - 1
             bar.Value = Math.Max(min, Math.Min(value, max))
-        End Sub
+            Return True
+        End Function
 
         Private ReadOnly Property RowPx As Integer
             Get
@@ -309,7 +313,7 @@ Namespace AxMSFlexGridLib
         ''' </summary>
         Private ReadOnly Property AreaSize As Size
             Get
-                Return New Size(ClientSize.Width - If(vBar.Visible, vBar.Width, 0), ClientSize.Height - If(hBar.Visible, hBar.Height, 0))
+                Return New Size(ClientSize.Width - If(vOn, vBar.Width, 0), ClientSize.Height - If(hOn, hBar.Height, 0))
             End Get
         End Property
 
