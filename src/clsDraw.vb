@@ -123,22 +123,22 @@ Public Class clsDraw
     End Sub
 
     ''' <summary>
-    ''' Unless the scale is fixed, widens it to take in every point with a 5 % margin. Starts a new
-    ''' picture of pbox's size with a quarter grid when clearFirst is set or pbox has no picture,
-    ''' and otherwise draws on the picture there. Maps the scale to the picture's size.
+    ''' Starts a new picture of pbox's size with a quarter grid when clearFirst is set or pbox has
+    ''' no picture, first widening the scale, unless it is fixed, to take in every point with a 5 %
+    ''' margin. Otherwise draws on the picture there, on the scale as it is, so the new points lie
+    ''' on the same axes as the old ones. Maps the scale to the picture's size.
     ''' </summary>
     Private Function startPlot(ByVal pbox As PictureBox, ByVal dScale As drawScale, ByVal clearFirst As Boolean, ByVal scaleFixed As Boolean) As Graphics
         Dim g As Graphics
         With dScale
-            If Not scaleFixed Then
+            If clearFirst Or pbox.Image Is Nothing Then
                 For Each p As PointF In plotData
+                    If scaleFixed Then Exit For
                     If p.X < .xMin Then .xMin = p.X - (.xMax - p.X) * 0.05
                     If p.X > .xMax Then .xMax = p.X + (p.X - .xMin) * 0.05
                     If p.Y < .yMin Then .yMin = p.Y - (.yMax - p.Y) * 0.05
                     If p.Y > .yMax Then .yMax = p.Y + (p.Y - .yMin) * 0.05
                 Next
-            End If
-            If clearFirst Or pbox.Image Is Nothing Then
                 pbox.Image = New Bitmap(Math.Max(1, pbox.ClientSize.Width), Math.Max(1, pbox.ClientSize.Height))
                 g = Graphics.FromImage(pbox.Image)
                 g.Clear(pbox.BackColor)

@@ -25,7 +25,7 @@ Public Class newBarGraph
 
     ''' <summary>
     ''' Draws the bars into a new picture of pbox's size, with value grid lines on the left, each
-    ''' value over its bar and each label under the chart, written upright or, when too wide for
+    ''' value at its bar's end and each label under the chart, written upright or, when too wide for
     ''' its bar, turned on its side. dgvPlot is rebuilt with the label in column 0 and the value in
     ''' column 1, whose back colour is the bar's colour. The hit-test tags: Item(1, i).Tag is the
     ''' left pixel of bar i (always above 0), Item(0, i).Tag the row i, and dgvPlot.Tag is set.
@@ -60,7 +60,7 @@ Public Class newBarGraph
         Next
         If bottom > slot Then upright = False Else bottom = fh
         bottom = Math.Min(bottom + 6, bmp.Height / 3)
-        Dim top As Single = fh + 4, plotH As Single = bmp.Height - top - bottom
+        Dim top As Single = fh + 4, plotH As Single = bmp.Height - top - bottom - If(vMin < 0, fh, 0)
         Dim factor As Single = plotH / (vMax - vMin)
         Dim zeroY As Single = top + vMax * factor
 
@@ -77,7 +77,7 @@ Public Class newBarGraph
             .Columns.Add("Name", "Name")
             .Columns.Add("Value", "Value")
             Dim sfCentre As New StringFormat With {.Alignment = StringAlignment.Center}
-            Dim sfSide As New StringFormat(StringFormatFlags.DirectionVertical)
+            Dim sfSide As New StringFormat With {.Trimming = StringTrimming.EllipsisCharacter}
             For i = 0 To n - 1
                 Dim x As Single = left + i * slot + slot * 0.1F, w As Single = Math.Max(1, slot * 0.8F)
                 Dim h As Single = values(i) * factor
@@ -92,7 +92,10 @@ Public Class newBarGraph
                 If upright Then
                     g.DrawString(labels(i), f, Brushes.Black, x + w / 2, bmp.Height - bottom + 3, sfCentre)
                 Else
-                    g.DrawString(labels(i), f, Brushes.Black, New RectangleF(x + w / 2 - fh / 2, bmp.Height - bottom + 3, fh + 2, bottom - 3), sfSide)
+                    g.TranslateTransform(x + w / 2 + fh / 2, bmp.Height - bottom + 3)
+                    g.RotateTransform(90)
+                    g.DrawString(labels(i), f, Brushes.Black, New RectangleF(0, 0, bottom - 3, fh + 2), sfSide)
+                    g.ResetTransform()
                 End If
 
                 Dim r As Integer = .Rows.Add(labels(i), txt)

@@ -163,7 +163,7 @@ Public Class newLineGraph
                 Dim py(n - 1) As Single
                 For i = 0 To n - 1
                     py(i) = top + (hi(k) - y(k)(i)) * plotH / (hi(k) - lo(k))
-                    If i > 0 AndAlso Not Single.IsNaN(y(k)(i)) And Not Single.IsNaN(y(k)(i - 1)) Then g.DrawLine(pn, px(i - 1), py(i - 1), px(i), py(i))
+                    If i > 0 AndAlso Not Single.IsNaN(y(k)(i)) AndAlso Not Single.IsNaN(y(k)(i - 1)) Then g.DrawLine(pn, px(i - 1), py(i - 1), px(i), py(i))
                 Next
                 For i = 0 To n - 1
                     If showDots And dx >= 3 * dot And Not Single.IsNaN(y(k)(i)) Then g.FillEllipse(b, px(i) - dot / 2, py(i) - dot / 2, dot, dot)
