@@ -520,7 +520,12 @@ Module garreriaCommon
             .RowsDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             .RowsDefaultCellStyle.WrapMode = DataGridViewTriState.[False]
             .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.DisplayedCells
-            .AutoResizeRowHeadersWidth(DataGridViewRowHeadersWidthSizeMode.AutoSizeToDisplayedHeaders)
+            ' Under Mono the resize throws while no row header is displayed (an empty or hidden
+            ' grid); the width then stays as it was.
+            Try
+                .AutoResizeRowHeadersWidth(DataGridViewRowHeadersWidthSizeMode.AutoSizeToDisplayedHeaders)
+            Catch ex As ArgumentOutOfRangeException
+            End Try
 
         End With
 

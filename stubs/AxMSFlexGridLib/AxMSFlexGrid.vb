@@ -191,6 +191,8 @@ Namespace AxMSFlexGridLib
         ''' </summary>
         Public Overrides Property Text As String
             Get
+                ' Control's constructor reads Text before the cells exist.
+                If cells Is Nothing Then Return ""
                 Return TextMatrix(curRow, curCol)
             End Get
             Set(ByVal value As String)
