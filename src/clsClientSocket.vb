@@ -132,8 +132,8 @@ Public Class clsClientSocket
     ''' <summary>
     ''' Runs on its own thread for one connection: decodes the UTF-8 stream, cuts it at each
     ''' messageEnd and queues the text after the last messageStart before it. Text outside a frame
-    ''' is dropped. When the stream ends the connection counts as lost, unless a newer connection
-    ''' has replaced this one.
+    ''' is dropped. Once a newer connection has replaced this one, nothing more is queued and the
+    ''' end of the stream no longer counts as a lost connection.
     ''' </summary>
     Private Sub readMessages(ByVal objClient As Object)
         Dim tcp As TcpClient = CType(objClient, TcpClient)
@@ -152,7 +152,7 @@ Public Class clsClientSocket
                     iStart = strPending.LastIndexOf(messageStart, iEnd, StringComparison.Ordinal)
                     If iStart >= 0 Then
                         SyncLock myQueue
-                            myQueue.Enqueue(strPending.Substring(iStart + 1, iEnd - iStart - 1))
+                            If tcp Is myClient Then myQueue.Enqueue(strPending.Substring(iStart + 1, iEnd - iStart - 1))
                         End SyncLock
                     End If
                     strPending = strPending.Substring(iEnd + 1)
