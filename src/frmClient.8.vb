@@ -91,7 +91,7 @@ Partial Public Class frmClient
 
             If cmbPositionCurrency.Text <> "Global" Then
                 strCurrency = cmbPositionCurrency.Text
-                If modRTClient.currencies.item(strCurrency) Then
+                If modRTClient.currencies(strCurrency) Then
                     Dim objCurrency As clsTraderCurrency
                     objCurrency = modRTClient.currencies.item(strCurrency)
                     ' addPositionItems appends after the three fixed rows, so indexes 0 to 2 keep

@@ -255,7 +255,7 @@ Public Class frmSupportParam
         End If
         ' The combo is emptied before searching, so a search with no match leaves it blank.
         Call cmbSecurity.Items.Clear()
-        If securities.Item(strText) Then
+        If securities(strText) Then
             Call cmbSecurity.Items.Clear()
             comboSec = New comboBoxItems()
             comboSec.strItem = strText
@@ -558,7 +558,7 @@ Public Class frmSupportParam
     Public Sub setDropdown(ByVal strSec As String, ByVal strAnalytic As String)
         Dim compSec As comboBoxItems
         Dim strParam As String
-        If Not securities.Item(strSec) Then Exit Sub
+        If Not securities(strSec) Then Exit Sub
 
         cmbSecurity.Items.Clear()
         compSec = New comboBoxItems

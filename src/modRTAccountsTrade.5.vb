@@ -153,7 +153,7 @@ Partial Module modRTAccountsTrade
                 ' Beta, volatility, return and target weight are shown and summed only when
                 ' securities.item for the name is true, but the variance terms below are added
                 ' either way.
-                If securities.item(myStock.secName) Then
+                If securities(myStock.secName) Then
 
                     frmClient.grdSupport.TextMatrix(nrow, 3) = FormatNumber(myStock.beta, 4)
                     frmClient.grdSupport.TextMatrix(nrow, 4) = FormatNumber(myStock.vol, 4)
