@@ -11,7 +11,7 @@ Imports System.Threading
 ''' its fields. Each server message is header, packet number, fields, all ending in FS; packet
 ''' numbers rise across all connections, so the client never sees the same number twice in a row.
 ''' </summary>
-Public Class ClientSession
+Partial Public Class ClientSession
     ''' <summary>
     ''' Every open connection; changed under gate.
     ''' </summary>
@@ -195,7 +195,9 @@ Public Class ClientSession
                  "auto marginbuy", "auto marginsell", "auto shortsale", "auto shortcover"
                 marketOrder(p)
             Case Else
-                Console.WriteLine("{0}: no handler for {1}", trader.name, p(0))
+                If Not (handleOrders(p) OrElse handleReports(p) OrElse handleSession(p)) Then
+                    Console.WriteLine("{0}: no handler for {1}", trader.name, p(0))
+                End If
         End Select
     End Sub
 

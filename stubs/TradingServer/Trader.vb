@@ -13,7 +13,7 @@ Imports System.Globalization
 ''' A margin purchase is lent in full (loan = cost) against a deposit of marginrate times the cost.
 ''' VWAPs are per unit (quote times contract size), volumes in units.
 ''' </summary>
-Public Class Trader
+Partial Public Class Trader
     Public name As String
     Public password As String
     Public displayType As String
