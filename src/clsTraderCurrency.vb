@@ -1624,6 +1624,11 @@ Public Class clsTraderCurrency
                         cPopupItem.itemData = secType
                         cPopupItem.strExtraLabel = "Long Short Analysis"
                         frmClient.cmbAnalytics.Items.Add(cPopupItem)
+                        cPopupItem = New comboBoxItems
+                        cPopupItem.strItem = strSecNames(secType) & ": Backtest Portfolio"
+                        cPopupItem.itemData = secType
+                        cPopupItem.strExtraLabel = "Backtest Portfolio"
+                        frmClient.cmbAnalytics.Items.Add(cPopupItem)
                     End If
                     If boolDIV1Model Then
                         cPopupItem = New comboBoxItems

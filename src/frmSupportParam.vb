@@ -116,7 +116,7 @@ Public Class frmSupportParam
         End If
 
         'this function checks that all the entries are valid
-        If Me.cmbSecurity.Text = "" OrElse Not securities.Item(Me.cmbSecurity.Text) Then
+        If Me.cmbSecurity.Text = "" OrElse Not securities(Me.cmbSecurity.Text) Then
             MsgBox("Unrecognized security name", MsgBoxStyle.Information)
             Return False
         End If
