@@ -32,6 +32,9 @@ Module Program
             Thread.Sleep(CInt(num(settings("tickseconds")) * 1000))
             SyncLock gate
                 moveMarket()
+                For Each t As Trader In traders.Values
+                    t.recordValues()
+                Next
                 For Each s As ClientSession In ClientSession.sessions.ToArray
                     If s.boolLive Then
                         s.send("time", serverTime())
