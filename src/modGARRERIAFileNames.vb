@@ -137,7 +137,15 @@ Module modGARRERIAFileNames
         strProcessName = System.IO.Path.GetFileNameWithoutExtension(strProcessName)
 
         For Each p In ps
-            If p.ProcessName.ToLower.Contains(strProcessName.ToLower) Then
+            ' Mono reads a process's name only when it is asked for, which throws for a process that
+            ' has ended since the list was taken; such a process is passed over.
+            Dim strName As String
+            Try
+                strName = p.ProcessName
+            Catch ex As InvalidOperationException
+                Continue For
+            End Try
+            If strName.ToLower.Contains(strProcessName.ToLower) Then
                 If MsgBox(strProcessName & " is already running.  Do you want to terminate it and run it again?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     p.Kill()
                     Return cNotRunning
