@@ -5,17 +5,25 @@ Imports System.Net
 
 Module WebHost
     ''' <summary>
-    ''' Usage: WebHost.exe folder port. Answers every GET with the file under the folder named by the
+    ''' Usage: WebHost.exe folder port; port 0 takes a free port of this machine. Answers every GET with the file under the folder named by the
     ''' request path, with its Content-Length (the client compares it with the size of a file it has),
     ''' or 404 when there is no such file. Empty path segments are skipped, since the module download
     ''' addresses carry a doubled slash after the host. Each request is written to the console.
     ''' </summary>
     Sub Main(ByVal args As String())
         Dim root As String = Path.GetFullPath(args(0))
+        Dim port As String = args(1)
+        If port = "0" Then
+            ' The free port of a listener closed again at once (HttpListener can't take port 0).
+            Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+            probe.Start()
+            port = CStr(CType(probe.LocalEndpoint, IPEndPoint).Port)
+            probe.Stop()
+        End If
         Dim listener As New HttpListener
-        listener.Prefixes.Add("http://127.0.0.1:" & args(1) & "/")
+        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
         listener.Start()
-        Console.WriteLine("Serving " & root & " on http://127.0.0.1:" & args(1) & "/")
+        Console.WriteLine("Serving " & root & " on http://127.0.0.1:" & port & "/")
         Do
             Dim ctx As HttpListenerContext = listener.GetContext()
             Dim rawPath As String = ctx.Request.RawUrl.Split("?"c)(0)
