@@ -1,0 +1,119 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' The configuration web host and the support request mail, each through the program's own code
+''' against its stand-in (stubs/WebHost, stubs/SmtpServer), started by the test. Each test keeps its
+''' files, the settings file and Mono's certificate store in a temporary XDG_CONFIG_HOME folder.
+''' </summary>
+Public Class WebTests
+    Implements IDisposable
+
+    Private tmp As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Private oldConfig As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+    Private standIn As Process
+
+    Public Sub New()
+        Directory.CreateDirectory(tmp)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", tmp)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If standIn IsNot Nothing Then standIn.Kill() : standIn.Dispose()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", oldConfig)
+        Directory.Delete(tmp, True)
+    End Sub
+
+    ''' <summary>
+    ''' Starts a program in the test folder (a .exe through mono under Mono) with its output
+    ''' redirected, and by default waits for its end.
+    ''' </summary>
+    Private Function run(ByVal exe As String, ByVal args As String, Optional ByVal waitForEnd As Boolean = True) As Process
+        If exe.EndsWith(".exe") AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
+            args = """" & exe & """ " & args
+            exe = "mono"
+        End If
+        Dim psi As New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = tmp}
+        Dim p As Process = Process.Start(psi)
+        If waitForEnd Then p.WaitForExit()
+        Return p
+    End Function
+
+    ''' <summary>
+    ''' Starts the stand-in stubs/name (built first when it has not been) and returns its first
+    ''' output line, which tells where it listens.
+    ''' </summary>
+    Private Function startStandIn(ByVal name As String, ByVal args As String) As String
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until Directory.Exists(Path.Combine(d.FullName, "stubs", name))
+            d = d.Parent
+        Loop
+        Dim dir As String = Path.Combine(d.FullName, "stubs", name)
+        Dim exe As String = Path.Combine(dir, "bin", "Debug", "net48", name & ".exe")
+        If Not File.Exists(exe) Then run("dotnet", "build """ & dir & """")
+        standIn = run(exe, args, False)
+        Return standIn.StandardOutput.ReadLine()
+    End Function
+
+    <Fact>
+    Public Sub CaseListReadAtStartAndPickedCaseFillsTheLogin()
+        ' A served case list: the first line and a line of fewer than four fields are skipped.
+        Dim dir As String = Path.Combine(tmp, "www", "public", "modules", "garreriaRT")
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "rtClientv4.txt"), String.Join(Environment.NewLine,
+            {"RTCLIENTINIT", "Case A#tradehost.example#5000#A", "Case X#3", "Case B#localhost#24600# B "}))
+        Dim line As String = startStandIn("WebHost", """" & Path.Combine(tmp, "www") & """ 0")
+        Directory.CreateDirectory(Path.Combine(tmp, "dalriRa"))
+        File.WriteAllText(Path.Combine(tmp, "dalriRa", "settings.txt"), "webHost=" & line.Split(" "c).Last())
+
+        Dim fc As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
+        fc.Show()
+        Assert.Equal({"Select a pre-specified server/trading case", "Case A", "Case B"},
+                     fc.cmbGARRERIACases.Items.Cast(Of Object).Select(Function(i) i.ToString()))
+        ' The user's pick: the list's Click marks it, and the choice fills the login.
+        fc.cmbGARRERIACases.Tag = "yes"
+        fc.cmbGARRERIACases.SelectedIndex = 2
+        Assert.Equal("localhost", fc.txtIPAddress.Text)
+        Assert.Equal("24600", fc.txtPortNumber.Text)
+        Assert.Equal("B", caseSUFFIX)
+        fc.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub SupportRequestSentThroughTheSmtpStandIn()
+        ' The certificate and its trust are made as stubs/start.sh makes them: the client checks
+        ' the stand-in's certificate against Mono's store of this user (here the test's folder).
+        ' The client's SmtpClient uses the default port 25, so the stand-in listens there.
+        run("openssl", "req -x509 -newkey rsa:2048 -nodes -days 1 -subj /CN=localhost -addext subjectAltName=DNS:localhost -keyout smtp.key -out smtp.crt")
+        run("openssl", "pkcs12 -export -passout pass: -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1 -inkey smtp.key -in smtp.crt -out smtp.pfx")
+        run("cert-sync", "--quiet --user smtp.crt")
+        Assert.StartsWith("SMTP on", startStandIn("SmtpServer", "25 smtp.pfx mail"))
+        mySettings.smtpHost = "localhost"
+        If cClientSocket Is Nothing Then cClientSocket = New clsClientSocket
+
+        Global.dalriRa.My.MyProject.Forms.frmClient.SendSupportRequestToolStripMenuItem.PerformClick()
+        Dim f As frmSupportRequest = Global.dalriRa.My.MyProject.Forms.frmSupportRequest
+        f.txtName.Text = "Ann Trader"
+        f.txtEmail.Text = "ann.trader@school.example"
+        f.txtInstitution.Text = "State University"
+        f.RichTextBox1.Text = "The quote window stays empty."
+        f.txtTextRight.Text = GetType(frmSupportRequest).GetField("strRandom", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+        ' The form's message boxes are modal: a timer running inside them notes and closes each.
+        Dim boxes As New List(Of String)
+        Dim tm As New Timer With {.Interval = 200}
+        AddHandler tm.Tick, Sub()
+                                For Each box As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                    If box.GetType().Name = "MessageBoxForm" Then boxes.Add(box.Text) : box.Close()
+                                Next
+                            End Sub
+        tm.Start()
+        f.Button1.PerformClick()
+        tm.Stop()
+
+        Assert.Equal({"GARRERIA Email Confirmation"}, boxes)
+        Dim mail As String = File.ReadAllText(Directory.GetFiles(Path.Combine(tmp, "mail")).Single())
+        Assert.Contains("Subject: GARRERIA Support Request", mail)
+        Assert.Contains("The quote window stays empty." & vbCrLf & "Name: Ann Trader", mail)
+        Assert.Contains("Email: ann.trader@school.example", mail)
+    End Sub
+End Class
