@@ -82,7 +82,8 @@ Public Class WebTests
     <Fact>
     Public Sub SupportRequestSentThroughTheSmtpStandIn()
         ' The certificate and its trust are made as stubs/start.sh makes them: the client checks
-        ' the stand-in's certificate against Mono's store of this user (here the test's folder).
+        ' the stand-in's certificate against Mono's store of this user (here the test's folder;
+        ' Mono fixes that folder at the first TLS connection of the process, which this test makes).
         ' The client's SmtpClient uses the default port 25, so the stand-in listens there.
         run("openssl", "req -x509 -newkey rsa:2048 -nodes -days 1 -subj /CN=localhost -addext subjectAltName=DNS:localhost -keyout smtp.key -out smtp.crt")
         run("openssl", "pkcs12 -export -passout pass: -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1 -inkey smtp.key -in smtp.crt -out smtp.pfx")
