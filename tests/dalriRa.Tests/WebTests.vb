@@ -19,7 +19,7 @@ Public Class WebTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If standIn IsNot Nothing Then standIn.Kill() : standIn.Dispose()
+        If standIn IsNot Nothing AndAlso Not standIn.HasExited Then standIn.Kill()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", oldConfig)
         Directory.Delete(tmp, True)
     End Sub
@@ -88,7 +88,7 @@ Public Class WebTests
         run("openssl", "req -x509 -newkey rsa:2048 -nodes -days 1 -subj /CN=localhost -addext subjectAltName=DNS:localhost -keyout smtp.key -out smtp.crt")
         run("openssl", "pkcs12 -export -passout pass: -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1 -inkey smtp.key -in smtp.crt -out smtp.pfx")
         run("cert-sync", "--quiet --user smtp.crt")
-        Assert.StartsWith("SMTP on", startStandIn("SmtpServer", "25 smtp.pfx mail"))
+        Assert.True(startStandIn("SmtpServer", "25 smtp.pfx mail")?.StartsWith("SMTP on"), "The SMTP stand-in could not listen on port 25")
         mySettings.smtpHost = "localhost"
         If cClientSocket Is Nothing Then cClientSocket = New clsClientSocket
 
