@@ -125,7 +125,11 @@ Public Class frmLimitOrder
             .RowsDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             .RowsDefaultCellStyle.WrapMode = DataGridViewTriState.False
             .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.DisplayedCells
-            .AutoResizeRowHeadersWidth(DataGridViewRowHeadersWidthSizeMode.AutoSizeToDisplayedHeaders)
+            ' Under Mono the resize throws while no row header is displayed; the width then stays.
+            Try
+                .AutoResizeRowHeadersWidth(DataGridViewRowHeadersWidthSizeMode.AutoSizeToDisplayedHeaders)
+            Catch ex As ArgumentOutOfRangeException
+            End Try
 
         End With
 

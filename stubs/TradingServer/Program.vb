@@ -38,6 +38,7 @@ Module Program
                         s.sendMatrix("marketdata", mtrxMktData)
                     End If
                 Next
+                Trader.fillCrossedOrders()
             End SyncLock
         Loop
     End Sub
