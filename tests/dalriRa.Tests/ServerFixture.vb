@@ -1,0 +1,67 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Threading
+
+''' <summary>
+''' Base of the test classes that log in to the trading-server stand-in: each test starts its own
+''' stand-in on a free port and stops it afterwards. login connects as cmdLogin_Click does, and
+''' pump runs the client's own message handling (processQueue).
+''' </summary>
+Public MustInherit Class ServerFixture
+    Implements IDisposable
+
+    Private server As Process
+    Protected port As Integer
+
+    Public Sub New()
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until Directory.Exists(Path.Combine(d.FullName, "stubs", "TradingServer"))
+            d = d.Parent
+        Loop
+        Dim dir As String = Path.Combine(d.FullName, "stubs", "TradingServer")
+        Dim exe As String = Path.Combine(dir, "bin", "Debug", "net48", "TradingServer.exe")
+        If Not File.Exists(exe) Then Process.Start("dotnet", "build """ & dir & """").WaitForExit()
+        Dim psi As New ProcessStartInfo(exe, "0")
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then psi = New ProcessStartInfo("mono", """" & exe & """ 0")
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        server = Process.Start(psi)
+        ' The stand-in's first line is "listening on 127.0.0.1:port".
+        port = CInt(server.StandardOutput.ReadLine().Split(":"c).Last())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If cClientSocket IsNot Nothing Then cClientSocket.disConnectFromServer()
+        server.Kill()
+        server.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Connects as cmdLogin_Click does and drains the queue until the server allows trading.
+    ''' </summary>
+    Protected Sub login(ByVal strName As String, ByVal strPassword As String)
+        ' The program's start: frmClient_Load creates the connection log, the calculators and
+        ' the drawing state that the handshake uses.
+        If frmConnLog Is Nothing Then Global.dalriRa.My.MyProject.Forms.frmClient.Show()
+        initializeCommonVariables()
+        cClientSocket = New clsClientSocket
+        Assert.Equal("", cClientSocket.connectToServer("127.0.0.1", port, strName & ChrW(28) & strPassword & ChrW(28) & "4.0.0.4" & ChrW(28) & caseSUFFIX, True))
+        initializeAll()
+        cClientSocket.initializeMessagequeue()
+        boolInitialized = False
+        boolTradeAllowed = False
+        pump(Function() boolTradeAllowed)
+    End Sub
+
+    ''' <summary>
+    ''' Handles the server's messages until done or 20 seconds have passed.
+    ''' </summary>
+    Protected Sub pump(ByVal done As Func(Of Boolean))
+        Dim t0 As Date = Now
+        Do Until done() OrElse (Now - t0).TotalSeconds > 20
+            processQueue()
+            Application.DoEvents()
+            Thread.Sleep(50)
+        Loop
+    End Sub
+End Class
