@@ -14,6 +14,13 @@ Public MustInherit Class ServerFixture
     Protected port As Integer
 
     Public Sub New()
+        Me.New("")
+    End Sub
+
+    ''' <summary>
+    ''' Starts the stand-in on the case in strDataFolder, or on its own data folder for "".
+    ''' </summary>
+    Protected Sub New(ByVal strDataFolder As String)
         Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         Do Until Directory.Exists(Path.Combine(d.FullName, "stubs", "TradingServer"))
             d = d.Parent
@@ -21,8 +28,9 @@ Public MustInherit Class ServerFixture
         Dim dir As String = Path.Combine(d.FullName, "stubs", "TradingServer")
         Dim exe As String = Path.Combine(dir, "bin", "Debug", "net48", "TradingServer.exe")
         If Not File.Exists(exe) Then Process.Start("dotnet", "build """ & dir & """").WaitForExit()
-        Dim psi As New ProcessStartInfo(exe, "0")
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then psi = New ProcessStartInfo("mono", """" & exe & """ 0")
+        Dim strArgs As String = "0" & If(strDataFolder = "", "", " """ & strDataFolder & """")
+        Dim psi As New ProcessStartInfo(exe, strArgs)
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then psi = New ProcessStartInfo("mono", """" & exe & """ " & strArgs)
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         server = Process.Start(psi)
@@ -44,6 +52,7 @@ Public MustInherit Class ServerFixture
         ' the drawing state that the handshake uses.
         If frmConnLog Is Nothing Then Global.dalriRa.My.MyProject.Forms.frmClient.Show()
         initializeCommonVariables()
+        loginName = strName
         cClientSocket = New clsClientSocket
         Assert.Equal("", cClientSocket.connectToServer("127.0.0.1", port, strName & ChrW(28) & strPassword & ChrW(28) & "4.0.0.4" & ChrW(28) & caseSUFFIX, True))
         initializeAll()
