@@ -194,12 +194,11 @@ Partial Public Class Trader
     ''' all parameters deleted.
     ''' </summary>
     Public Shared Function paramXml(ByVal l As IEnumerable(Of ParamRecord), ByVal boolTrader As Boolean) As String
-        Dim t As DataTable = newTable("Security", "Field", "Value", "Status", "RecordNumber")
-        If boolTrader Then t.Columns.Add("Trader").SetOrdinal(0)
+        Dim t As DataTable = newTable("Trader", "Security", "Field", "Value", "Status", "RecordNumber")
         For Each x As ParamRecord In l
-            Dim r As DataRow = t.Rows.Add(x.Security, x.Field, fmt(x.Value), x.Status, x.RecordNumber.ToString)
-            If boolTrader Then r("Trader") = x.Trader
+            t.Rows.Add(x.Trader, x.Security, x.Field, fmt(x.Value), x.Status, x.RecordNumber.ToString)
         Next
+        If Not boolTrader Then t.Columns.Remove("Trader")
         Return tableXml(t)
     End Function
 
