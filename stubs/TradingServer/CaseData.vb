@@ -216,6 +216,20 @@ Public Module CaseData
     End Sub
 
     ''' <summary>
+    ''' The currency's last price in the base currency, from the pair of the two as the client
+    ''' reads it (column 2 per unit of column 3); 1 for the base currency or without a pair.
+    ''' </summary>
+    Public Function basePrice(ByVal strCur As String) As Double
+        Dim b As String = settings("basecurr")
+        If strCur = b Then Return 1
+        For k As Integer = 2 To UBound(mtrxTickers, 1)
+            If mtrxTickers(k, 2) = b And mtrxTickers(k, 3) = strCur Then Return lastPrice(k)
+            If mtrxTickers(k, 2) = strCur And mtrxTickers(k, 3) = b Then Return 1 / lastPrice(k)
+        Next
+        Return 1
+    End Function
+
+    ''' <summary>
     ''' Row of the ticker in mtrxTickers and mtrxMktData, or 0.
     ''' </summary>
     Public Function tickerRow(ByVal strTicker As String) As Integer

@@ -78,7 +78,7 @@ Partial Public Class Trader
         Dim c() As Double = CType(position(strCur).Clone, Double())
         Dim err As String
         If secType(r) = "Currency" Then
-            err = currencyFill(p, c, strAction, qty, bid, ask, price)
+            err = currencyFill(strSec, strCur, p, c, strAction, qty, bid, ask, price)
         Else
             If qty <> Math.Floor(qty) Then Return "Please enter a whole number of units"
             price = If(strAction = "cashbuy" Or strAction = "marginbuy" Or strAction = "shortcover", ask, bid)
@@ -179,14 +179,17 @@ Partial Public Class Trader
     ''' second at the bid, selling it buys the second at the ask. borrow/pay use p's credit line,
     ''' borrowother/paycreditother c's.
     ''' </summary>
-    Private Function currencyFill(ByVal p() As Double, ByVal c() As Double, ByVal strAction As String, ByVal q As Double, ByVal bid As Double, ByVal ask As Double, ByRef price As Double) As String
+    Private Function currencyFill(ByVal strSec As String, ByVal strCur As String, ByVal p() As Double, ByVal c() As Double, ByVal strAction As String, ByVal q As Double, ByVal bid As Double, ByVal ask As Double, ByRef price As Double) As String
         Select Case strAction
-            Case "cashbuy"
-                price = bid : p(1) += q : c(1) -= q / bid
-                addVWAP(p, 5, q, price)
-            Case "cashsell"
-                price = ask : p(1) -= q : c(1) += q / ask
-                addVWAP(p, 6, q, price)
+            Case "cashbuy", "cashsell"
+                ' VWAPs are kept in the base currency, as the client values currencies: bp is the
+                ' first currency's price in it, price times bp the second's.
+                price = If(strAction = "cashbuy", bid, ask)
+                Dim s As Integer = If(strAction = "cashbuy", 1, -1)
+                Dim bp As Double = If(strCur = settings("basecurr"), 1 / price, basePrice(strSec))
+                p(1) += s * q : c(1) -= s * q / price
+                addVWAP(p, If(s = 1, 5, 6), q, bp)
+                addVWAP(c, If(s = 1, 6, 5), q / price, price * bp)
             Case "borrowcredit", "borrowother"
                 Dim b() As Double = If(strAction = "borrowcredit", p, c)
                 If q > b(4) Then Return "Your credit line has only " & b(4).ToString("N2", culture) & " left"
