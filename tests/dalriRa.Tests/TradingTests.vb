@@ -16,11 +16,38 @@ Public Class TradingTests
     <Fact>
     Public Sub MarketOrderEndsInNewPosition()
         login("trader2", "pass2")
+        Dim f As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
         Dim usd As clsTraderCurrency = CType(currencies.item("USD"), clsTraderCurrency)
-        ' The message submitOrder sends for a manual cash purchase.
-        sendMessageToServer("cashbuy", "IBM" & ChrW(28) & "cashbuy" & ChrW(28) & "100" & ChrW(28) & "manual")
+        ' A manual cash purchase as cmdSubmitOrder_Click hands it on: the ticker searched, the
+        ' order type chosen from the list the search fills and the quantity typed.
+        Assert.True(searchForTicker("IBM"))
+        Dim buy As comboBoxItems = f.cmbOrderType.Items.Cast(Of comboBoxItems).First(Function(i) i.strDescriptor = "cashbuy")
+        f.cmbOrderType.SelectedItem = buy
+        f.txtOrderEntry.Text = "100"
+        submitOrder("manual", "IBM", "100", buy)
         pump(Function() usd.getQty("IBM") = 100)
         Assert.Equal(100.0F, usd.getQty("IBM"))
         Assert.InRange(usd.getQty(), 1000000 - 100 * 240, 1000000 - 100 * 220)
+        Assert.Equal(1, nHistory)
+    End Sub
+
+    <Fact>
+    Public Sub ChangedPasswordLeavesMainWindowUsable()
+        login("trader1", "pass1")
+        Dim f As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
+        Dim d As frmChangePassword = Global.dalriRa.My.MyProject.Forms.frmChangePassword
+        ' A timer inside the dialog's modal loop fills it in and submits it.
+        Dim tm As New Timer With {.Interval = 300}
+        AddHandler tm.Tick, Sub()
+                                tm.Stop()
+                                d.txtPwd1.Text = "pass9" : d.txtPwd2.Text = "pass9"
+                                d.txtEmail.Text = "ann@school.example"
+                                d.btnSubmit.PerformClick()
+                            End Sub
+        tm.Start()
+        f.ChangePasswordToolStripMenuItem.PerformClick()
+        pump(Function() f.lblMsg.Text = "Your password has been changed")
+        Assert.Equal("Your password has been changed", f.lblMsg.Text)
+        Assert.True(f.Enabled)
     End Sub
 End Class
