@@ -74,8 +74,8 @@ Public Module CaseData
             lastPrice(k) = x(5)
             halfSpread(k) = (x(3) - x(1)) / 2 / x(5)
             nDecimals(k) = Math.Max(2, If(q(5).Contains("."), q(5).Trim.Length - q(5).Trim.IndexOf("."c) - 1, 0))
-            ' The opening quotes become the delayed ones. Sizes and the previous close stay as the
-            ' case gives them.
+            ' The opening quotes become the delayed ones. Sizes stay as the case gives them; the
+            ' previous close is written with the quotes' decimals.
             For j As Integer = 1 To 5 Step 2
                 mtrxMktData(k, j + 8) = q(j).Trim
             Next
@@ -83,7 +83,7 @@ Public Module CaseData
                 mtrxMktData(k, j) = fmt(x(j - 1))
                 mtrxMktData(k, j + 7) = mtrxMktData(k, j)
             Next
-            mtrxMktData(k, 8) = fmt(x(7))
+            mtrxMktData(k, 8) = x(7).ToString("F" & nDecimals(k), culture)
         Next
         For k As Integer = 2 To n
             Dim y As Double = modelPrice(k)
