@@ -392,8 +392,12 @@ Namespace AxMSFlexGridLib
                             g.FillRectangle(b, box)
                         End Using
                         Dim align As Integer = If(cell.Align, If(IsNumeric(cell.Text), 7, 1))
-                        Dim flags As TextFormatFlags = CType((align \ 3) Or (align Mod 3) * 4, TextFormatFlags) Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix
-                        TextRenderer.DrawText(g, cell.Text, Font, Rectangle.Inflate(box, -2, 0), If(selected, SystemColors.HighlightText, ForeColor), flags)
+                        ' Text that is too wide is cut at the cell's edge, as a column fitted to
+                        ' its text by measuring it must show it whole.
+                        Dim flags As TextFormatFlags = CType((align \ 3) Or (align Mod 3) * 4, TextFormatFlags) Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix Or TextFormatFlags.NoClipping Or TextFormatFlags.NoPadding
+                        g.SetClip(box)
+                        TextRenderer.DrawText(g, cell.Text, Font, Rectangle.Inflate(box, -1, 0), If(selected, SystemColors.HighlightText, ForeColor), flags)
+                        g.ResetClip()
                         g.DrawLine(If(fixedCell, fixedPen, gridPen), box.Right - 1, box.Top, box.Right - 1, box.Bottom - 1)
                         g.DrawLine(If(fixedCell, fixedPen, gridPen), box.Left, box.Bottom - 1, box.Right - 1, box.Bottom - 1)
                         If Focused AndAlso r = curRow AndAlso c = curCol AndAlso Not fixedCell Then ControlPaint.DrawFocusRectangle(g, Rectangle.Inflate(box, -1, -1))
