@@ -730,8 +730,8 @@ Partial Public Class frmClient
         btnLogoClose.Top = 0
         grdDisplay.Top = ToolStrip2.Top + ToolStrip2.Height + 2
         grdDisplay.Left = 0
-        grdDisplay.Width = splitLeftTop.Panel2.Width - 5
-        grdDisplay.Height = splitLeftTop.Panel2.Height - ToolStrip2.Height - 10
+        grdDisplay.Width = splitLeftTop.Panel2.ClientRectangle.Width - 5
+        grdDisplay.Height = splitLeftTop.Panel2.ClientRectangle.Height - ToolStrip2.Height - 10
         'the tabled listing alternates between tickers and supports.  re-position it
         If splitLeftTop.Panel2.Controls.Contains(grdSupport) Then
             grdSupport.Top = ToolStrip1.Top + ToolStrip1.Height + 2
