@@ -61,9 +61,9 @@ Public Class frmChangePassword
         boolSubmit = True
         strPassword = txtPwd1.Text
         strEmail = txtEmail.Text
-        ' Hide, not Close, keeps the instance alive so the caller can still read the public
-        ' fields.
-        Me.Hide()
+        ' Setting DialogResult hides the form and ends ShowDialog (Mono keeps the dialog modal after
+        ' a Hide); the instance stays alive so the caller can still read the public fields.
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 
@@ -82,6 +82,6 @@ Public Class frmChangePassword
     'cancel
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         boolSubmit = False
-        Me.Hide()
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 End Class
