@@ -50,6 +50,7 @@ Partial Class frmUSHistory
         '
         'grdRates
         '
+        Me.grdRates.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.grdRates.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.grdRates.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colDate, Me.colRate})
         Me.grdRates.Dock = System.Windows.Forms.DockStyle.Fill

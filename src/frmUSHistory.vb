@@ -16,7 +16,6 @@ Public Class frmUSHistory
 
     Public Sub setFont(ByVal fnt As Font)
         grdRates.Font = fnt
-        grdRates.AutoResizeColumns()
     End Sub
 
     Private Sub tsbUserTip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbUserTip.Click
