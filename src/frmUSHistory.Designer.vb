@@ -50,9 +50,9 @@ Partial Class frmUSHistory
         '
         'grdRates
         '
-        Me.grdRates.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.grdRates.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.grdRates.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colDate, Me.colRate})
+        Me.grdRates.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.grdRates.Dock = System.Windows.Forms.DockStyle.Fill
         Me.grdRates.Location = New System.Drawing.Point(0, 25)
         Me.grdRates.Name = "grdRates"
