@@ -35,8 +35,7 @@ Public Class WindowTests
 
     <Fact>
     Public Sub YesNoBoxAnsweredYes()
-        ' garreriaCommon is a Friend module, so myMsgBoxNew is reached through reflection. A timer
-        ' running inside the modal loop presses Yes on the box once it is up.
+        ' A timer running inside the modal loop presses Yes on the box once it is up.
         Dim okShown As Boolean = True
         Dim tm As New Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
@@ -49,8 +48,7 @@ Public Class WindowTests
                                 CType(box.Controls("btnYes"), Button).PerformClick()
                             End Sub
         tm.Start()
-        Dim m = GetType(frmMsgBoxNew).Assembly.GetType("dalriRa.garreriaCommon").GetMethod("myMsgBoxNew", {GetType(String), GetType(MsgBoxStyle), GetType(String)})
-        Dim result = CType(m.Invoke(Nothing, New Object() {"Quit now?", MsgBoxStyle.YesNo, "Test"}), MsgBoxResult)
+        Dim result = myMsgBoxNew("Quit now?", MsgBoxStyle.YesNo, "Test")
 
         Assert.Equal(MsgBoxResult.Yes, result)
         Assert.False(okShown)
