@@ -35,8 +35,7 @@ Public Class WindowTests
 
     <Fact>
     Public Sub YesNoBoxAnsweredYes()
-        ' garreriaCommon is a Friend module, so myMsgBoxNew is reached through reflection. A timer
-        ' running inside the modal loop presses Yes on the box once it is up.
+        ' A timer running inside the modal loop presses Yes on the box once it is up.
         Dim okShown As Boolean = True
         Dim tm As New Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
@@ -49,10 +48,26 @@ Public Class WindowTests
                                 CType(box.Controls("btnYes"), Button).PerformClick()
                             End Sub
         tm.Start()
-        Dim m = GetType(frmMsgBoxNew).Assembly.GetType("dalriRa.garreriaCommon").GetMethod("myMsgBoxNew", {GetType(String), GetType(MsgBoxStyle), GetType(String)})
-        Dim result = CType(m.Invoke(Nothing, New Object() {"Quit now?", MsgBoxStyle.YesNo, "Test"}), MsgBoxResult)
+        Dim result = myMsgBoxNew("Quit now?", MsgBoxStyle.YesNo, "Test")
 
         Assert.Equal(MsgBoxResult.Yes, result)
         Assert.False(okShown)
+    End Sub
+
+    <Fact>
+    Public Sub WebQuoteCopyTakesEveryDisplayedTicker()
+        ' Row 1 of the ticker matrix is the header; rows 2 and 3 are the displayed tickers.
+        Dim oldTickers = mtrxTickers, oldDisplay = tickerDisplay
+        mtrxTickers = New String(3, 13) {}
+        mtrxTickers(1, 1) = "Ticker" : mtrxTickers(2, 1) = "IBM" : mtrxTickers(3, 1) = "MSFT"
+        tickerDisplay = {-1, -1, 1, 2}
+        Try
+            Using frm As New frmYahooQuotes
+                frm.CopyTickersToolStripMenuItem.PerformClick()
+            End Using
+            Assert.Equal("IBM,MSFT,", Clipboard.GetText())
+        Finally
+            mtrxTickers = oldTickers : tickerDisplay = oldDisplay
+        End Try
     End Sub
 End Class
