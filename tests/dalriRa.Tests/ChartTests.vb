@@ -62,13 +62,16 @@ Public Class ChartTests
         setGlobal("modRTClient", "securities", secs)
         setGlobal("modRTClient", "currencies", curs)
         setGlobal("modRTClient", "myBaseCurrency", "USD")
+        Dim main As Object = asm.GetType("dalriRa.My.MyProject").GetProperty("Forms", anyMember).GetValue(Nothing, Nothing)
+        Dim fc As Form = main.GetType().GetProperty("frmClient", anyMember).GetValue(main, Nothing)
+        ' What frmClient_Load sets up for the grid column widths of the positions.
+        fc.GetType().GetField("gph", anyMember).SetValue(fc, fc.CreateGraphics)
+        setGlobal("modRTClient", "defFont", fc.Font)
 
         asm.GetType("dalriRa.modRTAccountsTrade").GetMethod("showPosition", anyMember).Invoke(Nothing, New Object() {"Global", "Summary"})
 
         Dim clickData As Hashtable = getGlobal("modRTAccountsTrade", "pieClickData")
         Assert.Equal(2, clickData.Count)
-        Dim main As Object = asm.GetType("dalriRa.My.MyProject").GetProperty("Forms", anyMember).GetValue(Nothing, Nothing)
-        Dim fc As Object = main.GetType().GetProperty("frmClient", anyMember).GetValue(main, Nothing)
         Dim pBox As PictureBox = member(fc, "pBoxPortfolio")
         Assert.Null(findPixel(pBox.Image, Color.Gold))
         Dim p As Point? = findPixel(pBox.Image, Color.Salmon)
