@@ -118,9 +118,6 @@ Public Class clsTraderEquityOptionBase
             optType = cOpCalcTrino
             optionCalculator(optType).optionStyle = cAmericanOption
         End If
-        ' initialize runs before any parameter is assigned, so every value the calculator uses is
-        ' set after it.
-        optionCalculator(optType).initialize(50)
 
         ' assign option parameters to the calculator
         optionCalculator(optType).underlyingPrice = xSpot
@@ -162,6 +159,7 @@ Public Class clsTraderEquityOptionBase
         ' Whatever values the fields hold after this call are the ones priced.
         overrideSupport()
         optionCalculator(optType).riskFree = myRiskFree
+        optionCalculator(optType).initialize(50)
         optionCalculator(optType).divYld = myDivYld
 
         ' securities with 0 volatility will have a use calculator error
@@ -285,9 +283,8 @@ Public Class clsTraderEquityOptionBase
             optType = cOpCalcTrino
             optionCalculator(optType).optionStyle = cAmericanOption
         End If
-        ' The calculator setup follows the same order as volExposure: style, then initialize, then
-        ' prices, type, dates, strike, rates and volatility.
-        optionCalculator(optType).initialize(50)
+        ' The calculator setup follows the same order as volExposure: style, prices, type, dates,
+        ' strike, rates, initialize and volatility.
 
         ' assign option parameters to the calculator
         optionCalculator(optType).underlyingPrice = xSpot
@@ -321,6 +318,7 @@ Public Class clsTraderEquityOptionBase
 
         overrideSupport()
         optionCalculator(optType).riskFree = myRiskFree
+        optionCalculator(optType).initialize(50)
         optionCalculator(optType).divYld = myDivYld
         ' The 0.01 floor keeps the price and implied-volatility search from starting at zero
         ' volatility.
@@ -518,7 +516,6 @@ Public Class clsTraderEquityOptionBase
             optionCalculator(optType).optionStyle = cAmericanOption
             summString(10) = cStrAmericanOption
         End If
-        optionCalculator(optType).initialize(50)
 
         ' assign option parameters to the calculator
         optionCalculator(optType).underlyingPrice = curPrice
@@ -556,6 +553,7 @@ Public Class clsTraderEquityOptionBase
 
         overrideSupport()
         optionCalculator(optType).riskFree = myRiskFree
+        optionCalculator(optType).initialize(50)
         optionCalculator(optType).divYld = myDivYld
         optionCalculator(optType).volatility = myOptVol
         ' securities with 0 volatility will have a use calculator error

@@ -16,6 +16,8 @@ Public Class frmFutCalc
             .SelectedIndex = 0
         End With
         'Fill currencies
+        ' The futures have no ToString of their own: the list shows each by its name.
+        cmbFut.DisplayMember = "secName"
         cmbCurrency.Items.Clear()
         For Each curr In currencies.Keys
             cmbCurrency.Items.Add(curr)
