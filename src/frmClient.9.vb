@@ -371,6 +371,9 @@ Partial Public Class frmClient
 
             ' Determine whether the dictionary contains this specific key.
             If pieClickData.ContainsKey(bColor.Name.ToLower) Then
+                ' Mono shows a tip only where the container of the control has a focused control,
+                ' which the pie's split panel seldom has.
+                ToolTip1.ShowAlways = True
                 ToolTip1.SetToolTip(Me.pBoxPortfolio, pieClickData(bColor.Name.ToLower).ToString)
                 Exit Sub
             End If
