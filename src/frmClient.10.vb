@@ -298,16 +298,17 @@ Partial Public Class frmClient
     ''' <summary>
     ''' All three tutor entries pass the text of cmbDiversModel as the second argument, whichever
     ''' menu item was clicked.
+    ''' They run when the list closes: Mono raises no Click for a menu combo box.
     ''' </summary>
-    Private Sub cmbFCFModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFCFModel.Click
+    Private Sub cmbFCFModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFCFModel.DropDownClosed
         showTutors("FCFEModel", cmbDiversModel.Text, "")
     End Sub
 
-    Private Sub cmbDivModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDivModel.Click
+    Private Sub cmbDivModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDivModel.DropDownClosed
         showTutors("DivModel", cmbDiversModel.Text, "")
     End Sub
 
-    Private Sub cmbDiversModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDiversModel.Click
+    Private Sub cmbDiversModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDiversModel.DropDownClosed
         showTutors("CAPMTutor", cmbDiversModel.Text, "")
     End Sub
 
