@@ -1332,7 +1332,7 @@ Public Class frmCAPMTutor
     Private Sub cmdNaiveRestart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNaiveRestart.Click
         lastButton = Nothing
         pBox.Image = Nothing
-        Grid1.Clear() : Grid1.Rows = 2 : Grid1.Cols = cmbNrandom.Items.Count
+        Grid1.Clear() : Grid1.Rows = 2 : Grid1.Cols = cmbNrandom.Items.Count + 1
         Grid1.set_TextMatrix(0, 0, "# Stocks")
         Grid1.set_TextMatrix(0, 1, "Risk")
 
