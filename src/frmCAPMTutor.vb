@@ -1425,7 +1425,7 @@ Public Class frmCAPMTutor
                             'Set the relevant stocks to take all of the expected returns
                             cWolfe.setXvector(wolfeImin, (wolfeMumax - y) / (wolfeMumax - wolfeMumin))
                             cWolfe.setXvector(wolfeImax, (y - wolfeMumin) / (wolfeMumax - wolfeMumin))
-                            x = CSng(cWolfe.solve)
+                            x = CSng(Math.Sqrt(cWolfe.solve))
                             For i = 1 To nSelected
                                 Grid1.set_TextMatrix(i + 2, 1, FormatNumber(cWolfe.getSolution(i), 4))
                             Next i
