@@ -13,7 +13,7 @@ Public Class CalculatorTests
     ''' <summary>
     ''' Fills the boxes given as name/text pairs, runs the form's Calculate handler and returns it.
     ''' </summary>
-    Private Shared Function calculate(ByVal f As Form, ByVal ParamArray boxes() As String) As Form
+    Friend Shared Function calculate(ByVal f As Form, ByVal ParamArray boxes() As String) As Form
         For i As Integer = 0 To boxes.Length - 1 Step 2
             ctl(f, boxes(i)).Text = boxes(i + 1)
         Next
@@ -33,7 +33,7 @@ Public Class CalculatorTests
     ''' A new option calculator with the calculators frmClient_Load installs and the given style
     ''' and type.
     ''' </summary>
-    Private Shared Function optionForm(ByVal american As Boolean, ByVal put As Boolean) As frmOPCalc
+    Friend Shared Function optionForm(ByVal american As Boolean, ByVal put As Boolean) As frmOPCalc
         optionCalculator(cOpCalcBSOP) = New clsBSOP
         optionCalculator(cOpCalcTrino) = New clsOpTrinomial
         Dim f As New frmOPCalc

@@ -27,7 +27,7 @@ Public Class ChartTests
     ''' <summary>
     ''' Raises a mouse event on a control the way a click does, so the form's handler runs.
     ''' </summary>
-    Private Shared Sub mouse(ByVal c As Control, ByVal onEvent As String, ByVal x As Integer, ByVal y As Integer)
+    Friend Shared Sub mouse(ByVal c As Control, ByVal onEvent As String, ByVal x As Integer, ByVal y As Integer)
         GetType(Control).GetMethod(onEvent, anyMember).Invoke(c, New Object() {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
