@@ -74,8 +74,8 @@ Public Module CaseData
             lastPrice(k) = x(5)
             halfSpread(k) = (x(3) - x(1)) / 2 / x(5)
             nDecimals(k) = Math.Max(2, If(q(5).Contains("."), q(5).Trim.Length - q(5).Trim.IndexOf("."c) - 1, 0))
-            ' The opening quotes become the delayed ones. Sizes and the previous close stay as the
-            ' case gives them.
+            ' The opening quotes become the delayed ones. Sizes stay as the case gives them; the
+            ' previous close is written with the quotes' decimals.
             For j As Integer = 1 To 5 Step 2
                 mtrxMktData(k, j + 8) = q(j).Trim
             Next
@@ -83,7 +83,7 @@ Public Module CaseData
                 mtrxMktData(k, j) = fmt(x(j - 1))
                 mtrxMktData(k, j + 7) = mtrxMktData(k, j)
             Next
-            mtrxMktData(k, 8) = fmt(x(7))
+            mtrxMktData(k, 8) = x(7).ToString("F" & nDecimals(k), culture)
         Next
         For k As Integer = 2 To n
             Dim y As Double = modelPrice(k)
@@ -214,6 +214,20 @@ Public Module CaseData
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' The currency's last price in the base currency, from the pair of the two as the client
+    ''' reads it (column 2 per unit of column 3); 1 for the base currency or without a pair.
+    ''' </summary>
+    Public Function basePrice(ByVal strCur As String) As Double
+        Dim b As String = settings("basecurr")
+        If strCur = b Then Return 1
+        For k As Integer = 2 To UBound(mtrxTickers, 1)
+            If mtrxTickers(k, 2) = b And mtrxTickers(k, 3) = strCur Then Return lastPrice(k)
+            If mtrxTickers(k, 2) = strCur And mtrxTickers(k, 3) = b Then Return 1 / lastPrice(k)
+        Next
+        Return 1
+    End Function
 
     ''' <summary>
     ''' Row of the ticker in mtrxTickers and mtrxMktData, or 0.
