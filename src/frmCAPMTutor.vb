@@ -1332,7 +1332,7 @@ Public Class frmCAPMTutor
     Private Sub cmdNaiveRestart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNaiveRestart.Click
         lastButton = Nothing
         pBox.Image = Nothing
-        Grid1.Clear() : Grid1.Rows = 2 : Grid1.Cols = cmbNrandom.Items.Count
+        Grid1.Clear() : Grid1.Rows = 2 : Grid1.Cols = cmbNrandom.Items.Count + 1
         Grid1.set_TextMatrix(0, 0, "# Stocks")
         Grid1.set_TextMatrix(0, 1, "Risk")
 
@@ -1425,7 +1425,7 @@ Public Class frmCAPMTutor
                             'Set the relevant stocks to take all of the expected returns
                             cWolfe.setXvector(wolfeImin, (wolfeMumax - y) / (wolfeMumax - wolfeMumin))
                             cWolfe.setXvector(wolfeImax, (y - wolfeMumin) / (wolfeMumax - wolfeMumin))
-                            x = CSng(cWolfe.solve)
+                            x = CSng(Math.Sqrt(cWolfe.solve))
                             For i = 1 To nSelected
                                 Grid1.set_TextMatrix(i + 2, 1, FormatNumber(cWolfe.getSolution(i), 4))
                             Next i
