@@ -578,13 +578,6 @@ Partial Public Class frmClient
         Me.cmbFCFModel.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbFCFModel.Name = "cmbFCFModel"
         Me.cmbFCFModel.Size = New System.Drawing.Size(121, 25)
-        ' Mono does not pass a hosted combo box's Click on to its ToolStripComboBox, whose Click
-        ' opens the tutor.
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then
-            AddHandler Me.cmbDiversModel.ComboBox.Click, AddressOf Me.cmbDiversModel_Click
-            AddHandler Me.cmbDivModel.ComboBox.Click, AddressOf Me.cmbDivModel_Click
-            AddHandler Me.cmbFCFModel.ComboBox.Click, AddressOf Me.cmbFCFModel_Click
-        End If
         '
         'OptionCalculatorToolStripMenuItem
         '
