@@ -67,7 +67,12 @@ Public Class WebTests
         File.WriteAllText(Path.Combine(tmp, "dalriRa", "settings.txt"), "webHost=" & line.Split(" "c).Last())
 
         Dim fc As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
-        fc.Show()
+        ' frmClient_Load runs once a program: when another test has shown the window, it runs again.
+        If frmConnLog Is Nothing Then
+            fc.Show()
+        Else
+            GetType(frmClient).GetMethod("frmClient_Load", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fc, {fc, EventArgs.Empty})
+        End If
         Assert.Equal({"Select a pre-specified server/trading case", "Case A", "Case B"},
                      fc.cmbGARRERIACases.Items.Cast(Of Object).Select(Function(i) i.ToString()))
         ' The user's pick: the list's Click marks it, and the choice fills the login.
