@@ -171,7 +171,7 @@ Partial Public Class ClientSession
                 Next
                 send("initialportfolioend")
             Case "initialportfolioend"
-                send("tradeallowed", "yes")
+                send("tradeallowed", If(tradingAllowed(), "yes", "no"))
                 send("tradesleft", trader.tradesLeft.ToString)
             Case "sendportfolio"
                 For Each s As String In trader.positions.Keys
@@ -208,7 +208,8 @@ Partial Public Class ClientSession
     Private Sub marketOrder(ByVal p() As String)
         Dim price, qty As Double
         Dim changed As New List(Of String)
-        Dim err As String = trader.marketOrder(p(1), p(0).Replace("auto ", ""), p(3), price, qty, changed)
+        Dim err As String = If(tradingAllowed(), "", "Trading is halted")
+        If err = "" Then err = trader.marketOrder(p(1), p(0).Replace("auto ", ""), p(3), price, qty, changed)
         If err <> "" Then
             send("msgbox", err)
             Return
