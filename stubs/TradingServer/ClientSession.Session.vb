@@ -4,12 +4,14 @@ Imports System.IO.Compression
 Imports System.Text
 
 ''' <summary>
-''' A moderator (display type moderator, sessionmoderator or osfts) gets the student accounts, the
-''' history of one student, the Global Value rows of every trader and the trade activity, and may
-''' reset the section. A session moderator runs a session: while it is ready (after sNew, sOld or
+''' The students are the traders who are not moderators or session moderators. A moderator (display
+''' type moderator, sessionmoderator or osfts) gets the student accounts, the history of one trader,
+''' the Global Value rows of every trader and the students' trade activity, and may reset the
+''' section. A session moderator runs a session: while it is ready (after sNew, sOld or
 ''' sessionDisc), paused or ended trading is halted; while it runs every trader is marked to market
-''' each interval and the session moderators get the performance. Moderators take no part in a
-''' session: its views and resets cover the other traders.
+''' each interval and the session moderators get the performance. The session's views and resets
+''' cover the students.
+
 ''' </summary>
 Partial Public Class ClientSession
     ''' <summary>
@@ -47,9 +49,9 @@ Partial Public Class ClientSession
         End Select
         Select Case p(0)
             Case "studentaccounts"
-                ' Seven fields a trader: name, password, access, market value group, case, real
+                ' Seven fields a student: name, password, access, market value group, case, real
                 ' name, can trade; each field ends in US.
-                send(p(0), String.Concat(traders.Values.Select(Function(t) String.Join(US, {t.name, t.password, t.displayType, "",
+                send(p(0), String.Concat(traders.Values.Where(Function(t) Not t.isModerator).Select(Function(t) String.Join(US, {t.name, t.password, t.displayType, "",
                     settings("schoolname"), t.realName, If(tradingAllowed(), "yes", "no")}) & US)))
             Case "studenthistory", "compressed_studenthistory"
                 Dim t As Trader = Nothing
@@ -61,17 +63,20 @@ Partial Public Class ClientSession
                 send(p(0), t.name, If(p(0) = "studenthistory", msg, sessionZip(msg)))
             Case "mvhistory", "compressed_mvhistory"
                 ' The session's marks of every trader, then every trader's value now, one trader
-                ' after the other in the accounts' order.
-                Dim cur As List(Of ValueMark) = traders.Values.Select(Function(t) t.markNow()).ToList
-                msg = sessionXml({"Date", "Time", "Security", "Action", "Price", "Quantity", "Trader"}, traders.Values.Select(Function(t, i) t.marks.Concat({cur(i)}).
+                ' after the other: the students in the order of studentaccounts, whose columns the
+                ' client's student list must match, then the moderators.
+                Dim l As List(Of Trader) = traders.Values.OrderBy(Function(t) t.isModerator).ToList
+                Dim cur As List(Of ValueMark) = l.Select(Function(t) t.markNow()).ToList
+                msg = sessionXml({"Date", "Time", "Security", "Action", "Price", "Quantity", "Trader"}, l.Select(Function(t, i) t.marks.Concat({cur(i)}).
                     Select(Function(m) New Object() {m, t.name})).SelectMany(Function(x) x).OrderBy(Function(x) CType(x(0), ValueMark).Time).
                     Select(Function(x) valueRow(CType(x(0), ValueMark), {"Global", "Value", fmt(CType(x(0), ValueMark).Bench), fmt(CType(x(0), ValueMark).Value), CStr(x(1))})))
                 send(p(0), If(p(0) = "mvhistory", msg, sessionZip(msg)))
             Case "tradeactivity"
-                ' Per trader and per security traded: number of trades / units traded.
+                ' Per student and per security traded: number of trades / units traded.
                 Dim secs As List(Of String) = traders.Values.SelectMany(Function(t) t.trades.Select(Function(x) x.Security)).Distinct.ToList
                 Dim act As Func(Of IEnumerable(Of TradeRecord), String) = Function(l) l.Count & "/" & fmt(l.Sum(Function(x) x.Quantity))
-                send(p(0), sessionXml({"Trader", "Real Name", "All Securities"}.Concat(secs).ToArray, traders.Values.Select(Function(t) New String() {t.name, t.realName, act(t.trades)}.Concat(secs.Select(Function(s) act(t.trades.Where(Function(x) x.Security = s)))).ToArray)))
+                send(p(0), sessionXml({"Trader", "Real Name", "All Securities"}.Concat(secs).ToArray, traders.Values.Where(Function(t) Not t.isModerator).Select(Function(t) New String() {t.name, t.realName, act(t.trades)}.
+                    Concat(secs.Select(Function(s) act(t.trades.Where(Function(x) x.Security = s)))).ToArray), False))
             Case "delsechist"
                 send("msgbox", "The history was deleted and the initial positions restored for " & resetSection(False) & " traders")
             Case "sMMInt"
@@ -84,15 +89,16 @@ Partial Public Class ClientSession
                 send("sessionmessage", "Traders will be marked to market every " & fmt(mmMinutes) & " minutes")
             Case "sNew"
                 setSession("ready")
-                send("sessionmessage", "New session: history deleted and positions reset; " & resetSection(True) & " traders disconnected. Click Start to allow trading")
+                msg = resetSection(True) & " traders' history deleted and positions reset; "
+                send("sessionmessage", "New session: " & msg & disconnectTraders() & " traders disconnected. Click Start to allow trading")
             Case "sOld"
                 setSession("ready")
                 send("sessionmessage", "The previous session's history and positions are kept. Click Start to allow trading")
             Case "sStart"
                 setSession("running")
                 markAll()
-                send("sessionmessage", "Session started: trading is allowed")
                 send("sessionMMV", sessionValues())
+                send("sessionmessage", "Session started: trading is allowed")
             Case "sPause", "sResume"
                 If sessionState <> If(p(0) = "sPause", "running", "paused") Then
                     send("sessionmessage", "The session is not " & If(p(0) = "sPause", "running", "paused"))
@@ -104,8 +110,8 @@ Partial Public Class ClientSession
                 If sessionState = "running" Or sessionState = "paused" Then markAll()
                 setSession(If(p(0) = "sEnd", "ended", "ready"))
                 msg = disconnectTraders() & " traders disconnected"
-                send("sessionmessage", If(p(0) = "sEnd", "Session ended; " & msg, msg & "; click Start to allow trading again"))
                 If p(0) = "sEnd" Then send("sessionMMV", sessionValues())
+                send("sessionmessage", If(p(0) = "sEnd", "Session ended; " & msg, msg & "; click Start to allow trading again"))
             Case "sessionMMV"
                 send(p(0), sessionValues())
             Case "sessionMV"
@@ -185,35 +191,35 @@ Partial Public Class ClientSession
     End Function
 
     ''' <summary>
-    ''' Deletes every trader's marks and gives the traders of the session a new account. Those
-    ''' logged in are disconnected (boolDisconnect) or have their history window cleared and their
-    ''' positions sent again. Returns the number of accounts reset.
+    ''' Deletes every trader's marks and gives the students a new account. Unless boolQuiet, those
+    ''' logged in have their history window cleared and their positions sent again. Returns the
+    ''' number of accounts reset.
     ''' </summary>
-    Private Shared Function resetSection(ByVal boolDisconnect As Boolean) As Integer
+    Private Shared Function resetSection(ByVal boolQuiet As Boolean) As Integer
         For Each t As Trader In traders.Values
             t.marks.Clear()
             If t.isModerator Then Continue For
             Dim held As List(Of String) = t.resetAccount()
-            If t.session Is Nothing OrElse boolDisconnect Then Continue For
+            If t.session Is Nothing OrElse boolQuiet Then Continue For
             t.session.send("delThist")
             For Each s As String In held
                 If t.positions.ContainsKey(s) Then t.session.send("portfolio", s, t.positionString(s)) Else t.session.send("deleteportfolio", s)
             Next
         Next
-        If boolDisconnect Then disconnectTraders()
         Return traders.Values.Where(Function(t) Not t.isModerator).Count
     End Function
 
     ''' <summary>
-    ''' The rows as the XML of a DataSet's first table, with RecordNumber 1, 2, ... added; names are
-    ''' encoded as XML names and US as a character reference.
+    ''' The rows as the XML of a DataSet's first table, with RecordNumber 1, 2, ... added unless
+    ''' boolNumber is False; names are encoded as XML names and US as a character reference.
     ''' </summary>
-    Private Shared Function sessionXml(ByVal heads() As String, ByVal rows As IEnumerable(Of String())) As String
+    Private Shared Function sessionXml(ByVal heads() As String, ByVal rows As IEnumerable(Of String()), Optional ByVal boolNumber As Boolean = True) As String
         Dim sb As New StringBuilder("<NewDataSet>"), n As Integer = 0
         For Each r As String() In rows
             n += 1
             sb.Append("<Table>")
-            For j As Integer = 0 To heads.Length
+            For j As Integer = 0 To If(boolNumber, heads.Length, heads.Length - 1)
+
                 Dim h As String = If(j < heads.Length, Xml.XmlConvert.EncodeName(heads(j)), "RecordNumber")
                 sb.Append("<" & h & ">").Append(If(j < heads.Length, r(j), n.ToString).Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace(US, "&#31;")).Append("</" & h & ">")
             Next

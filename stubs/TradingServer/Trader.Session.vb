@@ -48,7 +48,10 @@ Partial Public Class Trader
             End If
             total += v * baseRate(strCur)
         Next
-        Return New ValueMark With {.Time = Now, .Value = total, .Bench = underlyingLast(mtrxSecurity(secRow(settings("basecurr")), 9))}
+        ' The benchmark is the base currency's benchmark stock (column 9) at its live last.
+        Dim kb As Integer = tickerRow(mtrxSecurity(secRow(mtrxSecurity(secRow(settings("basecurr")), 9)), 4))
+        Return New ValueMark With {.Time = Now, .Value = Math.Round(total, 2), .Bench = If(kb < 2, 0, num(mtrxMktData(kb, 13)))}
+
     End Function
 
     ''' <summary>
