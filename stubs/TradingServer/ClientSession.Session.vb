@@ -66,7 +66,8 @@ Partial Public Class ClientSession
                 ' after the other: the students in the order of studentaccounts, whose columns the
                 ' client's student list must match, then the moderators.
                 Dim l As List(Of Trader) = traders.Values.OrderBy(Function(t) t.isModerator).ToList
-                Dim cur As List(Of ValueMark) = l.Select(Function(t) t.markNow()).ToList
+                Dim d As Date = Now
+                Dim cur As List(Of ValueMark) = l.Select(Function(t) t.markAt(d)).ToList
                 msg = sessionXml({"Date", "Time", "Security", "Action", "Price", "Quantity", "Trader"}, l.Select(Function(t, i) t.marks.Concat({cur(i)}).
                     Select(Function(m) New Object() {m, t.name})).SelectMany(Function(x) x).OrderBy(Function(x) CType(x(0), ValueMark).Time).
                     Select(Function(x) valueRow(CType(x(0), ValueMark), {"Global", "Value", fmt(CType(x(0), ValueMark).Bench), fmt(CType(x(0), ValueMark).Value), CStr(x(1))})))
@@ -139,15 +140,17 @@ Partial Public Class ClientSession
     ''' name US value US for every trader of the session, at the live prices.
     ''' </summary>
     Private Shared Function sessionValues() As String
-        Return String.Concat(traders.Values.Where(Function(t) Not t.isModerator).Select(Function(t) t.name & US & fmt(t.markNow().Value) & US))
+        Return String.Concat(traders.Values.Where(Function(t) Not t.isModerator).Select(Function(t) t.name & US & fmt(t.markAt(Now).Value) & US))
     End Function
 
     ''' <summary>
-    ''' Every trader, moderators too, gets a mark to market.
+    ''' Every trader, moderators too, gets a mark to market, all at one time.
     ''' </summary>
     Private Shared Sub markAll()
+        Dim d As Date = Now
         For Each t As Trader In traders.Values
-            t.marks.Add(t.markNow())
+            t.marks.Add(t.markAt(d))
+
         Next
     End Sub
 

@@ -24,34 +24,37 @@ Partial Public Class Trader
     End Function
 
     ''' <summary>
-    ''' The value now, as the client sums it: net cash of each currency, cash and margin units at
-    ''' the live last less the margin loan plus the deposit, the short proceeds held and deposit
-    ''' less the short units' value, and for futures the deposit plus the open gain; each in its
-    ''' currency, turned into the base currency at the currency's quote.
+    ''' The value at the live prices, marked with time d: every position's value turned into the
+    ''' base currency at its currency's quote.
     ''' </summary>
-    Public Function markNow() As ValueMark
-        Dim total As Double = 0
-        For Each kv As KeyValuePair(Of String, Double()) In positions
-            Dim p() As Double = kv.Value, r As Integer = secRow(kv.Key), strCur As String = kv.Key, v As Double
-            If secType(r) = "Currency" Then
-                v = p(1) - p(3)
-            Else
-                Dim k As Integer = tickerRow(mtrxSecurity(r, 4))
-                If k < 2 Then Continue For
-                Dim u As Double = unitPrice(k, num(mtrxMktData(k, 13)))
-                strCur = mtrxTickers(k, 3)
-                If secType(r) = "EquityFuture" Then
-                    v = p(3) + p(1) * u + p(2)
-                Else
-                    v = (p(1) + p(2)) * u - p(4) + p(3) + p(8) + p(9) - p(7) * u
-                End If
-            End If
-            total += v * baseRate(strCur)
+    Public Function markAt(ByVal d As Date) As ValueMark
+        Dim total As Double = 0, strCur As String = ""
+        For Each s As String In positions.Keys
+            total += positionValue(s, strCur) * baseRate(strCur)
         Next
         ' The benchmark is the base currency's benchmark stock (column 9) at its live last.
         Dim kb As Integer = tickerRow(mtrxSecurity(secRow(mtrxSecurity(secRow(settings("basecurr")), 9)), 4))
-        Return New ValueMark With {.Time = Now, .Value = Math.Round(total, 2), .Bench = If(kb < 2, 0, num(mtrxMktData(kb, 13)))}
+        Return New ValueMark With {.Time = d, .Value = Math.Round(total, 2), .Bench = If(kb < 2, 0, num(mtrxMktData(kb, 13)))}
 
+    End Function
+
+    ''' <summary>
+    ''' The value of one position in its currency (which strCur gets), as the client sums it: net
+    ''' cash of a currency; cash and margin units at the live last less the margin loan plus the
+    ''' deposit, plus the short proceeds held and deposit less the short units' value; for a future
+    ''' the deposit plus the open gain.
+    ''' </summary>
+
+    Public Function positionValue(ByVal strSec As String, ByRef strCur As String) As Double
+        Dim p() As Double = positions(strSec), r As Integer = secRow(strSec)
+        strCur = strSec
+        If secType(r) = "Currency" Then Return p(1) - p(3)
+        Dim k As Integer = tickerRow(mtrxSecurity(r, 4))
+        If k < 2 Then Return 0
+        Dim u As Double = unitPrice(k, num(mtrxMktData(k, 13)))
+        strCur = mtrxTickers(k, 3)
+        If secType(r) = "EquityFuture" Then Return p(3) + p(1) * u + p(2)
+        Return (p(1) + p(2)) * u - p(4) + p(3) + p(8) + p(9) - p(7) * u
     End Function
 
     ''' <summary>
@@ -103,15 +106,16 @@ Partial Public Class Trader
         For Each x As TradeRecord In trades
             l.Add({x.Time, x.Security, x.Action, fmt(x.Price), fmt(x.Quantity), x.Ticker, x.PortfolioString})
         Next
-        Dim m As ValueMark = markNow()
+        Dim m As ValueMark = markAt(Now)
+
         For Each x As ValueMark In marks.Concat({m})
             l.Add({x.Time, "Global", "Value", fmt(x.Bench), fmt(x.Value), "", ""})
         Next
         For Each s As String In positions.Keys
-            Dim r As Integer = secRow(s), k As Integer = tickerRow(mtrxSecurity(r, 4))
-            Dim v As Double = If(secType(r) = "Currency", unitsHeld(s), If(k < 2, 0, unitsHeld(s) * unitPrice(k, num(mtrxMktData(k, 13)))))
-            l.Add({m.Time, s, "Market Value", If(k < 2, "", mtrxMktData(k, 13)), fmt(v), mtrxSecurity(r, 4), positionString(s)})
+            Dim k As Integer = tickerRow(mtrxSecurity(secRow(s), 4)), strCur As String = ""
+            l.Add({m.Time, s, "Market Value", If(k < 2, "", mtrxMktData(k, 13)), fmt(Math.Round(positionValue(s, strCur), 2)), mtrxSecurity(secRow(s), 4), positionString(s)})
         Next
+
         Return l.OrderBy(Function(x) CDate(x(0))).Select(Function(x) New String() {CDate(x(0)).ToString("d", culture), CDate(x(0)).ToString("T", culture),
             CStr(x(1)), CStr(x(2)), CStr(x(3)), CStr(x(4)), CStr(x(5)), name, CStr(x(6))}).ToList
     End Function
