@@ -395,7 +395,6 @@ Module modRTClient
                         Else
                             d = CType(studentHistory.item(s(2).ToLower), frmTraderHistory)
                         End If
-                        d.setHistory(s(3))
                         d.Text = "History of : " + s(2)
                         ' Windows opened for a single student hide their refresh menu entry,
                         ' unlike the shared frmTraderHistory.
@@ -405,6 +404,9 @@ Module modRTClient
                         ElseIf d.WindowState = FormWindowState.Minimized Then
                             d.WindowState = FormWindowState.Normal
                         End If
+                        ' The history is loaded once the window is shown: before, its report
+                        ' button cannot be clicked, and its Load would clear boolHaveHistory.
+                        d.setHistory(s(3))
                         d.Activate()
                         traderMsgBox("History received, processing complete", Color.Blue)
 
@@ -1077,7 +1079,6 @@ Module modRTClient
                         d = CType(studentHistory.item(s(2).ToLower), frmTraderHistory)
                     End If
 
-                    d.setHistory(s(3))
                     d.Text = "History of : " & s(2)
                     d.RefreshHistoryToolStripMenuItem.Visible = False
                     If Not d.Visible Then
@@ -1085,6 +1086,7 @@ Module modRTClient
                     ElseIf d.WindowState = FormWindowState.Minimized Then
                         d.WindowState = FormWindowState.Normal
                     End If
+                    d.setHistory(s(3))
                     d.Activate()
                     traderMsgBox("History received, processing complete", Color.Blue)
 
