@@ -11,7 +11,6 @@ Imports System.Text
 ''' sessionDisc), paused or ended trading is halted; while it runs every trader is marked to market
 ''' each interval and the session moderators get the performance. The session's views and resets
 ''' cover the students.
-
 ''' </summary>
 Partial Public Class ClientSession
     ''' <summary>
@@ -150,7 +149,6 @@ Partial Public Class ClientSession
         Dim d As Date = Now
         For Each t As Trader In traders.Values
             t.marks.Add(t.markAt(d))
-
         Next
     End Sub
 
@@ -222,7 +220,6 @@ Partial Public Class ClientSession
             n += 1
             sb.Append("<Table>")
             For j As Integer = 0 To If(boolNumber, heads.Length, heads.Length - 1)
-
                 Dim h As String = If(j < heads.Length, Xml.XmlConvert.EncodeName(heads(j)), "RecordNumber")
                 sb.Append("<" & h & ">").Append(If(j < heads.Length, r(j), n.ToString).Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace(US, "&#31;")).Append("</" & h & ">")
             Next

@@ -35,7 +35,6 @@ Partial Public Class Trader
         ' The benchmark is the base currency's benchmark stock (column 9) at its live last.
         Dim kb As Integer = tickerRow(mtrxSecurity(secRow(mtrxSecurity(secRow(settings("basecurr")), 9)), 4))
         Return New ValueMark With {.Time = d, .Value = Math.Round(total, 2), .Bench = If(kb < 2, 0, num(mtrxMktData(kb, 13)))}
-
     End Function
 
     ''' <summary>
@@ -44,7 +43,6 @@ Partial Public Class Trader
     ''' deposit, plus the short proceeds held and deposit less the short units' value; for a future
     ''' the deposit plus the open gain.
     ''' </summary>
-
     Public Function positionValue(ByVal strSec As String, ByRef strCur As String) As Double
         Dim p() As Double = positions(strSec), r As Integer = secRow(strSec)
         strCur = strSec
@@ -107,7 +105,6 @@ Partial Public Class Trader
             l.Add({x.Time, x.Security, x.Action, fmt(x.Price), fmt(x.Quantity), x.Ticker, x.PortfolioString})
         Next
         Dim m As ValueMark = markAt(Now)
-
         For Each x As ValueMark In marks.Concat({m})
             l.Add({x.Time, "Global", "Value", fmt(x.Bench), fmt(x.Value), "", ""})
         Next
@@ -115,7 +112,6 @@ Partial Public Class Trader
             Dim k As Integer = tickerRow(mtrxSecurity(secRow(s), 4)), strCur As String = ""
             l.Add({m.Time, s, "Market Value", If(k < 2, "", mtrxMktData(k, 13)), fmt(Math.Round(positionValue(s, strCur), 2)), mtrxSecurity(secRow(s), 4), positionString(s)})
         Next
-
         Return l.OrderBy(Function(x) CDate(x(0))).Select(Function(x) New String() {CDate(x(0)).ToString("d", culture), CDate(x(0)).ToString("T", culture),
             CStr(x(1)), CStr(x(2)), CStr(x(3)), CStr(x(4)), CStr(x(5)), name, CStr(x(6))}).ToList
     End Function
