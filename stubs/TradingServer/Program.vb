@@ -32,12 +32,16 @@ Module Program
             Thread.Sleep(CInt(num(settings("tickseconds")) * 1000))
             SyncLock gate
                 moveMarket()
+                For Each t As Trader In traders.Values
+                    t.recordValues()
+                Next
                 For Each s As ClientSession In ClientSession.sessions.ToArray
                     If s.boolLive Then
                         s.send("time", serverTime())
                         s.sendMatrix("marketdata", mtrxMktData)
                     End If
                 Next
+                Trader.fillCrossedOrders()
             End SyncLock
         Loop
     End Sub

@@ -1,62 +1,9 @@
-Imports System.Diagnostics
-Imports System.IO
-Imports System.Threading
-
 ''' <summary>
 ''' Logs in and trades through clsClientSocket and the client's own message handling
 ''' (processQueue) against the trading-server stand-in, which each test starts on a free port.
 ''' </summary>
 Public Class TradingTests
-    Implements IDisposable
-
-    Private server As Process
-    Private port As Integer
-
-    Public Sub New()
-        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until Directory.Exists(Path.Combine(d.FullName, "stubs", "TradingServer"))
-            d = d.Parent
-        Loop
-        Dim dir As String = Path.Combine(d.FullName, "stubs", "TradingServer")
-        Dim exe As String = Path.Combine(dir, "bin", "Debug", "net48", "TradingServer.exe")
-        If Not File.Exists(exe) Then Process.Start("dotnet", "build """ & dir & """").WaitForExit()
-        Dim psi As New ProcessStartInfo(exe, "0")
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then psi = New ProcessStartInfo("mono", """" & exe & """ 0")
-        psi.UseShellExecute = False
-        psi.RedirectStandardOutput = True
-        server = Process.Start(psi)
-        ' The stand-in's first line is "listening on 127.0.0.1:port".
-        port = CInt(server.StandardOutput.ReadLine().Split(":"c).Last())
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If cClientSocket IsNot Nothing Then cClientSocket.disConnectFromServer()
-        server.Kill()
-        server.Dispose()
-    End Sub
-
-    ''' <summary>
-    ''' Connects as cmdLogin_Click does and drains the queue until the server allows trading.
-    ''' </summary>
-    Private Sub login(ByVal strName As String, ByVal strPassword As String)
-        initializeCommonVariables()
-        cClientSocket = New clsClientSocket
-        Assert.Equal("", cClientSocket.connectToServer("127.0.0.1", port, strName & ChrW(28) & strPassword & ChrW(28) & "4.0.0.4" & ChrW(28) & caseSUFFIX, True))
-        initializeAll()
-        cClientSocket.initializeMessagequeue()
-        boolInitialized = False
-        boolTradeAllowed = False
-        pump(Function() boolTradeAllowed)
-    End Sub
-
-    Private Sub pump(ByVal done As Func(Of Boolean))
-        Dim t0 As Date = Now
-        Do Until done() OrElse (Now - t0).TotalSeconds > 20
-            processQueue()
-            Application.DoEvents()
-            Thread.Sleep(50)
-        Loop
-    End Sub
+    Inherits ServerFixture
 
     <Fact>
     Public Sub LoginEndsInitialized()
@@ -69,11 +16,38 @@ Public Class TradingTests
     <Fact>
     Public Sub MarketOrderEndsInNewPosition()
         login("trader2", "pass2")
+        Dim f As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
         Dim usd As clsTraderCurrency = CType(currencies.item("USD"), clsTraderCurrency)
-        ' The message submitOrder sends for a manual cash purchase.
-        sendMessageToServer("cashbuy", "IBM" & ChrW(28) & "cashbuy" & ChrW(28) & "100" & ChrW(28) & "manual")
+        ' A manual cash purchase as cmdSubmitOrder_Click hands it on: the ticker searched, the
+        ' order type chosen from the list the search fills and the quantity typed.
+        Assert.True(searchForTicker("IBM"))
+        Dim buy As comboBoxItems = f.cmbOrderType.Items.Cast(Of comboBoxItems).First(Function(i) i.strDescriptor = "cashbuy")
+        f.cmbOrderType.SelectedItem = buy
+        f.txtOrderEntry.Text = "100"
+        submitOrder("manual", "IBM", "100", buy)
         pump(Function() usd.getQty("IBM") = 100)
         Assert.Equal(100.0F, usd.getQty("IBM"))
         Assert.InRange(usd.getQty(), 1000000 - 100 * 240, 1000000 - 100 * 220)
+        Assert.Equal(1, nHistory)
+    End Sub
+
+    <Fact>
+    Public Sub ChangedPasswordLeavesMainWindowUsable()
+        login("trader1", "pass1")
+        Dim f As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
+        Dim d As frmChangePassword = Global.dalriRa.My.MyProject.Forms.frmChangePassword
+        ' A timer inside the dialog's modal loop fills it in and submits it.
+        Dim tm As New Timer With {.Interval = 300}
+        AddHandler tm.Tick, Sub()
+                                tm.Stop()
+                                d.txtPwd1.Text = "pass9" : d.txtPwd2.Text = "pass9"
+                                d.txtEmail.Text = "ann@school.example"
+                                d.btnSubmit.PerformClick()
+                            End Sub
+        tm.Start()
+        f.ChangePasswordToolStripMenuItem.PerformClick()
+        pump(Function() f.lblMsg.Text = "Your password has been changed")
+        Assert.Equal("Your password has been changed", f.lblMsg.Text)
+        Assert.True(f.Enabled)
     End Sub
 End Class
