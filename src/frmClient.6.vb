@@ -389,7 +389,8 @@ Partial Public Class frmClient
                 arSMList.Add(strArr(i))
             End If
         Next
-        If Not iniFile(strName) Then iniFile.add(strName, arSMList)
+        ' An empty list (no download) has no section to store.
+        If strName <> "" And Not iniFile(strName) Then iniFile.add(strName, arSMList)
 
         tvModules.Nodes.Clear()
         ' vtAppName is cleared on every call so that the launch buttons reflect only the list just
