@@ -1,0 +1,59 @@
+''' <summary>
+''' The moderator's reports and the session window, through the menus and windows of the program
+''' and its own handling of the answers of the trading-server stand-in.
+''' </summary>
+Public Class SessionTests
+    Inherits ServerFixture
+
+    <Fact>
+    Public Sub ModeratorReportsShowEveryStudent()
+        login("trader1", "pass1")
+        sendMessageToServer("cashbuy", "IBM" & ChrW(28) & "cashbuy" & ChrW(28) & "100" & ChrW(28) & "manual")
+        pump(Function() CType(currencies.item("USD"), clsTraderCurrency).getQty("IBM") = 100)
+        login("moderator", "modpass")
+        Global.dalriRa.My.MyProject.Forms.frmClient.HistoryOfAllStudentsToolStripMenuItem.PerformClick()
+        With Global.dalriRa.My.MyProject.Forms.frmModeratorHistory
+            pump(Function() .boolAccountInfo)
+            ' The server records the values at each tick of its market, which ends with the time.
+            Dim t0 As String = strServerTime
+            pump(Function() strServerTime <> t0)
+            .btnPerformanceHistory.PerformClick()
+            pump(Function() .cmbReport.Items.Contains("Performance Summary"))
+            .cmbReport.SelectedItem = "Performance Summary"
+            .btnGenerateReport.PerformClick()
+            ' Row 0 is the benchmark, then the other accounts in the order of the student list,
+            ' which the student plots rely on.
+            Assert.Equal("Benchmark", .grdModerator(0, 0).Value)
+            Assert.Equal({"trader1", "trader2", "session", "osfts", "display"}, Enumerable.Range(1, 5).Select(Function(i) .cmbTraders.Items(i)))
+            Assert.Equal(Enumerable.Range(1, 5).Select(Function(i) .cmbTraders.Items(i)), Enumerable.Range(1, 5).Select(Function(i) .grdModerator(0, i).Value))
+            ' trader1's cash less the 100 IBM bought, plus their value.
+            Assert.Equal("1000000", .grdModerator(1, 2).Value)
+            Assert.InRange(CDbl(.grdModerator(1, 1).Value), 999000, 1001000)
+            .cmbTraders.SelectedItem = "trader1"
+            .btnGetData.PerformClick()
+        End With
+        pump(Function() studentHistory IsNot Nothing AndAlso studentHistory("trader1"))
+        Dim d As frmTraderHistory = CType(studentHistory.item("trader1"), frmTraderHistory)
+        pump(Function() d.grdHistory.RowCount > 0)
+        Assert.Equal("cashbuy", d.grdHistory("Action", 0).Value)
+    End Sub
+
+    <Fact>
+    Public Sub SessionPausesTradingAndShowsValues()
+        login("session", "sesspass")
+        Assert.NotNull(fSession)
+        ' The commands as the window's buttons send them.
+        sendMessageToServer("sNew", "sNew")
+        sendMessageToServer("sStart", "sStart")
+        ' Start marks the traders to market and sends their performance.
+        pump(Function() fSession.grdPlot.RowCount = 2)
+        Assert.Equal("trader1", fSession.grdPlot(0, 0).Value)
+        sendMessageToServer("sPause", "sPause")
+        pump(Function() Not boolTradeAllowed)
+        Assert.Equal("Trading is paused", fSession.lblSession.Text)
+        sendMessageToServer("sessionMV", "sessionMV")
+        pump(Function() fSession.dgMV.RowCount = 1)
+        Assert.Equal({"Date", "Time", "Benchmark", "trader1", "trader2"}, fSession.dgMV.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Name))
+        Assert.Equal("1000000", fSession.dgMV("trader2", 0).Value)
+    End Sub
+End Class
