@@ -27,7 +27,6 @@ Public MustInherit Class ServerFixture
         Loop
         Dim dir As String = Path.Combine(d.FullName, "stubs", "TradingServer")
         Dim exe As String = Path.Combine(dir, "bin", "Debug", "net48", "TradingServer.exe")
-        If Not File.Exists(exe) Then Process.Start("dotnet", "build """ & dir & """").WaitForExit()
         Dim strArgs As String = "0" & If(strDataFolder = "", "", " """ & strDataFolder & """")
         Dim psi As New ProcessStartInfo(exe, strArgs)
         If Type.GetType("Mono.Runtime") IsNot Nothing Then psi = New ProcessStartInfo("mono", """" & exe & """ " & strArgs)

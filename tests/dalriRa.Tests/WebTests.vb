@@ -40,7 +40,7 @@ Public Class WebTests
     End Function
 
     ''' <summary>
-    ''' Starts the stand-in stubs/name (built first when it has not been) and returns its first
+    ''' Starts the stand-in stubs/name and returns its first
     ''' output line, which tells where it listens.
     ''' </summary>
     Private Function startStandIn(ByVal name As String, ByVal args As String) As String
@@ -50,7 +50,6 @@ Public Class WebTests
         Loop
         Dim dir As String = Path.Combine(d.FullName, "stubs", name)
         Dim exe As String = Path.Combine(dir, "bin", "Debug", "net48", name & ".exe")
-        If Not File.Exists(exe) Then run("dotnet", "build """ & dir & """")
         standIn = run(exe, args, False)
         Return standIn.StandardOutput.ReadLine()
     End Function
