@@ -54,14 +54,19 @@ Partial Public Class ClientSession
     ''' reads it.
     ''' </summary>
     Private Sub reply(ByVal strHeader As String, ByVal strXml As String)
-        If strHeader.StartsWith("compressed_") Then
-            Dim ms As New MemoryStream
-            Using z As New GZipStream(ms, CompressionMode.Compress)
-                Dim b() As Byte = Text.Encoding.UTF8.GetBytes(strXml)
-                z.Write(b, 0, b.Length)
-            End Using
-            strXml = Convert.ToBase64String(ms.ToArray)
-        End If
+        If strHeader.StartsWith("compressed_") Then strXml = compress(strXml)
         send(strHeader, strXml)
     End Sub
+
+    ''' <summary>
+    ''' Base64 of the gzip of the text, as the client's Decompress reads a compressed_ payload.
+    ''' </summary>
+    Private Shared Function compress(ByVal s As String) As String
+        Dim ms As New MemoryStream
+        Using z As New GZipStream(ms, CompressionMode.Compress)
+            Dim b() As Byte = Text.Encoding.UTF8.GetBytes(s)
+            z.Write(b, 0, b.Length)
+        End Using
+        Return Convert.ToBase64String(ms.ToArray)
+    End Function
 End Class

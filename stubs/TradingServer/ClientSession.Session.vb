@@ -1,7 +1,4 @@
 ' Stand-in for the trading server: the requests of moderator reports and the session window (issue 10).
-Imports System.IO
-Imports System.IO.Compression
-Imports System.Text
 
 ''' <summary>
 ''' A moderator (Trader.isModerator) gets the other accounts, the history of one trader (as its
@@ -59,11 +56,11 @@ Partial Public Class ClientSession
                     send("msgbox", "The trading name " & p(1).Trim & " is not known to this server")
                     Return True
                 End If
-                send(p(0), t.name, If(p(0) = "studenthistory", t.historyXml(), sessionZip(t.historyXml())))
+                send(p(0), t.name, If(p(0) = "studenthistory", t.historyXml(), compress(t.historyXml())))
             Case "mvhistory", "compressed_mvhistory"
                 ' The Global Value rows of every trader, the moderators too.
                 msg = Trader.rowsXml(traders.Values.SelectMany(Function(t) t.valueRows.Values.Where(Function(h) h.Security = "Global")))
-                send(p(0), If(p(0) = "mvhistory", msg, sessionZip(msg)))
+                send(p(0), If(p(0) = "mvhistory", msg, compress(msg)))
             Case "tradeactivity"
                 send(p(0), Trader.activityXml(traders.Values.Where(Function(t) t IsNot trader)))
             Case "delsechist"
@@ -189,17 +186,5 @@ Partial Public Class ClientSession
             Next
         Next
         Return traders.Values.Where(Function(t) t.isTrader).Count
-    End Function
-
-    ''' <summary>
-    ''' base64 of the gzip of the text, which the client's Decompress reverses.
-    ''' </summary>
-    Private Shared Function sessionZip(ByVal s As String) As String
-        Dim ms As New MemoryStream
-        Using z As New GZipStream(ms, CompressionMode.Compress)
-            Dim b() As Byte = Encoding.UTF8.GetBytes(s)
-            z.Write(b, 0, b.Length)
-        End Using
-        Return Convert.ToBase64String(ms.ToArray)
     End Function
 End Class

@@ -63,18 +63,23 @@ Partial Public Class Trader
 
     ''' <summary>
     ''' Called under gate after the market moves: every resting order that the live quotes cross
-    ''' leaves the book and is filled at the market, with the trader told if logged in.
+    ''' leaves the book and is filled at the market, with the trader told if logged in; none while a
+    ''' session halts trading.
     ''' </summary>
     Public Shared Sub fillCrossedOrders()
+        If Not ClientSession.tradingAllowed() Then Return
         For Each t As Trader In traders.Values
             For Each o As LimitOrder In t.book.ToArray
                 If o.crossed() Then
                     t.book.Remove(o)
+                    Dim n As Integer = t.trades.Count
                     If t.session IsNot Nothing Then
                         t.session.fillOrder(o)
                     Else
                         t.marketOrder(o.Ticker, o.action, fmt(o.Qty), 0, 0, New List(Of String))
                     End If
+                    ' The history names the order type, e.g. "limit cashbuy".
+                    If t.trades.Count > n Then t.trades(n).Action = o.Type
                 End If
             Next
         Next
