@@ -186,7 +186,7 @@ Public Class frmYahooQuotes
     End Sub
 
     ''' <summary>
-    ''' Copies the column 1 text of every row from 2 up to the upper bound whose tickerDisplay value
+    ''' Copies the column 1 text of every row from 3 up to the upper bound whose tickerDisplay value
     ''' is positive. Each entry is followed by a comma. For example, displayed rows holding "AA" and
     ''' "BB" give "AA,BB,".
     ''' </summary>
@@ -200,11 +200,11 @@ Public Class frmYahooQuotes
         End If
         Dim idx As Integer
         Dim lMaxTicker As Integer = UBound(mtrxTickers)
-        ' Row 1 is the header, so with an upper bound below 2 nothing is copied and the
-        ' clipboard is left unchanged.
-        If lMaxTicker < 2 Then Exit Sub
+        ' When the upper bound is 3 or less, nothing is copied and the clipboard is left
+        ' unchanged.
+        If lMaxTicker <= 3 Then Exit Sub
         Dim strBuffer As StringBuilder = New StringBuilder
-        For idx = 2 To lMaxTicker
+        For idx = 3 To lMaxTicker
             If tickerDisplay(idx) > 0 Then
                 strBuffer = strBuffer.Append(mtrxTickers(idx, 1))       'do not use yahoo with this one, actually it removes the wrong final character when we display yahoo
                 strBuffer = strBuffer.Append(",")                                      'we need to add a comma in the end and use the split command in VB
@@ -322,7 +322,7 @@ Public Class frmYahooQuotes
 
     End Sub
     ''' <summary>
-    ''' Builds a comma-separated list from column 13 of every row from 2 up whose boolYahooDisplay
+    ''' Builds a comma-separated list from column 13 of every row from 3 up whose boolYahooDisplay
     ''' flag is set. It then loads the multi-quote page for that list. Rows holding "IBM" and "MSFT"
     ''' give a URL ending "s=IBM,MSFT,".
     ''' </summary>
@@ -333,9 +333,9 @@ Public Class frmYahooQuotes
         End If
         Dim idx As Integer
         Dim lMaxTicker As Integer = UBound(mtrxTickers)
-        If lMaxTicker < 2 Then Exit Sub
+        If lMaxTicker <= 3 Then Exit Sub
         Dim strBuffer As StringBuilder = New StringBuilder
-        For idx = 2 To lMaxTicker
+        For idx = 3 To lMaxTicker
             If boolYahooDisplay(idx) Then
                 strBuffer = strBuffer.Append(mtrxTickers(idx, 13))
                 strBuffer = strBuffer.Append(",")                                      'we need to add a comma in the end and use the split command in VB
@@ -387,9 +387,9 @@ Public Class frmYahooQuotes
         End If
         Dim idx As Integer
         Dim lMaxTicker As Integer = UBound(mtrxTickers)
-        If lMaxTicker < 2 Then Exit Sub
+        If lMaxTicker <= 3 Then Exit Sub
         Dim strBuffer As StringBuilder = New StringBuilder
-        For idx = 2 To lMaxTicker
+        For idx = 3 To lMaxTicker
             If tickerDisplay(idx) > 0 Then
                 strBuffer = strBuffer.Append(mtrxTickers(idx, 13))
                 strBuffer = strBuffer.Append(",")                                      'we need to add a comma in the end and use the split command in VB

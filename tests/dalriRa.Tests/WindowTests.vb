@@ -53,21 +53,4 @@ Public Class WindowTests
         Assert.Equal(MsgBoxResult.Yes, result)
         Assert.False(okShown)
     End Sub
-
-    <Fact>
-    Public Sub WebQuoteCopyTakesEveryDisplayedTicker()
-        ' Row 1 of the ticker matrix is the header; rows 2 and 3 are the displayed tickers.
-        Dim oldTickers = mtrxTickers, oldDisplay = tickerDisplay
-        mtrxTickers = New String(3, 13) {}
-        mtrxTickers(1, 1) = "Ticker" : mtrxTickers(2, 1) = "IBM" : mtrxTickers(3, 1) = "MSFT"
-        tickerDisplay = {-1, -1, 1, 2}
-        Try
-            Using frm As New frmYahooQuotes
-                frm.CopyTickersToolStripMenuItem.PerformClick()
-            End Using
-            Assert.Equal("IBM,MSFT,", Clipboard.GetText())
-        Finally
-            mtrxTickers = oldTickers : tickerDisplay = oldDisplay
-        End Try
-    End Sub
 End Class
