@@ -2,27 +2,10 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The charts as the program draws them: the portfolio pie of showPosition with the tooltip of a
-''' click on it, and the performance report's bar chart with a click on a bar. The program's
-''' modules are Friend, so their state is set and read through reflection.
+''' click on it, and the performance report's bar chart with a click on a bar.
 ''' </summary>
 Public Class ChartTests
-    Private Shared ReadOnly asm As Assembly = GetType(frmPerformance).Assembly
     Private Const anyMember As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
-
-    Private Shared Sub setGlobal(ByVal modName As String, ByVal name As String, ByVal value As Object)
-        asm.GetType("dalriRa." & modName).GetField(name, anyMember).SetValue(Nothing, value)
-    End Sub
-
-    Private Shared Function getGlobal(ByVal modName As String, ByVal name As String) As Object
-        Return asm.GetType("dalriRa." & modName).GetField(name, anyMember).GetValue(Nothing)
-    End Function
-
-    ''' <summary>
-    ''' A Friend WithEvents control or component of a form.
-    ''' </summary>
-    Private Shared Function member(ByVal o As Object, ByVal name As String) As Object
-        Return o.GetType().GetProperty(name, anyMember).GetValue(o, Nothing)
-    End Function
 
     ''' <summary>
     ''' Raises a mouse event on a control the way a click does, so the form's handler runs.
@@ -59,38 +42,36 @@ Public Class ChartTests
             cur.setPortfolio("x" & Chr(31) & cash(i) & New String(Chr(31), 15))
             curs.add(names(i), cur)
         Next
-        setGlobal("modRTClient", "securities", secs)
-        setGlobal("modRTClient", "currencies", curs)
-        setGlobal("modRTClient", "myBaseCurrency", "USD")
-        Dim main As Object = asm.GetType("dalriRa.My.MyProject").GetProperty("Forms", anyMember).GetValue(Nothing, Nothing)
-        Dim fc As Form = main.GetType().GetProperty("frmClient", anyMember).GetValue(main, Nothing)
+        securities = secs
+        currencies = curs
+        myBaseCurrency = "USD"
+        Dim fc As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
         ' What frmClient_Load sets up for the grid column widths of the positions.
-        fc.GetType().GetField("gph", anyMember).SetValue(fc, fc.CreateGraphics)
-        setGlobal("modRTClient", "defFont", fc.Font)
+        GetType(frmClient).GetField("gph", anyMember).SetValue(fc, fc.CreateGraphics)
+        defFont = fc.Font
 
-        asm.GetType("dalriRa.modRTAccountsTrade").GetMethod("showPosition", anyMember).Invoke(Nothing, New Object() {"Global", "Summary"})
+        showPosition("Global", "Summary")
 
-        Dim clickData As Hashtable = getGlobal("modRTAccountsTrade", "pieClickData")
-        Assert.Equal(2, clickData.Count)
-        Dim pBox As PictureBox = member(fc, "pBoxPortfolio")
+        Assert.Equal(2, pieClickData.Count)
+        Dim pBox As PictureBox = fc.pBoxPortfolio
         Assert.Null(findPixel(pBox.Image, Color.Gold))
         Dim p As Point? = findPixel(pBox.Image, Color.Salmon)
         Assert.True(p.HasValue)
         mouse(pBox, "OnMouseClick", p.Value.X, p.Value.Y)
-        Assert.StartsWith("USD: ", CType(member(fc, "ToolTip1"), ToolTip).GetToolTip(pBox))
+        Assert.StartsWith("USD: ", fc.ToolTip1.GetToolTip(pBox))
     End Sub
 
     <Fact>
     Public Sub PerformanceReportRanksTradersAndClickOnBarShowsIt()
-        setGlobal("modRTClient", "loginName", "bob")
-        setGlobal("modRTClient", "boolModerator", False)
+        loginName = "bob"
+        boolModerator = False
         Dim f As New frmPerformance
         ' The server ends the name and value list with the separator.
         f.showPerformanceReport(Join({"alice", "1000", "bob", "3000", "carol", "2000", ""}, Chr(31)))
 
-        Dim grid As DataGridView = member(f, "grdPlot")
-        Dim pBox As PictureBox = member(f, "pBoxPlot")
-        Dim lbl As Label = member(f, "lblStatus")
+        Dim grid As DataGridView = f.grdPlot
+        Dim pBox As PictureBox = f.pBoxPlot
+        Dim lbl As Label = f.lblStatus
         Assert.Equal(3, grid.RowCount)
         Assert.Equal("Trader 1", CStr(grid(0, 0).Value))
         Assert.Equal("bob", CStr(grid(0, 1).Value))

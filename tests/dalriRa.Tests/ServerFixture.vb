@@ -21,21 +21,28 @@ Public MustInherit Class ServerFixture
     ''' Starts the stand-in on the case in strDataFolder, or on its own data folder for "".
     ''' </summary>
     Protected Sub New(ByVal strDataFolder As String)
-        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until Directory.Exists(Path.Combine(d.FullName, "stubs", "TradingServer"))
-            d = d.Parent
-        Loop
-        Dim dir As String = Path.Combine(d.FullName, "stubs", "TradingServer")
-        Dim exe As String = Path.Combine(dir, "bin", "Debug", "net48", "TradingServer.exe")
-        Dim strArgs As String = "0" & If(strDataFolder = "", "", " """ & strDataFolder & """")
-        Dim psi As New ProcessStartInfo(exe, strArgs)
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then psi = New ProcessStartInfo("mono", """" & exe & """ " & strArgs)
-        psi.UseShellExecute = False
-        psi.RedirectStandardOutput = True
-        server = Process.Start(psi)
+        server = startStandIn("TradingServer", "0" & If(strDataFolder = "", "", " """ & strDataFolder & """"), "")
         ' The stand-in's first line is "listening on 127.0.0.1:port".
         port = CInt(server.StandardOutput.ReadLine().Split(":"c).Last())
     End Sub
+
+    ''' <summary>
+    ''' Starts the built stand-in stubs/name (through mono under Mono) in the folder workDir, or the
+    ''' test's own for "", with its output redirected.
+    ''' </summary>
+    Friend Shared Function startStandIn(ByVal name As String, ByVal args As String, ByVal workDir As String) As Process
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until Directory.Exists(Path.Combine(d.FullName, "stubs", name))
+            d = d.Parent
+        Loop
+        Dim exe As String = Path.Combine(d.FullName, "stubs", name, "bin", "Debug", "net48", name & ".exe")
+        Dim psi As New ProcessStartInfo(exe, args)
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then psi = New ProcessStartInfo("mono", """" & exe & """ " & args)
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        If workDir <> "" Then psi.WorkingDirectory = workDir
+        Return Process.Start(psi)
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If cClientSocket IsNot Nothing Then cClientSocket.disConnectFromServer()

@@ -25,32 +25,18 @@ Public Class WebTests
     End Sub
 
     ''' <summary>
-    ''' Starts a program in the test folder (a .exe through mono under Mono) with its output
-    ''' redirected, and by default waits for its end.
+    ''' Runs a program in the test folder to its end.
     ''' </summary>
-    Private Function run(ByVal exe As String, ByVal args As String, Optional ByVal waitForEnd As Boolean = True) As Process
-        If exe.EndsWith(".exe") AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
-            args = """" & exe & """ " & args
-            exe = "mono"
-        End If
-        Dim psi As New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = tmp}
-        Dim p As Process = Process.Start(psi)
-        If waitForEnd Then p.WaitForExit()
-        Return p
-    End Function
+    Private Sub run(ByVal exe As String, ByVal args As String)
+        Process.Start(New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .WorkingDirectory = tmp}).WaitForExit()
+    End Sub
 
     ''' <summary>
-    ''' Starts the stand-in stubs/name and returns its first
-    ''' output line, which tells where it listens.
+    ''' Starts the stand-in stubs/name in the test folder and returns its first output line, which
+    ''' tells where it listens.
     ''' </summary>
     Private Function startStandIn(ByVal name As String, ByVal args As String) As String
-        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until Directory.Exists(Path.Combine(d.FullName, "stubs", name))
-            d = d.Parent
-        Loop
-        Dim dir As String = Path.Combine(d.FullName, "stubs", name)
-        Dim exe As String = Path.Combine(dir, "bin", "Debug", "net48", name & ".exe")
-        standIn = run(exe, args, False)
+        standIn = ServerFixture.startStandIn(name, args, tmp)
         Return standIn.StandardOutput.ReadLine()
     End Function
 
