@@ -296,16 +296,15 @@ Partial Public Class frmClient
     End Sub
 
     ''' <summary>
-    ''' All three tutor entries pass the text of cmbDiversModel as the second argument, whichever
-    ''' menu item was clicked.
+    ''' Each tutor entry passes the text of its own combo box as the second argument.
     ''' They run when the list closes: Mono raises no Click for a menu combo box.
     ''' </summary>
     Private Sub cmbFCFModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFCFModel.DropDownClosed
-        showTutors("FCFEModel", cmbDiversModel.Text, "")
+        showTutors("FCFEModel", cmbFCFModel.Text, "")
     End Sub
 
     Private Sub cmbDivModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDivModel.DropDownClosed
-        showTutors("DivModel", cmbDiversModel.Text, "")
+        showTutors("DivModel", cmbDivModel.Text, "")
     End Sub
 
     Private Sub cmbDiversModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDiversModel.DropDownClosed

@@ -154,7 +154,7 @@ Partial Public Class frmClient
             ' For example, with "30 seconds", IndexOf(" ") is 2, the substring "30" is parsed into
             ' iLoc, and the next check is 30 seconds from now. iLoc is reused to hold the parsed
             ' number.
-            If iLoc > 1 Then
+            If iLoc > 0 Then
                 int32.TryParse(strFreq.Substring(0, iLoc), iLoc)
                 dtPing = DateAdd(DateInterval.Second, iLoc, Now)
             Else
@@ -162,7 +162,7 @@ Partial Public Class frmClient
             End If
         ElseIf strFreq.Contains(" minute") Then
             iLoc = strFreq.IndexOf(" ")
-            If iLoc > 1 Then
+            If iLoc > 0 Then
                 int32.TryParse(strFreq.Substring(0, iLoc), iLoc)
                 dtPing = DateAdd(DateInterval.Minute, iLoc, Now)
             Else

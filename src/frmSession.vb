@@ -334,7 +334,7 @@ Public Class frmSession
     ''' mvDataTable, which is filled only by showMktValueHistory.
     ''' </summary>
     Private Sub showSharpeRatios()
-        ' The averages below divide by nRows - 2, so at least 3 rows are required.
+        ' The averages below are taken over the nRows - 1 returns; at least 3 rows are required.
         If nRows < 3 Then
             traderMsgBox("Insufficient history to compute Sharpe ratios", Color.Red)
             lblSession.Text = "Insufficient history to compute Sharpe ratios"
@@ -406,8 +406,8 @@ Public Class frmSession
             dgMV.Rows(0).Cells(nC - 1).Value = FormatNumber(nRows - 1, 0)  'number of returns
 
             'compute and print
-            v1 = v1 / (nRows - 2)
-            v2 = v2 / (nRows - 2) - v1 * v1
+            v1 = v1 / (nRows - 1)
+            v2 = v2 / (nRows - 1) - v1 * v1
 
             'print values
             dgMV.Rows(1).Cells(nC - 1).Value = FormatNumber(v1, 6)  'average return

@@ -43,17 +43,29 @@ Public Class SessionTests
         login("session", "sesspass")
         Assert.NotNull(fSession)
         ' The commands as the window's buttons send them.
+        ' Marks every 3 seconds, as quick as the market moves.
+        sendMessageToServer("sMMInt", "0.05")
         sendMessageToServer("sNew", "sNew")
         sendMessageToServer("sStart", "sStart")
         ' Start marks the traders to market and sends their performance.
         pump(Function() fSession.grdPlot.RowCount = 2)
         Assert.Equal("trader1", fSession.grdPlot(0, 0).Value)
+        Dim t0 As Date = Now
+        pump(Function() (Now - t0).TotalSeconds > 10)
         sendMessageToServer("sPause", "sPause")
         pump(Function() Not boolTradeAllowed)
         Assert.Equal("Trading is paused", fSession.lblSession.Text)
         sendMessageToServer("sessionMV", "sessionMV")
-        pump(Function() fSession.dgMV.RowCount = 1)
+        pump(Function() fSession.dgMV.RowCount >= 4)
         Assert.Equal({"Date", "Time", "Benchmark", "trader1", "trader2"}, fSession.dgMV.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Name))
         Assert.Equal("1000000", fSession.dgMV("trader2", 0).Value)
+        ' View Sharpe Ratios: the mean of the benchmark's returns and their mean square less the
+        ' squared mean, over the values shown.
+        Dim mv() As Double = Enumerable.Range(0, fSession.dgMV.RowCount).Select(Function(i) CDbl(fSession.dgMV("Benchmark", i).Value)).ToArray
+        Dim r() As Double = Enumerable.Range(1, mv.Length - 1).Select(Function(i) mv(i) / mv(i - 1) - 1).ToArray
+        fSession.rdSharpe.Checked = True
+        Assert.Equal(CStr(r.Length), fSession.dgMV("Benchmark", 0).Value)
+        Assert.InRange(CDbl(fSession.dgMV("Benchmark", 1).Value) - r.Average, -0.000001, 0.000001)
+        Assert.InRange(CDbl(fSession.dgMV("Benchmark", 2).Value) - (r.Average(Function(x) x * x) - r.Average ^ 2), -0.000000001, 0.000000001)
     End Sub
 End Class
