@@ -1038,6 +1038,7 @@ Module modRTClient
                         End If
                     End If
                 Case "announcepage"
+                    strAnnouncePage = s(2)
                 Case "tradeconfirm"
                     '   1/23/2010. Handled when the input data may be multiarrayed
                     tradeConfirmMessage(s)

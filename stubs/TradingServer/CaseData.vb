@@ -4,9 +4,9 @@ Imports System.Globalization
 Imports System.IO
 
 ''' <summary>
-''' The case that the stand-in serves. mtrxSecurity, mtrxTickers and mtrxMktData have the client's
-''' layout (1-based; row 1 of the tickers and the market data is a heading row, and market data row k
-''' is ticker row k). The numbers behind the quotes live in lastPrice and the other per-row arrays.
+''' The case that the stand-in serves. mtrxSecurity, mtrxTickers, mtrxSupport and mtrxMktData have the
+''' client's layout (1-based; row 1 of the tickers, the support links and the market data is a
+''' heading row, and support and market data row k is ticker row k). The numbers behind the quotes live in lastPrice and the other per-row arrays.
 ''' gate guards all of this state and every trader's.
 ''' </summary>
 Public Module CaseData
@@ -22,6 +22,7 @@ Public Module CaseData
     Public traders As New Dictionary(Of String, Trader)(StringComparer.OrdinalIgnoreCase)
     Public mtrxSecurity(,) As String
     Public mtrxTickers(,) As String
+    Public mtrxSupport(,) As String
     Public mtrxMktData(,) As String
     ''' <summary>
     ''' Every quote served: one entry a ticker each time the market moves.
@@ -39,7 +40,7 @@ Public Module CaseData
     Private rnd As New Random
 
     ''' <summary>
-    ''' Reads case.txt, accounts.csv, securities.csv, tickers.csv and marketdata.csv. Numbers in the
+    ''' Reads case.txt, accounts.csv, securities.csv, tickers.csv, support.csv and marketdata.csv. Numbers in the
     ''' files are written with "."; dates, and all cells that go to the client as they are, in the
     ''' case's culture.
     ''' </summary>
@@ -51,6 +52,7 @@ Public Module CaseData
         culture = New CultureInfo(settings("culture"))
         mtrxSecurity = readMatrix(folder, "securities.csv")
         mtrxTickers = readMatrix(folder, "tickers.csv")
+        mtrxSupport = readMatrix(folder, "support.csv")
         setCouponDates()
         For Each f As String() In dataLines(folder, "accounts.csv").Select(Function(s) s.Split(","c))
             traders(f(0).Trim) = New Trader(f(0).Trim, f(1).Trim, f(2).Trim.ToLower, f(3).Trim)

@@ -151,6 +151,7 @@ Partial Public Class ClientSession
                 For Each s As String In {"quotedisplay", "basecurr", "limitordersallowed", "maxlimitorders", "maxautotrades"}
                     send(s, settings(s))
                 Next
+                If settings.ContainsKey("announcepage") Then send("announcepage", settings("announcepage"))
                 send("time", serverTime())
                 send("schoolname", settings("schoolname"))
             Case "initialdisplay"
@@ -161,6 +162,7 @@ Partial Public Class ClientSession
                 sendMatrix(p(0), mtrxSecurity)
             Case "initialtickers"
                 sendMatrix(p(0), mtrxTickers)
+                sendMatrix("support", mtrxSupport)
             Case "initialmarketdata"
                 sendMatrix(p(0), mtrxMktData)
             Case "initialized"
