@@ -4,9 +4,10 @@ Imports System.Globalization
 Imports System.IO
 
 ''' <summary>
-''' The case that the stand-in serves. mtrxSecurity, mtrxTickers, mtrxSupport and mtrxMktData have the
-''' client's layout (1-based; row 1 of the tickers, the support links and the market data is a
-''' heading row, and support and market data row k is ticker row k). The numbers behind the quotes live in lastPrice and the other per-row arrays.
+''' The case that the stand-in serves. mtrxSecurity, mtrxTickers, mtrxSupport and mtrxMktData have
+''' the client's layout (1-based; row 1 of the tickers, the support links and the market data is a
+''' heading row, and support and market data row k is ticker row k). The numbers behind the quotes
+''' live in lastPrice and the other per-row arrays.
 ''' gate guards all of this state and every trader's.
 ''' </summary>
 Public Module CaseData
@@ -40,9 +41,9 @@ Public Module CaseData
     Private rnd As New Random
 
     ''' <summary>
-    ''' Reads case.txt, accounts.csv, securities.csv, tickers.csv, support.csv and marketdata.csv. Numbers in the
-    ''' files are written with "."; dates, and all cells that go to the client as they are, in the
-    ''' case's culture.
+    ''' Reads case.txt, accounts.csv, securities.csv, tickers.csv, support.csv and marketdata.csv.
+    ''' Numbers in the files are written with "."; dates, and all cells that go to the client as they
+    ''' are, in the case's culture.
     ''' </summary>
     Public Sub loadCase(ByVal folder As String)
         For Each line As String In dataLines(folder, "case.txt")

@@ -22,7 +22,6 @@ Module WebHost
         End If
         Dim listener As New HttpListener
         listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
-        listener.Prefixes.Add("http://localhost:" & port & "/")
         listener.Start()
         Console.WriteLine("Serving " & root & " on http://127.0.0.1:" & port & "/")
         Do

@@ -42,8 +42,8 @@ Public Class SessionTests
     Public Sub SessionPausesTradingAndShowsValues()
         login("session", "sesspass")
         Assert.NotNull(fSession)
-        ' The commands as the window's buttons send them.
-        ' Marks every 3 seconds, as quick as the market moves.
+        ' The commands as the window's buttons send them; marks every 3 seconds, as quick as the
+        ' market moves.
         sendMessageToServer("sMMInt", "0.05")
         sendMessageToServer("sNew", "sNew")
         sendMessageToServer("sStart", "sStart")

@@ -35,13 +35,13 @@ Public Class TradingTests
     Public Sub ChosenTickerShowsItsSupportLinks()
         login("trader1", "pass1")
         Dim f As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
-        Assert.Equal("http://localhost:8080/support/announce.htm", strAnnouncePage)
+        Assert.Equal("http://127.0.0.1:8080/support/announce.htm", strAnnouncePage)
         ' Choosing IBM fills the grid from its row of support.csv: a column a heading, a cell a link.
         Assert.True(searchForTicker("IBM"))
         Assert.Equal({"Quotes", "Company"}, f.dgvSupport.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
         Assert.Equal({"Exchange", "Broker", "Bank"}, f.dgvSupport.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value))
         Assert.Equal("News", f.dgvSupport(1, 1).Value)
-        Assert.Equal("http://localhost:8080/support/company.news.htm?s=IBM", f.dgvSupport(1, 1).Tag)
+        Assert.Equal("http://127.0.0.1:8080/support/company.news.htm?s=IBM", f.dgvSupport(1, 1).Tag)
         Assert.Equal(2, f.tvWebSupport.Nodes.Count)
     End Sub
 
