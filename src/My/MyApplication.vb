@@ -37,6 +37,8 @@ Namespace My
             Catch ex As Exception
                 MsgBox("Error in file download: " & ex.ToString(), MsgBoxStyle.OkOnly)
                 DownLoadFile = False
+            Finally
+                myWebClient.Dispose()
             End Try
         End Function
 
@@ -61,10 +63,12 @@ Namespace My
                     ' Matches case-insensitively through ToLower. Or evaluates both sides, but the
                     ' AndAlso checks before it ensure that neither string is Nothing.
                     If progName IsNot Nothing AndAlso serverPath IsNot Nothing AndAlso (progName.ToLower().Contains("msflxgrd.ocx") Or serverPath.ToLower().Contains("msflxgrd.ocx")) Then
-                        ' Each match is shown. Answering No closes the server key and ends the
+                        ' Each match is shown. Answering No closes the open keys and ends the
                         ' scan, and Yes moves on to the next CLSID.
                         If MsgBox(progName & " " & clsid & " -> " & serverPath, MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                             serverKey.Close()
+                            regKey.Close()
+                            regClsid.Close()
                             Exit Sub
                         End If
                     End If
@@ -72,6 +76,7 @@ Namespace My
                 End If
                 regKey.Close()
             Next
+            regClsid.Close()
         End Sub
 
     End Class
