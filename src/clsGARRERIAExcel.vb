@@ -32,11 +32,14 @@ Public Class clsGARRERIAExcel
     'Opens a workbook from a file
     'Returns True if successful, False if not
     Public Function openExcelFromFile(ByVal filePath As String, ByRef exlCombo As ComboBox) As Boolean
+        Dim exApp As Microsoft.Office.Interop.Excel.Application = Nothing
+        Dim wb As Microsoft.Office.Interop.Excel.Workbook = Nothing
         Try
             ' Each call starts a separate Excel instance rather than reusing a running one.
-            Dim exApp As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.ApplicationClass
+            exApp = New Microsoft.Office.Interop.Excel.ApplicationClass
             'Open a visible instance of Excel
             exApp.Visible = True
+            wb = exApp.Workbooks.Open(filePath)
             nBooks = nBooks + 1
 
             'The Excel documents are held in a global array of documents in this class.
@@ -44,7 +47,7 @@ Public Class clsGARRERIAExcel
             'can specify which Excel document to read from.
             ReDim Preserve wBooks(nBooks)
             exApp.Visible = True
-            wBooks(nBooks) = exApp.Workbooks.Open(filePath)
+            wBooks(nBooks) = wb
             exlCombo.Items.Add(wBooks(nBooks).Name)
             ' Always selects the first entry, not the workbook just opened, so setBook returns
             ' wBooks(1) until the user picks another item.
@@ -54,6 +57,10 @@ Public Class clsGARRERIAExcel
             ' Any failure is shown to the user and reported as False instead of being passed to
             ' the caller.
             MsgBox(ex.Message)
+            If exApp IsNot Nothing AndAlso wb Is Nothing Then
+                exApp.Quit()
+                If Marshal.IsComObject(exApp) Then Marshal.ReleaseComObject(exApp)
+            End If
             openExcelFromFile = False
         End Try
     End Function
@@ -440,7 +447,7 @@ Public Class clsGARRERIAExcel
                 'Send message, increment count
                 nSent = nSent + 1
                 dtLastSent = Now
-                If boolGARRERIA Then sendGARRERIAWebText(False, msgText, strHeader)
+                If boolGARRERIA Then sendGARRERIAWebText(False, msgMail, strHeader)
             Else
                 'Don't send anything
             End If
@@ -448,7 +455,7 @@ Public Class clsGARRERIAExcel
             'More than 24 hours since this message was sent; reset outgoing message counter
             nSent = 1
             dtLastSent = Now
-            If boolGARRERIA Then sendGARRERIAWebText(False, msgText, strHeader)
+            If boolGARRERIA Then sendGARRERIAWebText(False, msgMail, strHeader)
         End If
     End Sub
 
@@ -477,11 +484,18 @@ Public Class clsGARRERIAExcel
                 getMessageStringMatrixFromExcel = False
                 Exit Function
             End If
+            Dim cellValues As Object
             If strExcelRange = "" Then
                 ' An empty range string means the whole used range of the sheet is read.
-                mtrx = objExcelSheet.UsedRange().Value()
+                cellValues = objExcelSheet.UsedRange().Value()
             Else
-                mtrx = objExcelSheet.Range(strExcelRange).Value
+                cellValues = objExcelSheet.Range(strExcelRange).Value
+            End If
+            If TypeOf cellValues Is Object(,) Then
+                mtrx = DirectCast(cellValues, Object(,))
+            Else
+                mtrx = DirectCast(Array.CreateInstance(GetType(Object), New Integer() {1, 1}, New Integer() {1, 1}), Object(,))
+                mtrx(1, 1) = cellValues
             End If
             intEx = 0
         Catch ex As Exception

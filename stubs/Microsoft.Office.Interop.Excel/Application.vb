@@ -12,6 +12,13 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property Visible As Boolean
         Public Property UserControl As Boolean
         Public ReadOnly Property Workbooks As New Workbooks
+
+        ''' <summary>
+        ''' Ends the session: its workbooks are closed.
+        ''' </summary>
+        Public Sub Quit()
+            Workbooks.Clear()
+        End Sub
     End Class
 
     ''' <summary>
@@ -72,6 +79,10 @@ Namespace Microsoft.Office.Interop.Excel
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return lstBooks.GetEnumerator
         End Function
+
+        Friend Sub Clear()
+            lstBooks.Clear()
+        End Sub
     End Class
 
     ''' <summary>
