@@ -416,7 +416,7 @@ Public Class clsBaseHistory
 
 
 
-        ReDim tmpVals(securities.Count)
+        ReDim tmpVals(secNames.Count)
         For I = 0 To datesList.Count - 1
             tmpVals(0) = datesList.Item(I)
             For J = 0 To secNames.Count - 1
@@ -445,6 +445,7 @@ Public Class clsBaseHistory
         ' reading.
         xmlReader.XmlResolver = Nothing
         ds.ReadXml(xmlReader)
+        If ds.Tables.Count = 0 Then ds.Tables.Add()
         sourceData = New clsHistoryDataSet
         traderMsgBox("Sorting history...please wait", System.Drawing.Color.Sienna)
         sourceData.assignData(ds.Tables(0), frmMsgBox.lblMsgBox)
@@ -473,6 +474,7 @@ Public Class clsBaseHistory
         xmlReader = New System.Xml.XmlTextReader(xmlStrReader)
         xmlReader.XmlResolver = Nothing
         ds.ReadXml(xmlReader)
+        If ds.Tables.Count = 0 Then ds.Tables.Add()
         sourceData = New clsHistoryDataSet
         lblLastHistory.Text = "Sorting history...please wait, processing " + CStr(ds.Tables(0).Rows.Count) + " rows"
         lblLastHistory.BackColor = System.Drawing.Color.Red
@@ -505,9 +507,11 @@ Public Class clsBaseHistory
         Dim tmpDt As DataTable, dr As DataRow
         ' Clone copies only the schema, so the rows that pass the filter are imported one by one.
         tmpDt = ds.Tables(0).Clone
-        For Each dr In ds.Tables(0).Select("Trader <> 'Market'")
-            tmpDt.ImportRow(dr)
-        Next
+        If ds.Tables(0).Columns.Contains("Trader") Then
+            For Each dr In ds.Tables(0).Select("Trader <> 'Market'")
+                tmpDt.ImportRow(dr)
+            Next
+        End If
         If tmpDt Is Nothing OrElse tmpDt.Rows.Count = 0 Then
             tmpDt = ds.Tables(0).Copy
         End If

@@ -222,8 +222,8 @@ Public Class clsHistoryReports
 
         ' The first column (Date, Trader, Security or the row titles, depending on the report) is
         ' frozen so it stays in view when wide reports scroll sideways. Both autosize calls fit
-        ' every column to its widest cell, headers included.
-        grdHistory.Columns(0).Frozen = True
+        ' every column to its widest cell, headers included. A history without rows has no columns.
+        If grdHistory.ColumnCount > 0 Then grdHistory.Columns(0).Frozen = True
         grdHistory.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         grdHistory.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
         Return needsDayStart
