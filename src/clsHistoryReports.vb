@@ -688,6 +688,9 @@ Public Class clsHistoryReports
             perfBeta = covPort / volBMK
             strRows(1) = FormatNumber(perfBeta, 8, TriState.True, TriState.False, TriState.True)
             strRows(2) = "1"
+        Else
+            strRows(1) = "N/A"
+            strRows(2) = "N/A"
         End If
         grdHistory.Rows.Add(strRows)
 
@@ -699,6 +702,9 @@ Public Class clsHistoryReports
             perfTreynor = covPort / volBMK
             strRows(1) = FormatNumber((avgReturn - rRiskFree) / perfTreynor, 8, TriState.True, TriState.False, TriState.True)
             strRows(2) = FormatNumber(avgBMK - rRiskFree, 8, TriState.True, TriState.False, TriState.True)
+        Else
+            strRows(1) = "N/A"
+            strRows(2) = "N/A"
         End If
         grdHistory.Rows.Add(strRows)
 
@@ -1239,6 +1245,10 @@ Public Class clsHistoryReports
                     paramList(4) = FormatNumber(myToSingle(strStocks(1)), 2, TriState.True, TriState.True, TriState.True)
                     paramList(5) = FormatNumber(myToSingle(strStocks(3)), 2, TriState.True, TriState.True, TriState.True)
                     paramList(6) = FormatNumber(myToSingle(strStocks(4)), 2, TriState.True, TriState.True, TriState.True)
+                Else
+                    paramList(4) = ""
+                    paramList(5) = ""
+                    paramList(6) = ""
                 End If
                 paramList(7) = row.Item("RecordNumber")
                 grdHistory.Rows.Add(paramList)
@@ -1469,7 +1479,7 @@ Public Class clsHistoryReports
                     ' Cell 8 is the running position after the last trade, and cell 9 (cPrices) is
                     ' the FIFO VWAP of the lots still open.
                     paramList(2) = paramListInner(8)
-                    paramList(3) = paramListInner(cDailyMktValue)
+                    paramList(3) = paramListInner(7)
                     paramList(4) = FormatNumber(unRealized, 2, TriState.True, TriState.False, TriState.False)
                     paramList(5) = paramListInner(cPrices)
                     grdHistory.Rows.Add(paramList)
