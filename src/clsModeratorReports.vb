@@ -178,7 +178,11 @@ Inherits clsBaseHistory
         ' excessions.
         strRowData(1) = FormatNumber(K, 0, TriState.True, TriState.False, TriState.True)
 
-        strRowData(2) = FormatNumber(CDbl(K * 100) / CDbl(sumCheck), 2, TriState.True, TriState.False, TriState.True)
+        If sumCheck > 0 Then
+            strRowData(2) = FormatNumber(CDbl(K * 100) / CDbl(sumCheck), 2, TriState.True, TriState.False, TriState.True)
+        Else
+            strRowData(2) = "N/A"
+        End If
         grdHistory.Rows.Add(strRowData)
     End Sub
     Private Sub showVarExcessions(ByVal grdHistory As DataGridView, ByVal onDate As String)
@@ -425,6 +429,7 @@ Inherits clsBaseHistory
     ''' </summary>
     Private Sub calcReturns()
         retHistory = New clsGARRERIAHashList
+        If dateList.Count = 0 Then Exit Sub
         Dim JJ As Integer
         Dim previousVal As Single
         Dim currentVal As Single
