@@ -419,9 +419,9 @@ Public Class clsOpTrinomial
             ' Three distinct errors allow inverse quadratic interpolation; otherwise a secant step
             ' is taken.
             If ((fa <> fc) And (fb <> fc)) Then
-                s = a * fb * fc / (fa - fb) * (fa - fc)
-                s = s + b * fa * fc / (fb - fa) * (fb - fc)
-                s = s + c * fa * fb / (fc - fa) * (fc - fb)
+                s = a * fb * fc / ((fa - fb) * (fa - fc))
+                s = s + b * fa * fc / ((fb - fa) * (fb - fc))
+                s = s + c * fa * fb / ((fc - fa) * (fc - fb))
             Else
                 s = b - fb * (b - a) / (fb - fa)
             End If
@@ -429,7 +429,7 @@ Public Class clsOpTrinomial
 
             ' Bisection replaces the trial when it falls outside the allowed range or shrinks too
             ' slowly against the previous step; mflag records that this happened.
-            If ((s < (3 * a + b) / 4) Or (s > b)) Then
+            If ((s - (3 * a + b) / 4) * (s - b) > 0) Then
                 s = (a + b) / 2
                 mflag = True
             ElseIf ((mflag = True) And (Math.Abs(s - b) > (Math.Abs(b - c) / 2))) Then
