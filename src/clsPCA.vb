@@ -17,8 +17,8 @@ Public Class clsPCA
     Private nObservations As Integer
     Private LocalData(,) As Single
     ''' <summary>
-    ''' Sum of the population variances (divided by n, not n - 1) of all assets, set by CovMat or
-    ''' CorMat and used by GetProportion as the denominator.
+    ''' Trace of the matrix built by CovMat (the sum of the population variances, divided by n, not
+    ''' n - 1) or by CorMat (the asset count), used by GetProportion as the denominator.
     ''' </summary>
     Private TotVar As Single
     ''' <summary>
@@ -42,7 +42,7 @@ Public Class clsPCA
         Dim j As Integer
 
         ReDim y(nAssets)
-        ReDim x(nObservations)
+        If x Is Nothing OrElse x.Length <= nObservations Then ReDim x(nObservations)
 
         For j = 1 To nObservations
             For i = 1 To nAssets
@@ -97,7 +97,7 @@ Public Class clsPCA
 
     ''' <summary>
     ''' iFactor is not range checked here. When TotVar is 0, for example when every asset series is
-    ''' constant, the result stays 0.
+    ''' constant under the covariance option, the result stays 0.
     ''' </summary>
     Public Function GetProportion(ByVal iFactor As Integer) As Single
         'Returns the proportion of the total variance that is
@@ -371,9 +371,8 @@ Public Class clsPCA
     Private Sub CorMat(ByVal n As Integer, ByVal M As Integer, ByVal zData(,) As Single)
         '    Compute the correlation matrix corresponding to the
         '  input data zData. zData is replaced by its deviations from the means.
-        ' Note that TotVar is the total variance and is defined as the
-        ' trace of the covariance matrix, i.e. the sum of the variances
-        ' which contributed to the correlation matrix by scaling.
+        ' Note that TotVar ends as the trace of the correlation matrix,
+        ' i.e. M, which is the sum of its eigenvalues.
 
         Dim i As Integer, j As Integer, k As Integer
 
@@ -422,6 +421,7 @@ Public Class clsPCA
             Next k
         Next i
         mtrx(M, M) = 1
+        TotVar = M
 
     End Sub
 
