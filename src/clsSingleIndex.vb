@@ -10,7 +10,7 @@ Public Class clsSingleIndex
     ''' The cut-off procedure runs twice on the same eligible stocks (tradeAllowed and not isIndex):
     ''' first with short sales, writing optWeightSS, then without, writing optWeightNoSS. Each stock
     ''' is found again by stocks.item(secName). The return value of tangencyPortfolio is not
-    ''' checked, so when it returns False the 0 or 1 inclusion flags left in w are stored as
+    ''' checked; when it returns False, w holds zeros, which are stored as
     ''' weights.
     ''' </summary>
     Sub calcWeights(stocks As clsGARRERIAHashList, rf As Single, sig2m As Single, eqPrem As Single, boolCAPM As Boolean)
@@ -247,7 +247,10 @@ Public Class clsSingleIndex
         '   sometimes cutpoint is negative
         If BestCut <= 0 Then
             ' BestCut starts at −1, so the case where no asset qualifies also ends here, with z
-            ' still holding the flags.
+            ' cleared to zero.
+            For j = 1 To n
+                z(j) = 0
+            Next j
             tangencyPortfolio = False
             Exit Function
         Else 'BestCut non Zero
