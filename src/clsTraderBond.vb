@@ -68,7 +68,7 @@ Public Class clsTraderBond
         nextCoupon = myToString(mtrxSecurity(exlRow, 18))
 
         ' tickSize is read here but not used by any code in this class.
-        tickSize = myToString(mtrxSecurity(exlRow, 16))
+        tickSize = myToInteger(mtrxSecurity(exlRow, 16))
         coupon = myToSingle(mtrxSecurity(exlRow, 13))
         coupFreq = myToInteger(mtrxSecurity(exlRow, 14))
         ' A missing, zero or negative frequency falls back to 2 payments a year.
