@@ -649,11 +649,11 @@ Public Class clsTraderCurrency
     ''' </summary>
     Public Sub showTradeWindow2Labels(ByVal iCol As Integer, ByVal secColor As Color)
         ' The column count is widened so that index iCol exists. Rows are raised to at least
-        ' 6, while captions are written down to row 9.
+        ' 10, since captions are written down to row 9.
         If frmClient.grdTrade.Cols < iCol + 1 Then frmClient.grdTrade.Cols = iCol + 1
         With frmClient.grdTrade
             If .Cols < iCol + 1 Then .Cols = iCol + 1
-            If .Rows < 6 Then .Rows = 6
+            If .Rows < 10 Then .Rows = 10
             .set_TextMatrix(0, iCol, myName)
             .set_TextMatrix(1, iCol, "Cash Position")
             .set_TextMatrix(2, iCol, "Cash Borrowed")
@@ -716,7 +716,7 @@ Public Class clsTraderCurrency
         If frmClient.grdTrade.Cols < iCol + 1 Then frmClient.grdTrade.Cols = iCol + 1
         With frmClient.grdTrade
             If .Cols < iCol + 1 Then .Cols = iCol + 1
-            If .Rows < 6 Then .Rows = 6
+            If .Rows < 10 Then .Rows = 10
             .set_TextMatrix(0, iCol, myName)
             .set_TextMatrix(1, iCol, FormatNumber(myCashPosition, 2))
             .set_TextMatrix(2, iCol, FormatNumber(myCashBorrowed, 2))
@@ -1505,7 +1505,7 @@ Public Class clsTraderCurrency
             Case "CAPMTutor"
                 ' Each choice first requires at least one stock in this currency; otherwise a
                 ' red message is shown and no window opens.
-                If portfolio(cTypeStock) Is Nothing OrElse portfolio(cTypeStock).Count = 0 Then
+                If portfolio Is Nothing OrElse portfolio(cTypeStock) Is Nothing OrElse portfolio(cTypeStock).Count = 0 Then
                     traderMsgBox("There are no stocks defined for currency " & myName, Color.Red)
                     Exit Sub
                 End If
@@ -1543,7 +1543,7 @@ Public Class clsTraderCurrency
             ' set before initialize, so the form is built for the chosen model with
             ' strStockName as its stock.
             Case "DivModel"
-                If portfolio(cTypeStock) Is Nothing OrElse portfolio(cTypeStock).Count = 0 Then
+                If portfolio Is Nothing OrElse portfolio(cTypeStock) Is Nothing OrElse portfolio(cTypeStock).Count = 0 Then
                     traderMsgBox("There are no stocks defined for currency " & myName, Color.Red)
                     Exit Sub
                 End If
@@ -1557,7 +1557,7 @@ Public Class clsTraderCurrency
                 myValuationTutor.Activate()
 
             Case "FCFEModel"
-                If portfolio(cTypeStock) Is Nothing OrElse portfolio(cTypeStock).Count = 0 Then
+                If portfolio Is Nothing OrElse portfolio(cTypeStock) Is Nothing OrElse portfolio(cTypeStock).Count = 0 Then
                     traderMsgBox("There are no stocks defined for currency " & myName, Color.Red)
                     Exit Sub
                 End If
