@@ -186,7 +186,7 @@ Public Class clsTraderEquityFuture
         Dim myPosition As Object
         Dim xTotalMV, xTotalAssets, xTotalLiab, xGainLoss, xTotalMargin As Single
 
-        If frmClient.grdDisplay.Cols < 6 Then frmClient.grdDisplay.Cols = 6
+        If frmClient.grdDisplay.Cols < 7 Then frmClient.grdDisplay.Cols = 7
         frmClient.grdDisplay.set_TextMatrix(iHeaderRow, 1, "Net Worth")
         frmClient.grdDisplay.set_TextMatrix(iHeaderRow, 2, "Assets")
         frmClient.grdDisplay.set_TextMatrix(iHeaderRow, 3, "Liabilities")
