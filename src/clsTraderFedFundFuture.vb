@@ -43,7 +43,7 @@ Public Class clsTraderFedFundFuture
                     If DateTime.Compare(myCDate(strDate, serverCultureInfo), myCDate(strServerTime, serverCultureInfo)) < 0 Then
                         finalArray(0) = "expired"
                     Else
-                        finalArray(4) = FormatDateTime(CDate(strDate), DateFormat.ShortDate)
+                        finalArray(4) = FormatDateTime(myCDate(strDate, serverCultureInfo), DateFormat.ShortDate)
                     End If
                 End If
             End If
