@@ -538,9 +538,9 @@ Public Class clsTraderCommodityFuture
                         (1 + (myRiskFree + myStorageCost - myDivYld) * _
                         myDayDiff / 360)
 
-                        ' myPut is computed only when the risk-free rate exceeds the dividend
-                        ' yield. Otherwise it stays 0.
-                        If myRiskFree - myDivYld > 0 Then myPut = fStockPrice / _
+                        ' myPut is computed only when the simple-interest divisor is non-zero.
+                        ' Otherwise it stays 0.
+                        If (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 360) <> 0 Then myPut = fStockPrice / _
                         (1 + (myRiskFree + myStorageCost - myDivYld) * _
                         myDayDiff / 360)
 
@@ -550,7 +550,7 @@ Public Class clsTraderCommodityFuture
                     Case "Actual/365"
                         myMid = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
 
-                        If myRiskFree - myDivYld > 0 Then myPut = fStockPrice / (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
+                        If (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365) <> 0 Then myPut = fStockPrice / (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
 
                         If fUnderlyingPrice > 0 And myDayDiff > 0 Then myConv = ((fStockPrice / fUnderlyingPrice) - 1) * (365 / myDayDiff)
                     Case "Daily"
