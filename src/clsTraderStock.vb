@@ -224,9 +224,9 @@ Public Class clsTraderStock
         With frm.grdPortfolio
             .Clear()
             .Rows = maxRows + 1
-            ' The column count comes from myEG_Y1, not from the table's width. The loop below
-            ' assumes maxCols is less than myEG_Y1 + 3.
-            .Cols = Me.myEG_Y1 + 3
+            ' The column count comes from the table's width, so every column written by the loop
+            ' below exists in the grid.
+            .Cols = maxCols + 1
             .FixedRows = 1
             .FixedCols = 1
             For i = 0 To maxRows
@@ -813,12 +813,12 @@ Public Class clsTraderStock
             ' short cash account. Liabilities are the margin loan plus the short market value.
             xMtrx(2) = xMtrx(2) + xMtrx(5) + xMtrx(6) + xMtrx(8) + xMtrx(10) + xMtrx(11)
             xMtrx(3) = xMtrx(3) + xMtrx(7) + xMtrx(9)
-            ' A positive dividend total counts as an asset; otherwise the total is added to the
-            ' liabilities figure instead.
+            ' A positive dividend total counts as an asset; otherwise the amount owed is added to
+            ' the liabilities figure instead.
             If xMtrx(12) > 0 Then
                 xMtrx(2) = xMtrx(2) + xMtrx(12)
             Else
-                xMtrx(3) = xMtrx(3) + xMtrx(12)
+                xMtrx(3) = xMtrx(3) - xMtrx(12)
             End If
             ' For example, assets of 1500 and liabilities of 400 give a net worth of 1100, which
             ' is also the return value.
