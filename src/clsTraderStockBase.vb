@@ -2040,12 +2040,13 @@ Public Class clsTraderStockBase
         MertonOption.divYld = 0
         optionPrice = MertonOption.price()
         MertonStuff(2) = FormatNumber(optionPrice, 2)
-        MertonStuff(3) = FormatNumber((stockPrice - optionPrice) * 100 / stockPrice, 2, TriState.True, TriState.False, TriState.True) & "%"
         If stockPrice > 0 Then
+            MertonStuff(3) = FormatNumber((stockPrice - optionPrice) * 100 / stockPrice, 2, TriState.True, TriState.False, TriState.True) & "%"
             ' The rate is (1/T) × ln(option value / price) plus the risk-free rate.
             optionDef = (1 / myMerton_T) * Math.Log(optionPrice / stockPrice) + myMerton_Rf
             MertonStuff(4) = FormatNumber(optionDef, 4)
         Else
+            MertonStuff(3) = "N/A"
             MertonStuff(4) = "N/A"
         End If
         If optionPrice > 0 Then
