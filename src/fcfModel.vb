@@ -29,7 +29,7 @@ Public Class fcfModel
     ''' These are highlight colours: clrCAPM marks CAPM input rows and clrMCPM marks the four MCPM
     ''' input rows.
     ''' </summary>
-    Dim clrCAPM As System.Drawing.Color = System.Drawing.Color.FromArgb(RGB(255, 128, 0))
+    Dim clrCAPM As System.Drawing.Color = System.Drawing.Color.FromArgb(255, 128, 0)
     Dim clrMCPM As System.Drawing.Color = System.Drawing.Color.LightGreen
     Dim clrCalculate As System.Drawing.Color = System.Drawing.Color.Cyan
 
@@ -44,7 +44,7 @@ Public Class fcfModel
     Dim myDepAmort As Single
     Dim myPrincipal As Single
     Dim myFixed As Single
-    Dim myWorkCap As Integer
+    Dim myWorkCap As Single
     Dim myGCF As Single
     Dim myDerivedFCF As Single
 
@@ -428,13 +428,14 @@ Public Class fcfModel
     End Function
 
     ''' <summary>
-    ''' All three branches read the same shares row.
+    ''' The dividend and FCF layouts read their shares row; the EPS and book value layouts have
+    ''' none, so they use a count of 1.
     ''' </summary>
     Private Function getShares(ByVal grd As AxMSFlexGridLib.AxMSFlexGrid) As Single
         Dim shares As Single
         If Not boolFCFModel And Not boolFCFModelDerived Then
             ' div method
-            shares = grd.TextMatrix(cShares, 1)
+            If boolEPSModel Or boolBVModel Then shares = 1 Else shares = grd.TextMatrix(cShares, 1)
         ElseIf boolFCFModel Then
             ' FCF Model
             shares = grd.TextMatrix(cShares, 1)
@@ -970,8 +971,8 @@ Public Class fcfModel
             grd.TextMatrix(cPrincipal, 1) = FormatNumber(myPrincipal, 2, TriState.True, TriState.True, TriState.True)
             grd.TextMatrix(cFixed, 1) = FormatNumber(myFixed, 2, TriState.True, TriState.True, TriState.True)
             grd.TextMatrix(cWorkCap, 1) = FormatNumber(myWorkCap, 2, TriState.True, TriState.True, TriState.True)
-            Me.highlightCells(cGCF, cGCF, 1, grd, System.Drawing.Color.FromArgb(RGB(135, 206, 250)))
-            Me.highlightCells(cFCF, cFCF, 1, grd, System.Drawing.Color.FromArgb(RGB(135, 206, 250)))
+            Me.highlightCells(cGCF, cGCF, 1, grd, System.Drawing.Color.FromArgb(135, 206, 250))
+            Me.highlightCells(cFCF, cFCF, 1, grd, System.Drawing.Color.FromArgb(135, 206, 250))
 
         End If
         showFCFModel = grdRow
@@ -1140,12 +1141,12 @@ Public Class fcfModel
         grdRow = grdRow + 1
         cEquityPrem2 = grdRow
         grd.TextMatrix(cEquityPrem2, 0) = cTextEquityPrem2
-        grd.TextMatrix(cEquityPrem2, 1) = FormatNumber(myEquityPrem1, 4, TriState.True, TriState.True, TriState.True)
+        grd.TextMatrix(cEquityPrem2, 1) = FormatNumber(myEquityPrem2, 4, TriState.True, TriState.True, TriState.True)
 
         grdRow = grdRow + 1
         cRiskFree2 = grdRow
         grd.TextMatrix(cRiskFree2, 0) = cTextRiskFree2
-        grd.TextMatrix(cRiskFree2, 1) = FormatNumber(myRiskFree1, 4, TriState.True, TriState.True, TriState.True)
+        grd.TextMatrix(cRiskFree2, 1) = FormatNumber(myRiskFree2, 4, TriState.True, TriState.True, TriState.True)
 
         highlightCells(cBeta2, cRiskFree2, 1, grd, Me.clrCAPM)
 
@@ -1162,12 +1163,12 @@ Public Class fcfModel
         grdRow = grdRow + 1
         cEquityPrem2 = grdRow
         grd.TextMatrix(cEquityPrem2, 0) = cTextEquityPrem2
-        grd.TextMatrix(cEquityPrem2, 1) = FormatNumber(myEquityPrem1, 4, TriState.True, TriState.True, TriState.True)
+        grd.TextMatrix(cEquityPrem2, 1) = FormatNumber(myEquityPrem2, 4, TriState.True, TriState.True, TriState.True)
 
         grdRow = grdRow + 1
         cRiskFree2 = grdRow
         grd.TextMatrix(cRiskFree2, 0) = cTextRiskFree2
-        grd.TextMatrix(cRiskFree2, 1) = FormatNumber(myRiskFree1, 4, TriState.True, TriState.True, TriState.True)
+        grd.TextMatrix(cRiskFree2, 1) = FormatNumber(myRiskFree2, 4, TriState.True, TriState.True, TriState.True)
 
         highlightCells(cEquityPrem2, cRiskFree2, 1, grd, Me.clrCAPM)
 
@@ -1196,8 +1197,8 @@ Public Class fcfModel
         n = myYears1
         g1 = myGrowthRate1
         g2 = myGrowthRate2
-        d1 = myDiscountRate1
-        d2 = myDiscountRate2
+        d1 = discrate1
+        d2 = discRate2
 
         Dim a(12, n + 1) As String
 
@@ -1353,7 +1354,7 @@ Public Class fcfModel
 
         ' The first stage 2 row, myYears1 + 1, is highlighted across all six columns.
         For yr = 0 To (grdCalc.Cols - 1)
-            highlightCells(myYears1 + 1, myYears1 + 1, yr, grdCalc, System.Drawing.Color.FromArgb(RGB(255, 128, 0)))
+            highlightCells(myYears1 + 1, myYears1 + 1, yr, grdCalc, System.Drawing.Color.FromArgb(255, 128, 0))
         Next
 
         For yr = 1 To 20
@@ -1715,9 +1716,9 @@ Public Class fcfModel
         f2 = f2 / n
         Dim v1 As Single
 
-        v1 = twoStage(f, g1b, r1, T1, g1b, r1, f2) - p
+        v1 = twoStage(f, g1b, r1, T1, g1b, r2, f2) - p
         Dim v2 As Single
-        v2 = twoStage(f, g1a, r2, T1, g1a, r2, f2) - p
+        v2 = twoStage(f, g1a, r1, T1, g1a, r2, f2) - p
         Dim midpt As Single
         Dim mid As Single
         If v1 * v2 > 0 Then
