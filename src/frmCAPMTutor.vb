@@ -341,9 +341,9 @@ Public Class frmCAPMTutor
         ' below merges them with earlier runs.
         For xc = 1 To 15
             If rdNaiveOne.Checked Then
-                If chkNaiveRandom.Checked Then
-                    ' Choosing a new index raises cmbNrandom_SelectedIndexChanged, which draws a
-                    ' fresh random sample of that size; otherwise setERSigma reshuffles directly.
+                If chkNaiveRandom.Checked AndAlso xc = 1 Then
+                    ' A new index is chosen once per run and raises cmbNrandom_SelectedIndexChanged,
+                    ' which draws a fresh random sample of that size; otherwise setERSigma reshuffles directly.
                     ' With Plot Selection checked neither runs, so all 15 samples are the same
                     ' portfolio.
                     cmbNrandom.SelectedIndex = m_Rnd.Next(1, cmbNrandom.Items.Count)
@@ -452,7 +452,8 @@ Public Class frmCAPMTutor
 
     ''' <summary>
     ''' Whenever this runs, er, sigma and corr are rebuilt from the current itemData values; a
-    ''' change to a stock's er reaches the frontiers only after this runs again.
+    ''' change to a stock's er reaches the frontiers only after this runs again, or, for the CAPM
+    ''' option, after checkCAPMReturns copies it into er.
     ''' </summary>
     Private Sub setERSigma()
         'Sets the nSelected value, the indx array, the er array and the covariance matrix
@@ -475,7 +476,7 @@ Public Class frmCAPMTutor
             Next i
             If rdRandom.Checked Then
                 'Randomly permute the stocks
-                Dim rndx As New System.Random
+                Dim rndx As System.Random = m_Rnd
                 Dim temp As Integer
                 Randomize()
                 For i = 1 To nStocks
@@ -1216,10 +1217,11 @@ Public Class frmCAPMTutor
     End Sub
 
     Private Sub Grid1_MouseDownEvent(ByVal sender As System.Object, ByVal e As AxMSFlexGridLib.DMSFlexGridEvents_MouseDownEvent) Handles Grid1.MouseDownEvent
-        ' Toggles Yes in any clicked cell below the header, but only while manual selection is
+        ' Toggles Yes in any clicked column 1 cell below the header, but only while manual selection is
         ' active; cmdStocksSelected_Click reads only column 1.
         If Grid1.Row = 0 Then Exit Sub
         If Not rdManual.Checked Then Exit Sub
+        If Grid1.Col = 0 Then Exit Sub
         Dim S As String
         S = Grid1.get_TextMatrix(Grid1.Row, Grid1.Col)
         If S = "Yes" Then
@@ -1250,21 +1252,22 @@ Public Class frmCAPMTutor
         Dim i As Integer, j As Integer
         'Set the relevant stocks
         lastButton = Nothing
-        ReDim indx(nStocks)
+        Dim newIndx(nStocks) As Integer
         ' Rebuilds indx from the rows marked Yes, in list order.
         For i = 1 To nStocks
             If Grid1.get_TextMatrix(i, 1) = "Yes" Then
                 j = j + 1
-                indx(j) = i
+                newIndx(j) = i
             End If
         Next i
-        nSelected = j
         ' At least two stocks are required; with fewer the panel stays open and the matrices are
         ' not rebuilt.
-        If nSelected < 2 Then
+        If j < 2 Then
             MsgBox("You must select at least two stocks", MsgBoxStyle.Information)
             Exit Sub
         End If
+        indx = newIndx
+        nSelected = j
         grpSelectStocks.Visible = False
         oldGrp.Visible = True
         grpSubject.Enabled = True : grpOptions.Enabled = True
@@ -1522,6 +1525,11 @@ Public Class frmCAPMTutor
             Next i
             indexName.er = indexName.origER
         End If
+
+        Dim k As Integer
+        For k = 1 To nSelected
+            er(k) = CType(stockNames.Item(indx(k) - 1), itemData).er
+        Next k
 
         If lastButton Is Nothing Then Exit Sub
         ' Replays the last Go action so the plot reflects the returns just set.
