@@ -29,7 +29,7 @@ Public Class frmGARRERIAValuation
         For Each stock In stockNames.values
             stock.setSecurityParameters(0)
             If stock.tradeAllowed And Not (stock.isIndex) Then cmbStocks.Items.Add(stock.secName)
-            If stock.secName = strStockName Then idx = cmbStocks.Items.Count - 1
+            If stock.tradeAllowed And Not (stock.isIndex) And stock.secName = strStockName Then idx = cmbStocks.Items.Count - 1
         Next
 
         ' The flag is set before SelectedIndex is assigned, so the resulting SelectedIndexChanged
@@ -93,8 +93,8 @@ Public Class frmGARRERIAValuation
             Next
 
             ' The flags are set again because the checkbox or model type may have changed since
-            ' setupGrid built the model; any exception in this block ends the calculation with no
-            ' message.
+            ' setupGrid built the model; any exception in this block ends the calculation and shows
+            ' its message.
             If chkOneStage.CheckState = CheckState.Checked Then cFCFmodel.boolOneStage = True Else cFCFmodel.boolOneStage = False
             If boolDivModel Then cFCFmodel.boolFCFModel = False Else cFCFmodel.boolFCFModel = True
 
@@ -103,6 +103,7 @@ Public Class frmGARRERIAValuation
             gridColWidth(Me, Grid1)
             gridColWidth(Me, Grid2)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
 
         End Try
 
@@ -165,6 +166,8 @@ Public Class frmGARRERIAValuation
 
             Call gridColWidth(Me, Grid1)
         Catch ex As Exception
+            cFCFmodel = Nothing
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
 
         End Try
 
