@@ -71,8 +71,9 @@ Public Class frmLimitOrder
             strLoTic = mtrxTickers(intReturnRow, 1)
             strLoTic = strLoTic.ToLower
             ' InStr returns a 1-based position, so any value above zero means the search text
-            ' appears somewhere in the ticker. For example, "ab" matches both "ab" and "cab".
-            If InStr(strLoTic, strTic) > 0 And tickerDisplay(intReturnRow) > 0 Then
+            ' appears somewhere in the ticker. For example, "ab" matches "cab"; the exact "ab" was
+            ' already added by the first pass.
+            If InStr(strLoTic, strTic) > 0 And strLoTic <> strTic And tickerDisplay(intReturnRow) > 0 Then
                 tcbi = New comboBoxItems
                 tcbi.strItem = mtrxTickers(intReturnRow, 1)
                 tcbi.itemData = intReturnRow
@@ -245,10 +246,10 @@ Public Class frmLimitOrder
         If strTic = "" Then Return
         Dim strType As String = getOrderType()
         If strType = "" Then Return
-        Dim decQty, decPrice As Single
+        Dim decQty, decPrice As Decimal
 
         ' now check quantity
-        Single.TryParse(txtQty.Text, decQty)
+        Decimal.TryParse(txtQty.Text, decQty)
         ' A failed TryParse leaves the value at 0, so text that is not a number is rejected by the
         ' same positive check.
         If decQty <= 0 Then
@@ -256,7 +257,7 @@ Public Class frmLimitOrder
             Return
         End If
 
-        Single.TryParse(txtPrice.Text, decPrice)
+        Decimal.TryParse(txtPrice.Text, decPrice)
         If decPrice <= 0 Then
             traderMsgBox("Please enter a positive limit/stop price", Color.Red)
             Return
@@ -285,9 +286,9 @@ Public Class frmLimitOrder
         If strTic = "" Then Return
         Dim strType As String = getOrderType()
         If strType = "" Then Return
-        Dim decPrice, decQty As Single
+        Dim decPrice, decQty As Double
 
-        decQty = myToSingle(txtQty.Text)
+        decQty = myToDouble(txtQty.Text)
         If decQty <= 0 Then
             traderMsgBox("Please enter a positive quantity", Color.Red)
             Return
@@ -296,7 +297,7 @@ Public Class frmLimitOrder
         Dim strPrice As String
 
         If rdMktOrder.Checked = False Then
-            decPrice = myToSingle(txtPrice.Text)
+            decPrice = myToDouble(txtPrice.Text)
             If decPrice <= 0 Then
                 traderMsgBox("Please enter a positive limit/stop price or trail amount", Color.Red)
                 Return
@@ -348,15 +349,15 @@ Public Class frmLimitOrder
         ' modify an existing limit order
         ' must have a limit order (not market order)
 
-        Dim decPrice, decQty As Single
+        Dim decPrice, decQty As Decimal
 
-        Single.TryParse(txtPrice.Text, decPrice)
+        Decimal.TryParse(txtPrice.Text, decPrice)
         If decPrice <= 0 Then
             traderMsgBox("Please enter a positive limit/stop price", Color.Red)
             Return
         End If
 
-        Single.TryParse(txtQty.Text, decQty)
+        Decimal.TryParse(txtQty.Text, decQty)
         If decQty <= 0 Then
             traderMsgBox("Please enter a positive quantity", Color.Red)
             Return
@@ -393,11 +394,11 @@ Public Class frmLimitOrder
             ChkCell = dgr.Cells(cSelectCol)
             If Not ChkCell.Value Is Nothing Then
                 If ChkCell.Value = True Then
-                    ' The form's Market Order option, not each row's own type, decides the
-                    ' parameter format for every selected row. Market sends only the quantity plus
+                    ' Each row's own type, shown by an empty price cell for market rows, decides
+                    ' the parameter format. Market sends only the quantity plus
                     ' a "manual" fourth field. Otherwise it sends price ChrW(31) quantity and an
                     ' empty fourth field.
-                    If rdMktOrder.Checked Then
+                    If String.IsNullOrEmpty(CStr(dgr.Cells(cPriceCol).Value)) Then
                         strParams = dgr.Cells(cQtyCol).Value
                         strOrderType = "manual"
 
@@ -726,12 +727,12 @@ Public Class frmLimitOrder
         ' serverCultureInfo. This is a reference comparison, not a comparison of settings.
         If CultureInfo.CurrentCulture Is serverCultureInfo Then Return
 
-        Dim decQty As Single
+        Dim decQty As Decimal
 
         ' The text is parsed in the user's culture and echoed in the server's culture with four
         ' decimals. This shows how sendLimitOrder will format it, for example "12,5" in a
         ' comma-decimal locale becoming 12.5.
-        If Single.TryParse(txtPrice.Text, decQty) = False Then
+        If Decimal.TryParse(txtPrice.Text, decQty) = False Then
             ToolTip1.SetToolTip(txtPrice, "This is not a number")
             Return
         End If
@@ -748,7 +749,7 @@ Public Class frmLimitOrder
         Dim intQty As Integer
 
         ' The quantity preview requires a whole number, although the order methods parse
-        ' quantities as Single. The "N" format adds group separators and decimals in the server's
+        ' quantities as decimal numbers. The "N" format adds group separators and decimals in the server's
         ' style.
         If Integer.TryParse(txtQty.Text, intQty) = False Then
             ToolTip1.SetToolTip(txtQty, "This is not an integer")
@@ -793,6 +794,7 @@ Public Class frmLimitOrder
     ''' </summary>
     Private Sub dg1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dg1.CellContentClick
         Dim selRow As Integer = e.RowIndex
+        If selRow < 0 Then Return
         txtTicker.Text = dg1(cTickerCol, selRow).Value
         txtPrice.Text = dg1(cPriceCol, selRow).Value
         txtQty.Text = dg1(cQtyCol, selRow).Value
