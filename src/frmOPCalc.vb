@@ -13,12 +13,14 @@ Public Class frmOPCalc
 
 
     ''' <summary>
-    ''' Closing is cancelled and the form only hidden, so the same instance and its inputs survive
-    ''' to be shown again.
+    ''' A close by the user is cancelled and the form only hidden, so the same instance and its
+    ''' inputs survive to be shown again.
     ''' </summary>
     Private Sub frmOPCalc_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        Me.Hide()
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            Me.Hide()
+            e.Cancel = True
+        End If
     End Sub
 
 #End Region
