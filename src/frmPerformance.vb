@@ -12,8 +12,8 @@ Public Class frmPerformance
     Private N As Integer
     Private nT As Integer
     ''' <summary>
-    ''' Index of the signed-in trader in xValues; it is set only when a name matches, so otherwise
-    ''' it keeps its value from an earlier report.
+    ''' Index of the signed-in trader in xValues; it is reset to -1 for each report and set only
+    ''' when a name matches.
     ''' </summary>
     Private myNumber As Integer
     Private xValues() As Single
@@ -58,19 +58,20 @@ Public Class frmPerformance
         ' bound) is 3.
         strV = Split(strMV, Chr(31))
         N = UBound(strV)
-        If N < 1 And strMV = "" Then
+        If N < 1 Then
             traderMsgBox("Performance report not available; please contact GARRERIA and tell them that the report was not available", Color.Orange)
             Exit Sub
         End If
 
-        ' Assigning the division to an Integer rounds, so N = 3 gives 1.5, which becomes 2
-        ' traders; the arrays then get nT + 1 slots.
-        nT = N / 2
+        ' Integer division of N + 1 by 2 counts the pairs, so N = 3 gives 2 traders; the arrays
+        ' then get nT + 1 slots.
+        nT = (N + 1) \ 2
         ReDim xValues(nT), strNames(nT)
 
         Dim b As Integer
         Dim i As Integer = 0
         Dim myValue As Single
+        myNumber = -1
         ' Each pass reads a name at b and its value at b + 1, so trader i comes from fields 2i and
         ' 2i + 1.
         For b = 0 To N - 1 Step 2
