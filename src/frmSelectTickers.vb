@@ -88,16 +88,16 @@ Public Class frmSelectTickers
 
 
         'handle single-click on selection cell
-        intActiveRow = Me.DataGrid1.CurrentCell.RowIndex
-        intActiveCol = Me.DataGrid1.CurrentCell.ColumnIndex
+        intActiveRow = e.RowIndex
+        intActiveCol = e.ColumnIndex
         ' Column 2 is Selected. Any value other than "Yes", including the "No" written by
         ' refreshTickers, toggles to "Yes", and "Yes" toggles to an empty string.
-        If intActiveCol = 2 Then
-            cellValue = CStr(Me.DataGrid1.CurrentCell.Value)
+        If intActiveRow >= 0 AndAlso intActiveCol = 2 Then
+            cellValue = CStr(Me.DataGrid1.Rows(intActiveRow).Cells(intActiveCol).Value)
             If cellValue = "Yes" Then
-                Me.DataGrid1.CurrentCell.Value = ""
+                Me.DataGrid1.Rows(intActiveRow).Cells(intActiveCol).Value = ""
             Else
-                Me.DataGrid1.CurrentCell.Value = "Yes"
+                Me.DataGrid1.Rows(intActiveRow).Cells(intActiveCol).Value = "Yes"
             End If
         End If
     End Sub
