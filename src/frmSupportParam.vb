@@ -296,6 +296,7 @@ Public Class frmSupportParam
     Public Sub deleteParam()
         'deletes all the parameters
         Me.chkUseMyParam.Checked = False
+        Me.DataGrid1.DataSource = Nothing
         Me.DataGrid1.Rows.Clear()
         Call acceptSupportParameters(Me.DataGrid1)
         Call reshowAnalytics()
@@ -504,11 +505,6 @@ Public Class frmSupportParam
     Private Sub chkUseMyParam_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkUseMyParam.CheckedChanged
         ' The prompt asks the user to toggle the box again once the list has come back, because
         ' the rows applied below are those already in the grid.
-        If Me.boolChanged AndAlso MsgBox("You have changed entries since you last retrieved them; do you want to retrieve the refreshed entries?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            Call sendMessageToServer("sndpar", "sndpar", True)
-            Me.txtValue.Tag = ""
-            MsgBox("Please check or uncheck 'use these values...' again after retrieval is complete", MsgBoxStyle.Information)
-        End If
         If chkUseMyParam.Checked Then
             If Me.boolChanged AndAlso MsgBox("You have changed entries since you last retrieved them; do you want to retrieve the refreshed entries?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Call sendMessageToServer("sndpar", "sndpar", True)
