@@ -44,20 +44,22 @@ Public Class frmSupportRequest
         End If
         Dim mSMTPserver = Trim(mySettings.smtpHost)
         Try
-            Dim msg As New System.Net.Mail.MailMessage(mFrom, mTo, mSubject, mMsg)
-            Dim smtp As New System.Net.Mail.SmtpClient(mSMTPserver)
-            Dim nc As System.Net.NetworkCredential
-            If mTo.ToLower().Contains("helpdeskuser") Then
-                nc = New System.Net.NetworkCredential("<SMTP_USERNAME>", "<SMTP_PASSWORD>")
-            Else
-                nc = New System.Net.NetworkCredential("<SMTP_USERNAME>", "<SMTP_PASSWORD>")
-            End If
-            smtp.UseDefaultCredentials = False
-            smtp.Credentials = nc
-            ' The mail server is contacted over SSL with explicit credentials rather than the
-            ' Windows login.
-            smtp.EnableSsl = True
-            smtp.Send(msg)
+            Using msg As New System.Net.Mail.MailMessage(mFrom, mTo, mSubject, mMsg)
+                Using smtp As New System.Net.Mail.SmtpClient(mSMTPserver)
+                    Dim nc As System.Net.NetworkCredential
+                    If mTo.ToLower().Contains("helpdeskuser") Then
+                        nc = New System.Net.NetworkCredential("<SMTP_USERNAME>", "<SMTP_PASSWORD>")
+                    Else
+                        nc = New System.Net.NetworkCredential("<SMTP_USERNAME>", "<SMTP_PASSWORD>")
+                    End If
+                    smtp.UseDefaultCredentials = False
+                    smtp.Credentials = nc
+                    ' The mail server is contacted over SSL with explicit credentials rather than the
+                    ' Windows login.
+                    smtp.EnableSsl = True
+                    smtp.Send(msg)
+                End Using
+            End Using
         Catch FormatEx As System.FormatException
             MessageBox.Show("Error sending mail (format): " & FormatEx.Message, FormatEx.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
@@ -126,7 +128,9 @@ Public Class frmSupportRequest
         gr.TranslateTransform(x, y, MatrixOrder.Append)
         gr.TextRenderingHint = TextRenderingHint.AntiAliasGridFit
         gr.DrawString(txt, the_font, the_brush, x, y)
+        Dim oldImage As Image = pBox.Image
         pBox.Image = bm
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         gr.Dispose()
     End Sub
     ''' <summary>
@@ -139,7 +143,9 @@ Public Class frmSupportRequest
         Dim objGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(objBMP)
         objGraphics.SmoothingMode = SmoothingMode.HighQuality
         objGraphics.DrawString(strDraw, fnt, brsh, x, y)
+        Dim oldImage As Image = pBox.Image
         pBox.Image = objBMP
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         objGraphics.Dispose()
     End Sub
     ''' <summary>
@@ -197,7 +203,7 @@ Public Class frmSupportRequest
         ' A negated character class: runs of characters outside the listed set are removed, so a
         ' message made only of such characters, or an empty one, becomes empty and is rejected
         ' below.
-        strPattern = "[^A-Za-z 0-9 \.,\?'""!@#\$%\^&\*\(\)-_=\+;:<>\/\\\|\}\{\[\]`~]*"
+        strPattern = "[^A-Za-z 0-9 \r\n\.,\?'""!@#\$%\^&\*\(\)-_=\+;:<>\/\\\|\}\{\[\]`~]*"
         mMsg = RegExpReplace(mMsg, strPattern, "")
         If mMsg = "" Then
             MsgBox("Only standard characters are allowed in the message; please enter your message again")
