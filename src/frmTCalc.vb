@@ -99,6 +99,7 @@ Public Class frmTCalc
     tnDays.Text = lblNdays.Text
     'now calculate days from last coupon and to next coupon (coupon every 6 months)
     Dim dateStart, dateEnd, dateTest As Date
+    Dim nSteps As Integer = 0
     dateStart = myCDate(dateNow.Text, serverCultureInfo)
     dateEnd = myCDate(dateFut.Text, serverCultureInfo)
     ' Coupons are taken to fall every six months, counted back from maturity; the walk stops at
@@ -107,19 +108,20 @@ Public Class frmTCalc
     ' tnDaysLast shows 0.
     dateTest = dateEnd
     Do
-      ' DateAdd clamps to the end of shorter months, so stepping back from a 31st lands on the
-      ' 30th or earlier, and later steps keep that day.
-      Dim dateMinus6Mon As Date = DateAdd(DateInterval.Month, -6, dateTest)
+      ' Each coupon date is counted from maturity itself, so a clamp to the end of a shorter
+      ' month does not carry into later steps.
+      Dim dateMinus6Mon As Date = DateAdd(DateInterval.Month, -6 * (nSteps + 1), dateEnd)
       If dateMinus6Mon <= dateStart Then
         tnDaysNext.Text = (DateDiff(DateInterval.Day, dateStart, dateTest)).ToString
         ToolTip1.SetToolTip(tnDaysNext, dateTest.ToShortDateString)
         'now move back to previous coupon
-        dateTest = DateAdd(DateInterval.Month, -6, dateTest)
+        dateTest = dateMinus6Mon
         tnDaysLast.Text = (DateDiff(DateInterval.Day, dateTest, dateStart)).ToString
         ToolTip1.SetToolTip(tnDaysLast, dateTest.ToShortDateString)
         Exit Do
       End If
-      dateTest = DateAdd(DateInterval.Month, -6, dateTest)
+      nSteps += 1
+      dateTest = DateAdd(DateInterval.Month, -6 * nSteps, dateEnd)
     Loop
   End Sub
 
@@ -181,9 +183,12 @@ Public Class frmTCalc
     nNext = myToInteger(tnDaysNext.Text)
     cpn = myToSingle(tnCoupon.Text) / 100
     nFace = myToSingle(tnFace.Text)
+    If nLast + nNext <= 0 Then
+      setlabeltext(lblStatus, "Invalid entries for days since last and days to next coupon, their sum must be positive", Color.Red, Color.Yellow)
+      Exit Sub
+    End If
     ' Linear accrual over the current coupon period: coupon 8.5, face 100, 94 days since and 87
-    ' days to next give 4.25 * 94/181, about 2.2072. Zero in both day boxes makes the fraction not
-    ' a number.
+    ' days to next give 4.25 * 94/181, about 2.2072. Zero in both day boxes is rejected above.
     accrued = cpn * nFace / n * (nLast / (nLast + nNext))
 
     ' Store future dates and cashflows here
