@@ -36,6 +36,8 @@ Public Class frmTraderHistory
         Try
             ' cmbSecurity is left as it is, and any exception raised while clearing is ignored.
             boolHaveHistory = False
+            boolInitialized = False
+            enableGraph = False
 
             grdHistory.Columns.Clear()
             cmbReport.Items.Clear()
@@ -45,6 +47,7 @@ Public Class frmTraderHistory
 
     End Sub
     Public Sub setHistory(ByVal strXMLHistory As String)
+        boolInitialized = False
         cHistReport = New clsHistoryReports
         ' The combos are filled before boolInitialized is set, so their change events at this
         ' stage do not click btnReport.
