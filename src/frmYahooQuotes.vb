@@ -19,7 +19,7 @@ Public Class frmYahooQuotes
         Set(ByVal value As Boolean)
             btnLock.Checked = value     'if value = true then it locks
             If btnLock.Checked Then
-                btnLock.Text = "Trader Ticker"
+                btnLock.Text = "Trade"
                 btnLeft.Enabled = False
                 btnRight.Enabled = False
             Else
@@ -210,6 +210,7 @@ Public Class frmYahooQuotes
                 strBuffer = strBuffer.Append(",")                                      'we need to add a comma in the end and use the split command in VB
             End If
         Next idx
+        If strBuffer.Length = 0 Then Exit Sub
         Clipboard.Clear()
         Clipboard.SetText(strBuffer.ToString)
 
@@ -360,16 +361,16 @@ Public Class frmYahooQuotes
     End Sub
 
     ''' <summary>
-    ''' Reads TopMost directly. Setting it also checks the Always Visible menu item, keeping the
-    ''' item in step with the window.
+    ''' Reads TopMost directly. Setting it sets TopMost and the check of the Always Visible menu
+    ''' item to the value, keeping the item in step with the window.
     ''' </summary>
     Public Property onTop() As Boolean
         Get
             Return Me.TopMost
         End Get
         Set(ByVal value As Boolean)
-            Me.TopMost = True
-            AlwaysOnTopToolStripMenuItem.Checked = True
+            Me.TopMost = value
+            AlwaysOnTopToolStripMenuItem.Checked = value
         End Set
     End Property
 
@@ -395,6 +396,7 @@ Public Class frmYahooQuotes
                 strBuffer = strBuffer.Append(",")                                      'we need to add a comma in the end and use the split command in VB
             End If
         Next idx
+        If strBuffer.Length = 0 Then Exit Sub
         Clipboard.Clear()
         Clipboard.SetText(strBuffer.ToString)
 

@@ -382,6 +382,7 @@ Module modRTClientSupport
                 s.Append(Environment.NewLine)
             End If
         Next iTicker
+        If s.Length = 0 Then Exit Sub
         Clipboard.Clear()
         Clipboard.SetText(s.ToString)
         MsgBox("Tickers copied to clipboard.  You can now paste them into Excel", _
