@@ -325,7 +325,7 @@ Module garreriaCommon
     End Function
 
     Public Function ExtractBody(ByVal page As String) As String
-        Return Regex.Replace(page, ".*<body[^>]*>(.*)</body>.*", "$1", RegexOptions.IgnoreCase)
+        Return Regex.Replace(page, ".*<body[^>]*>(.*)</body>.*", "$1", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
     End Function
 
     Public Function downloadTextFile(ByVal strAddress As String, Optional ByVal myProxy As WebProxy = Nothing, Optional ByVal myWebProxy As IWebProxy = Nothing) As String
@@ -347,6 +347,8 @@ Module garreriaCommon
             Return s
         Catch ex As Exception
             Return ""
+        Finally
+            myWebClient.Dispose()
         End Try
 
     End Function
@@ -725,12 +727,15 @@ Module garreriaCommon
 
             streamInput.Position = 0
 
+            Dim outStream As New System.IO.MemoryStream
             i = 0
             Do While i > -1
                 i = zipStream.ReadByte
                 If i > -1 Then _
-                    result.Append(Chr(i))
+                    outStream.WriteByte(CByte(i))
             Loop
+            result.Append(System.Text.Encoding.UTF8.GetString(outStream.ToArray()))
+            outStream.Dispose()
 
             zipStream.Dispose()
             streamInput.Dispose()
@@ -804,6 +809,9 @@ Module garreriaCommon
 
             Dim rct1 As Object = New System.Drawing.RectangleF(0, 0, CSng(ctrl.Width), CSng(ctrl.Height))
             e.Graphics.DrawString(ctrl.Text, ctrl.Font, brh, rct1, sf)
+            br.Dispose()
+            brh.Dispose()
+            sf.Dispose()
 
         Catch ex As Exception
 
@@ -819,6 +827,7 @@ Module garreriaCommon
             g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
             g.FillRectangle(br, New Rectangle(0, 0, CInt(ctrl.Width), CInt(ctrl.Height)))
+            br.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -839,6 +848,9 @@ Module garreriaCommon
 
             Dim rct1 As Object = New System.Drawing.RectangleF(0, CSng(ctrl.Height / 2 - ctrl.Font.Height / 2), CSng(ctrl.Width), CSng(ctrl.Height))
             e.Graphics.DrawString(ctrl.Text, ctrl.Font, brh, rct1, sf)
+            br.Dispose()
+            brh.Dispose()
+            sf.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -848,14 +860,16 @@ Module garreriaCommon
         Dim mFrom = Trim("alerts@mailer.example")
         Dim mSMTP = Trim("smtp.gmail.com")
 
+        Dim msg As MailMessage = Nothing
+        Dim client As SmtpClient = Nothing
         Try
 
-            Dim msg As New MailMessage(mFrom, mTo, mSubject, mMsg)
+            msg = New MailMessage(mFrom, mTo, mSubject, mMsg)
             If attachFile <> "" AndAlso IO.File.Exists(attachFile) Then
                 Dim attachment As Attachment = New Attachment(attachFile)
                 msg.Attachments.Add(attachment)
             End If
-            Dim client As New SmtpClient(mSMTP)
+            client = New SmtpClient(mSMTP)
             Dim n As New NetworkCredential("alerts@mailer.example", "<SMTP_PASSWORD>")
             client.UseDefaultCredentials = False
             client.Credentials = n
@@ -876,6 +890,12 @@ Module garreriaCommon
                 MessageBox.Show("Error sending mail: " & ex.Message, ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
             Return False
+        Finally
+            If msg IsNot Nothing Then
+                msg.Attachments.Dispose()
+                msg.Dispose()
+            End If
+            If client IsNot Nothing Then client.Dispose()
         End Try
         Return True
 
@@ -883,14 +903,16 @@ Module garreriaCommon
 
     Public Function sendGARRERIAWebText(ByVal boolVerbose As Boolean, ByVal mMsg As String, ByVal mSubject As String) As Boolean
 
+        Dim boolSent As Boolean = boolGARRERIA
         If boolGARRERIA Then
-            sendFTSWEBText1(boolVerbose, mMsg, mSubject, "5550100100@messaging.sprintpcs.com")
+            boolSent = sendFTSWEBText1(boolVerbose, mMsg, mSubject, "5550100100@messaging.sprintpcs.com") And boolSent
         End If
 
         If boolGARRERIA Then
-            sendFTSWEBText1(boolVerbose, mMsg, mSubject, "5550100101@messaging.sprintpcs.com")
+            boolSent = sendFTSWEBText1(boolVerbose, mMsg, mSubject, "5550100101@messaging.sprintpcs.com") And boolSent
         End If
 
+        Return boolSent
     End Function
 
     Public Function sendFTSWEBText1(ByVal boolVerbose As Boolean, ByVal mMsg As String, ByVal mSubject As String, ByVal mTo As String) As Boolean
@@ -900,13 +922,15 @@ Module garreriaCommon
 
         Try
 
-            Dim msg As New MailMessage(mFrom, mTo, mSubject, mMsg)
-            Dim client As New SmtpClient(mSMTP)
-            Dim n As New NetworkCredential("alerts@mailer.example", "<SMTP_PASSWORD>")
-            client.UseDefaultCredentials = False
-            client.Credentials = n
-            client.EnableSsl = True
-            client.Send(msg)
+            Using msg As New MailMessage(mFrom, mTo, mSubject, mMsg)
+                Using client As New SmtpClient(mSMTP)
+                    Dim n As New NetworkCredential("alerts@mailer.example", "<SMTP_PASSWORD>")
+                    client.UseDefaultCredentials = False
+                    client.Credentials = n
+                    client.EnableSsl = True
+                    client.Send(msg)
+                End Using
+            End Using
         Catch f As System.FormatException
             If boolVerbose Then
                 MessageBox.Show("Error sending mail (format): " & f.Message, f.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
