@@ -28,18 +28,21 @@ Module garreriaCommon1
         Dim I, J As Integer
         Dim temp, maxlen As Integer
 
-        maxlen = 0
-        For I = 0 To grd.Rows - 1
-            ' J is never assigned, so it stays 0 and only column 0 is measured and resized.
-            temp = g.MeasureString(grd.TextMatrix(I, J), fnt).Width + 1
-            If temp > maxlen Then
-                maxlen = temp
-            End If
-        Next I
-        If maxlen <= 3 Then Exit Sub   ' this prevents empty col
-        ' MeasureString gives pixels; e.g. a 50-pixel string gives 51, and at 15 twips per pixel
-        ' the width becomes 51*15+10 = 775 twips.
-        grd.ColWidth(J) = VB6.TwipsPerPixelX() * maxlen + 10   ' MUST set col0 width for the for next col loop
+        For J = 0 To grd.Cols - 1
+            maxlen = 0
+            For I = 0 To grd.Rows - 1
+                ' Each column J is measured with the given font.
+                temp = g.MeasureString(grd.TextMatrix(I, J), fnt).Width + 1
+                If temp > maxlen Then
+                    maxlen = temp
+                End If
+            Next I
+            If maxlen <= 3 Then Exit For   ' this prevents empty col
+            ' MeasureString gives pixels; e.g. a 50-pixel string gives 51, and at 15 twips per pixel
+            ' the width becomes 51*15+10 = 775 twips.
+            grd.ColWidth(J) = VB6.TwipsPerPixelX() * maxlen + 10   ' MUST set col0 width for the for next col loop
+        Next J
+        g.Dispose()
 
     End Sub
 
@@ -64,6 +67,7 @@ Module garreriaCommon1
             If maxlen <= 3 Then Exit For   ' this prevents empty col
             grd.ColWidth(J) = VB6.TwipsPerPixelX() * maxlen + 10   ' MUST set col0 width for the for next col loop
         Next
+        g.Dispose()
 
     End Sub
     Public Sub GridCTRLc(ByVal grd As AxMSFlexGridLib.AxMSFlexGrid)
