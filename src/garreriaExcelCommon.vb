@@ -9,7 +9,7 @@ Module garreriaExcelCommon
 
     Public Function getExlLastRow(ByVal exlSheet As Excel.Worksheet, ByVal strCol As String) As Integer
         If strCol = "" Then
-            getExlLastRow = exlSheet.UsedRange.Rows.Top + exlSheet.UsedRange.Rows.Count
+            getExlLastRow = exlSheet.UsedRange.Row + exlSheet.UsedRange.Rows.Count - 1
         Else
             ' Starts at row 65000 of the given column and moves up to the last non-empty cell, as
             ' Ctrl+Up does, so data below row 65000 is not seen.
@@ -20,7 +20,7 @@ Module garreriaExcelCommon
 
         Dim intCol As Integer
 
-        intCol = exlSheet.UsedRange.Columns.Top + exlSheet.UsedRange.Columns.Count
+        intCol = exlSheet.UsedRange.Column + exlSheet.UsedRange.Columns.Count - 1
         If intCol > 26 Then
             getExlLastCol = Chr(Int((intCol - 1) / 26) + 64) & Chr(((intCol - 1) Mod 26) + 65)
         Else

@@ -104,15 +104,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        ''' <summary>
-        ''' Distance in points from the top of the sheet, at the standard row height of 15.
-        ''' </summary>
-        Public ReadOnly Property Top As Double
-            Get
-                Return (iRow - 1) * 15.0
-            End Get
-        End Property
-
         Public ReadOnly Property Resize(ByVal RowSize As Integer, ByVal ColumnSize As Integer) As Range
             Get
                 Return New Range(objSheet, iRow, iCol, RowSize, ColumnSize)
