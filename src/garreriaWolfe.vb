@@ -100,9 +100,9 @@ Public Class garreriaWolfe
     End Function
 
     ''' <summary>
-    ''' Returns fOld when the direction has shrunk below tol, fNew with x rolled back to the
-    ''' previous iterate when the objective rose, fNew after the last iteration, and -999 if any
-    ''' exception escapes.
+    ''' Returns fOld when the direction has shrunk below tol, fOld with x rolled back to the
+    ''' previous iterate when the objective rose, the value at the final x after the last
+    ''' iteration, and -999 if any exception escapes.
     ''' </summary>
     Public Function solve() As Double
 
@@ -131,8 +131,8 @@ Public Class garreriaWolfe
                     For i = 1 To n
                         x(i) = xx(i)
                     Next
-                    solve = fNew
-                    Exit For
+                    solve = fOld
+                    Exit Function
                 End If
                 fOld = fNew
                 For i = 1 To n
@@ -155,7 +155,7 @@ Public Class garreriaWolfe
                 Call lnsrch()
 
             Next k
-            solve = fNew
+            solve = objFunction.value(n, x)
 
         Catch ex As Exception
             ' x is left at whatever point the loop had reached when the exception was raised.
@@ -253,6 +253,7 @@ Public Class garreriaWolfe
         ReDim mtrxT(m, m)
         ReDim bInverse(m, m)
         Mtype = GauJor(m, mtrxB, bInverse, mtrxT, ipvt)
+        If (Mtype <> 0) Then Throw New ArithmeticException("Basis matrix is singular.")
         ' mtrxT is reallocated in the m-by-n shape needed to hold B⁻¹·A.
         ReDim mtrxT(m, n)
         Call MatMatMult(bInverse, a, mtrxT, m, m, n)
@@ -497,7 +498,7 @@ Public Class garreriaWolfe
                     xNew(i) = x(i) + x2 * d(i)
                 Next i
                 f2 = objFunction.value(n, xNew)
-            ElseIf (f1 < f2) Then
+            Else
                 x3 = x2
                 x2 = x1
                 f2 = f1
