@@ -63,8 +63,8 @@ Partial Module modRTAccountsTrade
             row = row + 1
             ReDim values(15)
             values = opt.showAnalytics()
-            ' Copies values(0) through values(10) into columns 0 to 10 of the current row.
-            For col = 0 To 10
+            ' Copies values(0) through values(15) into columns 0 to 15 of the current row.
+            For col = 0 To 15
                 frmClient.grdSupport.set_TextMatrix(row, col, values(col))
             Next col
         Next
