@@ -76,7 +76,7 @@ Module modRTAccountsTrade
                         dictNodes.Add(strReferenceName, AliasNodeList)
 
 
-                    Else
+                    ElseIf dictNodes.ContainsKey(strReferenceName) Then
 
                         ' Labels attach to the most recently added heading, which strReferenceName
                         ' still holds from an earlier step of this loop.
@@ -196,7 +196,7 @@ Module modRTAccountsTrade
                                     cbHashTable.add(strReferenceName, listColumn)
 
 
-                                Else
+                                ElseIf cbHashTable(strReferenceName) Then
 
                                     listColumn = cbHashTable.Item(strReferenceName)
                                     cbItem = New comboBoxItems
