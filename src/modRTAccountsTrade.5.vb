@@ -73,6 +73,16 @@ Partial Module modRTAccountsTrade
         End If
         totalWeight = 1 / totalWeight
 
+        For Each myStock In stocks.values
+            If myStock.tradeAllowed And Not myStock.isIndex Then
+                If totalValue > 0 Then
+                    myStock.weight = myStock.lastValue / totalValue
+                Else
+                    myStock.weight = 0
+                End If
+            End If
+        Next
+
 
         ' Assumes the benchmark name is a key in stocks. myBv becomes the benchmark variance, so a
         ' volatility of 0.2 gives 0.04.
@@ -259,21 +269,21 @@ Partial Module modRTAccountsTrade
             writeNA(frmClient.grdSupport, 2, 7)
         End If
 
-        frmClient.grdSupport.TextMatrix(1, 8) = FormatNumber(weight1 - (1 + beta) * rf + beta * ER, 4)
-        frmClient.grdSupport.TextMatrix(2, 8) = FormatNumber(weight2 - (1 + x) * rf + x * ER, 4)
+        frmClient.grdSupport.TextMatrix(1, 8) = FormatNumber(weight1 - (1 - beta) * rf - beta * ER, 4)
+        frmClient.grdSupport.TextMatrix(2, 8) = FormatNumber(weight2 - (1 - x) * rf - x * ER, 4)
         ' myBv still holds the benchmark variance from above, so it is reloaded as plain
         ' volatility before the M2 cells.
         myBv = CType(stocks.item(myStockBenchMark), clsTraderStock).vol
         If cov > 0 AndAlso myBv > 0 Then
             ' totalValue is reused as scratch here, which works only because the VaR cells that
             ' need the portfolio value are already written.
-            totalValue = cov / myBv * (weight1 - rf) + rf
+            totalValue = myBv / cov * (weight1 - rf) + rf
             frmClient.grdSupport.TextMatrix(1, 9) = FormatNumber(totalValue, 4)
         Else
             writeNA(frmClient.grdSupport, 1, 9)
         End If
         If y > 0 AndAlso myBv > 0 Then
-            totalValue = y / myBv * (weight2 - rf) + rf
+            totalValue = myBv / y * (weight2 - rf) + rf
             frmClient.grdSupport.TextMatrix(2, 9) = FormatNumber(totalValue, 4)
         Else
             writeNA(frmClient.grdSupport, 2, 9)
