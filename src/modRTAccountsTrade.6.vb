@@ -26,9 +26,6 @@ Partial Module modRTAccountsTrade
         Dim i As Integer
         Dim marketVar As Single
 
-        ' Market variance is the benchmark's vol squared, e.g. vol 0.2 gives 0.04.
-        marketVar = CType(stocks.item(myStockBenchMark), clsTraderStock).vol
-        marketVar = marketVar * marketVar
         Dim totalValue As Single = 0
         Dim expRet As Single = 0
         Dim var As Single = 0
@@ -47,6 +44,16 @@ Partial Module modRTAccountsTrade
         Next stock1
         ' With no eligible stock there is nothing to weight, so the grid is left as it was.
         If numberOfStocksUsed = 0 Then Exit Sub
+
+        ' Market variance is the benchmark's vol squared, e.g. vol 0.2 gives 0.04.
+        marketVar = CType(stocks.item(myStockBenchMark), clsTraderStock).vol
+        marketVar = marketVar * marketVar
+
+        For Each stock1 In stocks.values
+            If stock1.tradeAllowed And Not stock1.isIndex Then
+                If totalValue > 0 Then stock1.weight = stock1.lastValue / totalValue Else stock1.weight = 0
+            End If
+        Next stock1
 		
 		frmClient.Cursor = System.Windows.Forms.Cursors.WaitCursor
         Dim g As AxMSFlexGrid = frmClient.grdSupport
