@@ -9,8 +9,8 @@ Partial Module modRTAccountsTrade
 	''' list. A first pass totals position values and last values and counts the tradeable non-index
 	''' stocks. clsSingleIndex.calcWeights is then run on the same list, and a second pass writes
 	''' one row per stock from row 8 on. That pass also stores weight and rawWeight back onto each
-	''' stock and accumulates beta, expected return and single-index variance for five weighting
-	''' schemes, which then fill summary rows 1 to 6, with the benchmark itself as row 5. With
+	''' stock and accumulates beta and expected return, and a third pass, once every weight is set,
+	''' sums single-index variance for five weighting schemes; they fill summary rows 1 to 6, with the benchmark itself as row 5. With
 	''' boolCAPM set, expected returns are rf + beta*eqPrem instead of each stock's ER, and two
 	''' extra columns show rf and eqPrem.
 	''' </summary>
@@ -305,6 +305,9 @@ Partial Module modRTAccountsTrade
                 End If
             End If
 
+        Next fxTypeStock
+
+        For Each fxTypeStock In stocks.values
             'compute kf vol
             For Each fxTypeStockTMP In stocks.values
                 ' This is the systematic part of single-index variance,
@@ -450,8 +453,8 @@ Partial Module modRTAccountsTrade
             writeString(frmClient.grdSupport, 4, 11, FormatNumber(2.33 * sumSqrdSiEqVol / Math.Sqrt(250), 4))
             writeString(frmClient.grdSupport, 5, 10, FormatNumber(1.65 * Math.Sqrt(bmVariance) / Math.Sqrt(250), 4))
             writeString(frmClient.grdSupport, 5, 11, FormatNumber(2.33 * Math.Sqrt(bmVariance) / Math.Sqrt(250), 4))
-            writeString(frmClient.grdSupport, 6, 10, FormatNumber(1.65 * sumSqrdSiVol / Math.Sqrt(250), 2))
-            writeString(frmClient.grdSupport, 6, 11, FormatNumber(2.33 * sumSqrdSiVol / Math.Sqrt(250), 2))
+            writeString(frmClient.grdSupport, 6, 10, FormatNumber(1.65 * sumSqrdSiVol / Math.Sqrt(250), 4))
+            writeString(frmClient.grdSupport, 6, 11, FormatNumber(2.33 * sumSqrdSiVol / Math.Sqrt(250), 4))
         End If
 
         ' Portfolio Sharpe ratio is (scheme return - rf) / scheme volatility, with N/A whenever
@@ -477,7 +480,7 @@ Partial Module modRTAccountsTrade
             writeString(frmClient.grdSupport, 4, 6, "N/A")
         End If
         ' The benchmark's Sharpe ratio uses its own vol, the square root of bmVariance, and tER.
-        If sumSqrdSiEqVol > 0 Then
+        If bmVariance > 0 Then
             writeString(frmClient.grdSupport, 5, 6, FormatNumber((tER - rf) / Math.Sqrt(bmVariance), 4))
         Else
             writeString(frmClient.grdSupport, 5, 6, "N/A")
