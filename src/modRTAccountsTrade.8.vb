@@ -151,8 +151,12 @@ Partial Module modRTAccountsTrade
                             .set_TextMatrix(iEqFutRow, 1, cEqFut.underlyingAsset)
 
                             ' The underlying's getPrice(13) value is shown as the index value;
-                            ' this lookup expects the underlying to be present in stocks.
-                            iVal = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).getPrice(13)
+                            ' an underlying not present in stocks shows as 0.
+                            If stocks(cEqFut.underlyingAsset) Then
+                                iVal = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).getPrice(13)
+                            Else
+                                iVal = 0
+                            End If
 
                             .set_TextMatrix(iEqFutRow, 2, FormatNumber(iVal, 4))
                             ' Contract size comes from the future's ticker row; zero or less
@@ -346,7 +350,11 @@ Partial Module modRTAccountsTrade
                             .set_TextMatrix(iEqFutRow, 0, cEqFut.secName)
                             .set_TextMatrix(iEqFutRow, 1, cEqFut.underlyingAsset)
 
-                            u_Val = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).getPrice(13)
+                            If stocks(cEqFut.underlyingAsset) Then
+                                u_Val = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).getPrice(13)
+                            Else
+                                u_Val = 0
+                            End If
 
                             .set_TextMatrix(iEqFutRow, 2, FormatNumber(u_Val, 4))
                             contractSize = getContractSize(cEqFut.getTickerRow())
