@@ -140,7 +140,7 @@ Partial Module modRTAccountsTrade
                 ' redraws.
                 If strPrevDetails.ToLower.EndsWith("Covariances and Returns (CAPM)".ToLower) And value2.ToLower.EndsWith("Covariances and Returns (CAPM)".ToLower) Then Exit Sub
                 If strPrevDetails.ToLower.EndsWith("Covariances and Returns".ToLower) And value2.ToLower.EndsWith("Covariances and Returns".ToLower) Then Exit Sub
-                ' The choice is recorded before the grid is rebuilt, so it counts as shown even if
+                ' The choice is recorded before the grid is rebuilt, and is cleared again if
                 ' drawing later fails.
                 strPrevDetails = value2
                 Dim xRow As Integer, xCol As Integer, xRowSel As Integer, xColSel As Integer
@@ -179,6 +179,8 @@ Partial Module modRTAccountsTrade
             End If
 
         Catch e As Exception
+            strPrevDetails = ""
+            frmClient.grdSupport.Redraw = True
             traderMsgBox("Error in analytics.  Please report this to student-support@mail.example.  The error message is: " + e.Message, Drawing.Color.Red)
         End Try
 
