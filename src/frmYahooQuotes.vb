@@ -200,11 +200,10 @@ Public Class frmYahooQuotes
         End If
         Dim idx As Integer
         Dim lMaxTicker As Integer = UBound(mtrxTickers)
-        ' When the upper bound is 3 or less, nothing is copied and the clipboard is left
-        ' unchanged.
-        If lMaxTicker <= 3 Then Exit Sub
+        ' When there is no ticker row, nothing is copied and the clipboard is left unchanged.
+        If lMaxTicker < 2 Then Exit Sub
         Dim strBuffer As StringBuilder = New StringBuilder
-        For idx = 3 To lMaxTicker
+        For idx = 2 To lMaxTicker
             If tickerDisplay(idx) > 0 Then
                 strBuffer = strBuffer.Append(mtrxTickers(idx, 1))       'do not use yahoo with this one, actually it removes the wrong final character when we display yahoo
                 strBuffer = strBuffer.Append(",")                                      'we need to add a comma in the end and use the split command in VB
@@ -334,9 +333,9 @@ Public Class frmYahooQuotes
         End If
         Dim idx As Integer
         Dim lMaxTicker As Integer = UBound(mtrxTickers)
-        If lMaxTicker <= 3 Then Exit Sub
+        If lMaxTicker < 2 Then Exit Sub
         Dim strBuffer As StringBuilder = New StringBuilder
-        For idx = 3 To lMaxTicker
+        For idx = 2 To lMaxTicker
             If boolYahooDisplay(idx) Then
                 strBuffer = strBuffer.Append(mtrxTickers(idx, 13))
                 strBuffer = strBuffer.Append(",")                                      'we need to add a comma in the end and use the split command in VB
@@ -388,9 +387,9 @@ Public Class frmYahooQuotes
         End If
         Dim idx As Integer
         Dim lMaxTicker As Integer = UBound(mtrxTickers)
-        If lMaxTicker <= 3 Then Exit Sub
+        If lMaxTicker < 2 Then Exit Sub
         Dim strBuffer As StringBuilder = New StringBuilder
-        For idx = 3 To lMaxTicker
+        For idx = 2 To lMaxTicker
             If tickerDisplay(idx) > 0 Then
                 strBuffer = strBuffer.Append(mtrxTickers(idx, 13))
                 strBuffer = strBuffer.Append(",")                                      'we need to add a comma in the end and use the split command in VB

@@ -309,9 +309,9 @@ Module modRTClient
             Return strTrueName
         End If
         If strTrueName.EndsWith(caseSUFFIX.ToLower) Then
-            ' The text is removed from the first place the lower-cased suffix occurs, counting
-            ' caseSUFFIX.Length characters.
-            Return strTrueName.Remove(strTrueName.IndexOf(caseSUFFIX.ToLower), caseSUFFIX.Length)
+            ' The last caseSUFFIX.Length characters, where the lower-cased suffix sits, are
+            ' removed.
+            Return strTrueName.Remove(strTrueName.Length - caseSUFFIX.Length)
         Else
             Return strTrueName
         End If
@@ -331,7 +331,7 @@ Module modRTClient
         Try
             ' For compressed messages only the first two separators are located. Everything after
             ' the second one is the compressed payload, which may contain any characters.
-            If strServerMsg.Substring(0, 11) = "compressed_" Then
+            If strServerMsg.StartsWith("compressed_") Then
                 Dim k As Integer = strServerMsg.IndexOf(cX)
                 Dim k2 As Integer = strServerMsg.IndexOf(cX, k + 1)
                 ' s is given four slots: header, packet number, and up to two payload parts.
@@ -378,7 +378,7 @@ Module modRTClient
                         s(2) = strServerMsg.Substring(k2 + 1, k3 - k2 - 1)
                         s(3) = strServerMsg.Substring(k3 + 1)
                         s(3) = s(3).Substring(0, s(3).Length - 1)
-                        traderMsgBox("Decompressing " + s(2).Length.ToString + " bytes of history", Color.Navy)
+                        traderMsgBox("Decompressing " + s(3).Length.ToString + " bytes of history", Color.Navy)
                         s(3) = Decompress(s(3))
                         If s(3) = "" Then
                             traderMsgBox("Error decompressing history; please download in (slower) uncompressed form", Color.Orange)
@@ -1451,6 +1451,7 @@ Module modRTClient
         ReDim boolSecurityDisplayed(nSecRows)
         boolSecurityDisplayed(0) = False
         boolSecurityDisplayed(1) = True
+        nSecurityDisplayed = 0
         Dim cSec As Integer
         Dim i As Integer
         Dim secType As Integer
@@ -1727,7 +1728,7 @@ Module modRTClient
         End If
 
         ' The chart list starts with "Global Value" (item data 0), followed by each displayed
-        ' ticker from row 3 of mtrxTickers. Each item keeps the ticker's row as item data and
+        ' ticker from row 2 of mtrxTickers. Each item keeps the ticker's row as item data and
         ' columns 3 and 2 as descriptor and label.
         frmClient.cmbSecChart.Items.Clear()
         cmbItem = New comboBoxItems()
@@ -1738,7 +1739,7 @@ Module modRTClient
         frmClient.cmbSecChart.Items.Add(cmbItem)
 
         i = UBound(mtrxTickers, 1)
-        For cSec = 3 To i
+        For cSec = 2 To i
             cmbItem = New comboBoxItems()
             cmbItem.strItem = mtrxTickers(cSec, 1)
             cmbItem.itemData = cSec
@@ -2066,6 +2067,7 @@ Module modRTClient
         Do
             fontX = New Font(lbl.Font.FontFamily, maximumFontSize)
             sizeText = objGraphics.MeasureString(strText, fontX, lbl.Width, objStringFormat)
+            fontX.Dispose()
             If sizeText.Height > sizeBox.Height Then
                 maximumFontSize *= 0.99F
             End If
@@ -2073,6 +2075,9 @@ Module modRTClient
         Loop Until sizeText.Height <= sizeBox.Height
         maximumFontSize = 0.99F * maximumFontSize
         lbl.Font = New Font(lbl.Font.FontFamily, maximumFontSize)
+        CType(objBrush, SolidBrush).Dispose()
+        CType(objStringFormat, StringFormat).Dispose()
+        objGraphics.Dispose()
     End Sub
     ''' <summary>
     ''' Shows a status line on frmClient in place of the top browser and the logo, and records the
@@ -2171,7 +2176,7 @@ Module modRTClient
 
         For Each r In grd.Rows
             For i = cStart To cEnd
-                If r.Cells(i).Value.ToString.ToLower.Contains(strFound.ToLower) = True Then
+                If r.Cells(i).Value IsNot Nothing AndAlso r.Cells(i).Value.ToString.ToLower.Contains(strFound.ToLower) = True Then
                     r.Selected = True
                 End If
             Next
@@ -2364,7 +2369,7 @@ Module modRTClient
             frmDisplay.setFont(fnt)
             frmSessionHistory.setFont(fnt)
             frmAnalytics.setFont(fnt)
-            frmPerformance.setFont(fnt)
+            If frmMktValues IsNot Nothing Then frmMktValues.setFont(fnt)
             frmUSHistory.setFont(fnt)
         Catch ex As Exception
             Exit Sub
