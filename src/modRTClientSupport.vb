@@ -28,7 +28,7 @@ Module modRTClientSupport
 	
     ''' <summary>
     ''' Serves as two caps. grabAutoTradesFromExcel cuts the sheet range to this many rows (the
-    ''' header plus 200 trades), and autoTrade stops sending once iAutoTradesSent reaches it. The
+    ''' header plus 200 trades), and autoTrade stops sending once iAutoTradesSent reaches one less. The
     ''' status label reports one less, 200, as the per-session limit.
     ''' </summary>
     Public nMaxAutoTradeRows As Integer = 201 ' maximum number of  auto trades
@@ -473,7 +473,7 @@ Module modRTClientSupport
     ''' <summary>
     ''' Reads columns A to D up to the last row in one Range.Value call. For example,
     ''' iLastSupportRow 25 gives "A1:D25" and a 25-by-4 matrix. A failed read leaves the previous
-    ''' matrix in place.
+    ''' matrix in place and passes the error to the caller.
     ''' </summary>
     Public Sub grabSupportFromExcel()
         ' reads support parameters from Excel
@@ -482,7 +482,7 @@ Module modRTClientSupport
             strSupportRange = "A1:D" & CStr(iLastSupportRow)
             mtrxSupportParam = CType(exlSupportSheet.Range(strSupportRange).Value, Object(,))
         Catch e As Exception
-            ' do nothing
+            Throw
         End Try
     End Sub
 
@@ -557,6 +557,7 @@ Module modRTClientSupport
                 End If
             Next i
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -657,7 +658,7 @@ Module modRTClientSupport
     ''' <summary>
     ''' Runs one pass over the auto sheet. It stops early if auto trading is off, no rows are
     ''' loaded, the session cap is reached or no trades are left; the last two cases also clear
-    ''' boolAutotrade. Otherwise it re-reads the sheet and checks each row not marked "executed": it
+    ''' boolAutotrade. Otherwise it re-reads the sheet and checks each row not marked "executed" or sent: it
     ''' finds the displayed ticker, asks a currency object whether the action is allowed, and
     ''' compares the market quote with the limit. It submits at most one order per row per pass.
     ''' </summary>
@@ -665,9 +666,9 @@ Module modRTClientSupport
         ' check for autotrades here
         If Not boolAutotrade Then Exit Sub
         If iLastAutoTradeRow = 0 Then Exit Sub
-        ' Once iAutoTradesSent reaches 201, this check disables auto trading, and the label shows
+        ' Once iAutoTradesSent reaches 200, this check disables auto trading, and the label shows
         ' 200 as the limit.
-        If iAutoTradesSent >= nMaxAutoTradeRows Then
+        If iAutoTradesSent >= nMaxAutoTradeRows - 1 Then
             boolAutotrade = False
             frmClient.lblAutoTradeStatus.Text = "Maximum auto orders per session limit (" & CStr(nMaxAutoTradeRows - 1) & ") exceeded, auto trade is disabled"
             Exit Sub
@@ -678,15 +679,15 @@ Module modRTClientSupport
             Exit Sub
         End If
         frmClient.lblAutoTradeStatus.Text = "Auto Trade Orders Sent: " & iAutoTradesSent.ToString & _
-                "/" & nMaxAutoTradeRows.ToString
+                "/" & (nMaxAutoTradeRows - 1).ToString
         ' Re-reading on every pass picks up edits made to the sheet, including status cells
         ' changed by hand.
         grabAutoTradesFromExcel()
         Dim nMaxTickers As Integer = UBound(mtrxTickers)
         For iAutoTradeRow As Integer = 2 To iLastAutoTradeRow
             Dim strTradeStatus As String = myToString(mtrxAutoTrade(iAutoTradeRow, 6)).ToLower
-            ' Only the text "executed", in any letter case, makes a row be skipped.
-            If strTradeStatus = "executed" Then Continue For
+            ' The text "executed", in any letter case, or the row's own sent label makes a row be skipped.
+            If strTradeStatus = "executed" OrElse strTradeStatus = CStr(iAutoTradeRow) Then Continue For
             Dim strTicker As String = myToString(mtrxAutoTrade(iAutoTradeRow, 1))
             'makes sure that this title is in the display list and is in the ticker table
             Dim strName, strCurrency, strActionName As String
@@ -741,7 +742,7 @@ Module modRTClientSupport
                     ' serverCultureInfo, so 100 becomes 100.0000 where that culture uses a period.
                     Single.TryParse(CStr(mtrxAutoTrade(iAutoTradeRow, 5)), Qty)
                     ' Checks the cap a second time because the count rises during this pass.
-                    If iAutoTradesSent >= nMaxAutoTradeRows Then Exit Sub
+                    If iAutoTradesSent >= nMaxAutoTradeRows - 1 Then Exit Sub
                     ' The row number doubles as the order label, so the server's later report can
                     ' be mapped back to the row by updateAutoTrade.
                     autoTradeID = iAutoTradeRow
