@@ -201,9 +201,9 @@ Public Class tickDataSet
             nextTick += 1
         Else
 
-            ' Reads the Seconds property of the TimeSpan since the previous stored tick. With
+            ' Reads the total seconds of the TimeSpan since the previous stored tick. With
             ' nSeconds 15, a call 20 seconds later is stored and one 10 seconds later is ignored.
-            If (CInt(tickTime.Subtract((myTimes(nextTick - 1))).Seconds) >= nSeconds) Then
+            If (tickTime.Subtract((myTimes(nextTick - 1))).TotalSeconds >= nSeconds) Then
                 myTimes(nextTick) = tickTime
                 myPrices(nextTick) = myToSingle(strLast)
                 ' Exponential average: with lambda 0.1, a previous average of 100 and a new price
@@ -314,7 +314,9 @@ Public Class tickDataSet
         Dim gBrush As SolidBrush
         Dim rBrush As SolidBrush
 
-        bmp = New System.Drawing.Bitmap(pbox.Width, pbox.Height, pbox.CreateGraphics)
+        Using cg As Graphics = pbox.CreateGraphics
+            bmp = New System.Drawing.Bitmap(pbox.Width, pbox.Height, cg)
+        End Using
         g = Graphics.FromImage(bmp)
 
         g.SmoothingMode = SmoothingMode.HighQuality
@@ -342,12 +344,10 @@ Public Class tickDataSet
 
         Next
 
-        ' For negative values these multipliers move the minimum toward zero and push the maximum
-        ' further down, so the bounds can cross. The check below catches that.
-        tickVals.X *= scaleFactor
-        tickVals.Y *= (1.0F + (1.0F - scaleFactor))
+        tickVals.X -= Abs(tickVals.X) * (1.0F - scaleFactor)
+        tickVals.Y += Abs(tickVals.Y) * (1.0F - scaleFactor)
 
-        ' A flat series, or one whose bounds the scaling crossed, gets a range of 0.1 around the
+        ' A series that is all zero keeps both bounds at 0 and gets a range of 0.1 around the
         ' maximum. This keeps the later divisions by the range away from zero.
         If tickVals.Y <= tickVals.X Then
             tickVals.X = tickVals.Y - 0.05
@@ -458,6 +458,7 @@ Public Class tickDataSet
             g.DrawString(myTimes(i).ToString("HH:mm:ss"), f, fBrush, shifts(i), pbox.Height - bottomBorder + 2, newFormat1)
         Next
 
+        pen1.Dispose()
         pen1 = New Pen(color1)
         pen1.Width = CInt(Me.penWidth)
 
@@ -529,10 +530,29 @@ Public Class tickDataSet
             g.DrawLine(pen1, shifts(i - 1), offSet + factor * myPlotValues(i - 1), shifts(i), offSet + factor * myPlotValues(i))
         Next
 
-        ' The bitmap is handed to the picture box for display, and only the Graphics object is
-        ' disposed here.
+        ' The bitmap is handed to the picture box for display, and the one it replaces is
+        ' disposed along with the drawing objects.
+        Dim oldImage As Image = pbox.Image
         pbox.Image = bmp
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         g.Dispose()
+        f.Dispose()
+        newFormat1.Dispose()
+        pen1.Dispose()
+        redPen.Dispose()
+        bupPen.Dispose()
+        bdPen.Dispose()
+        gPen.Dispose()
+        maDotPen.Dispose()
+        upDotPen.Dispose()
+        downDotPen.Dispose()
+        sPen.Dispose()
+        b1.Dispose()
+        fBrush.Dispose()
+        gBrush.Dispose()
+        rBrush.Dispose()
+        bUpBrush.Dispose()
+        DirectCast(bDownBrush, IDisposable).Dispose()
     End Sub
 
     ''' <summary>
@@ -573,7 +593,9 @@ Public Class tickDataSet
         Dim fBrush As SolidBrush
         Dim gBrush As SolidBrush
 
-        bmp = New System.Drawing.Bitmap(pbox.Width, pbox.Height, pbox.CreateGraphics)
+        Using cg As Graphics = pbox.CreateGraphics
+            bmp = New System.Drawing.Bitmap(pbox.Width, pbox.Height, cg)
+        End Using
         g = Graphics.FromImage(bmp)
 
         g.SmoothingMode = SmoothingMode.HighQuality
@@ -592,8 +614,8 @@ Public Class tickDataSet
 
         Next
 
-        tickVals.X *= scaleFactor
-        tickVals.Y *= (1.0F + (1.0F - scaleFactor))
+        tickVals.X -= Abs(tickVals.X) * (1.0F - scaleFactor)
+        tickVals.Y += Abs(tickVals.Y) * (1.0F - scaleFactor)
 
         ' A CAR series that is still all zero scales to 0 for both bounds, so it lands here and is
         ' drawn on a range of -0.05 to 0.05.
@@ -693,6 +715,7 @@ Public Class tickDataSet
             g.DrawString(myTimes(i).ToString("HH:mm:ss"), f, fBrush, shifts(i), pbox.Height - bottomBorder + 2, newFormat1)
         Next
 
+        pen1.Dispose()
         pen1 = New Pen(color1)
         pen1.Width = CInt(Me.penWidth)
 
@@ -720,7 +743,17 @@ Public Class tickDataSet
             g.DrawLine(pen1, shifts(i - 1), offSet + factor * myPlotValues(i - 1), shifts(i), offSet + factor * myPlotValues(i))
         Next
 
+        Dim oldImage As Image = pbox.Image
         pbox.Image = bmp
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         g.Dispose()
+        f.Dispose()
+        newFormat1.Dispose()
+        pen1.Dispose()
+        gPen.Dispose()
+        sPen.Dispose()
+        b1.Dispose()
+        fBrush.Dispose()
+        gBrush.Dispose()
     End Sub
 End Class
