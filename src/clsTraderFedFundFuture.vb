@@ -47,7 +47,7 @@ Public Class clsTraderFedFundFuture
                     End If
                 End If
             End If
-            finalArray(5) = FormatDateTime(CDate(myToString(mtrxSecurity(secObject.secRow, 10))), DateFormat.ShortDate)
+            finalArray(5) = FormatDateTime(myCDate(myToString(mtrxSecurity(secObject.secRow, 10)), serverCultureInfo), DateFormat.ShortDate)
             ' Column 7 scaled by 100, e.g. 0.045 gives 4.5, then overrideSupport may swap in a
             ' manual stub rate before it is shown and used below.
             myStubRate = myToSingle(mtrxSecurity(secObject.secRow, 7)) * 100
