@@ -281,6 +281,8 @@ Module modGARRERIAFileNames
                         Catch e As WebException
 
                             MsgBox("Unable to download : " & localFile & ".  If the program does not launch, please go to www.productsite.example or www.downloadsite.example", MsgBoxStyle.Information)
+                        Finally
+                            webclient.Dispose()
                         End Try
                     End If
                     If file = exeName Then
