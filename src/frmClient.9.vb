@@ -192,16 +192,18 @@ Partial Public Class frmClient
         Try
             ' Subject, sender and host are fixed, and only the body comes from mMsg. On success
             ' the sent text is echoed to the trader's message area.
-            Dim mymail As New MailMessage(strFromEmail, destmail, strSubject, mMsg)
-            Dim mySmtp As New SmtpClient(strSMTPHost)
+            Using mymail As New MailMessage(strFromEmail, destmail, strSubject, mMsg)
+                Using mySmtp As New SmtpClient(strSMTPHost)
 
 
-            Dim SMTPUserInfo As New System.Net.NetworkCredential("helpdesk@mail.example", "<smtp-password>")
-            mySmtp.UseDefaultCredentials = False
-            mySmtp.Credentials = SMTPUserInfo
-            mySmtp.EnableSsl = True
-            mySmtp.Send(mymail)
-            traderMsgBox("Text to GARRERIA " & mMsg, Color.OrangeRed)
+                    Dim SMTPUserInfo As New System.Net.NetworkCredential("helpdesk@mail.example", "<smtp-password>")
+                    mySmtp.UseDefaultCredentials = False
+                    mySmtp.Credentials = SMTPUserInfo
+                    mySmtp.EnableSsl = True
+                    mySmtp.Send(mymail)
+                    traderMsgBox("Text to GARRERIA " & mMsg, Color.OrangeRed)
+                End Using
+            End Using
 
         Catch oEx As FormatException
             MessageBox.Show(oEx.StackTrace, oEx.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
