@@ -115,7 +115,7 @@ Public Class clsTraderBond
                     cashFlows(1) = cashFlows(1) + faceValue
                 Else
                     For j = 2 To nFlows
-                        dateFlows(j) = DateAdd(DateInterval.Month, 12 / coupFreq, dateFlows(j - 1))
+                        dateFlows(j) = DateAdd(DateInterval.Month, (j - 1) * 12 / coupFreq, dateFlows(1))
                         cashFlows(j) = cashFlows(j - 1)
                         ' Each time adds the actual day gap from the previous date, so uneven
                         ' month lengths carry into the schedule.
