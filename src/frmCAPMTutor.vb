@@ -312,8 +312,10 @@ Public Class frmCAPMTutor
     Private Sub frmCAPMTutor_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing only hides the form, so the stock data, samples and averages are kept for the
         ' next time it is shown.
-        e.Cancel = True
-        Me.Hide()
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
     End Sub
 
     Private Sub frmCAPMTutor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -113,8 +113,10 @@ Public Class frmGARRERIAValuation
     Private Sub frmGARRERIAValuation_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing only hides the form, so the same instance and its state are reused when it is
         ' shown again.
-        e.Cancel = True
-        Me.Hide()
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
     End Sub
 
     Private Sub frmGARRERIAValuation_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize

@@ -94,8 +94,10 @@ Public Class frmLimitOrder
     Private Sub frmLimitOrder_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Cancelling the close keeps this instance alive and only hides it. The grid contents,
         ' chosen mode and field values are still there when the form is shown again.
-        Me.Hide()
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            Me.Hide()
+            e.Cancel = True
+        End If
     End Sub
 
     Private Sub frmLimitOrder_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

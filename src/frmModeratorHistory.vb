@@ -80,8 +80,10 @@ Public Class frmModeratorHistory
     Private Sub frmModeratorHistory_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Cancelling the close keeps this instance and all its fields, so reopening the form shows
         ' the last data without downloading again.
-        Me.Hide()
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            Me.Hide()
+            e.Cancel = True
+        End If
     End Sub
 
     Public Sub setFont(ByVal fnt As Font)

@@ -27,8 +27,10 @@ Public Class frmPerformance
     ''' Cancelling the close keeps the form and its controls alive; the window is only hidden.
     ''' </summary>
     Private Sub frmPerformance_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        Me.Hide()
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            Me.Hide()
+            e.Cancel = True
+        End If
     End Sub
 
     Private Sub frmPerformance_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

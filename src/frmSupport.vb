@@ -134,9 +134,11 @@ Public Class frmSupport
     ''' data; the result is the same as the Close menu item.
     ''' </summary>
     Private Sub frmSupport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        e.Cancel = True
-        Me.Hide()
-        frmClient.Activate()
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+            frmClient.Activate()
+        End If
     End Sub
 
     ''' <summary>

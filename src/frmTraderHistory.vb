@@ -62,8 +62,10 @@ Public Class frmTraderHistory
     Private Sub frmTraderHistory_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Cancelling the close keeps the form and its loaded history, so it can be shown again and
         ' can still receive setHistory while hidden.
-        Me.Hide()
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            Me.Hide()
+            e.Cancel = True
+        End If
     End Sub
 
     Public Sub setFont(ByVal fnt As Font)

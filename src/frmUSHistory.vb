@@ -6,8 +6,10 @@
 Public Class frmUSHistory
 
     Private Sub frmUSHistory_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        Me.Hide()
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            Me.Hide()
+            e.Cancel = True
+        End If
     End Sub
 
     Private Sub frmUSHistory_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

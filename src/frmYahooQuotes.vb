@@ -44,8 +44,10 @@ Public Class frmYahooQuotes
     ''' state and montage flag are still there when it is shown again.
     ''' </summary>
     Private Sub frmYahooQuotes_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Me.Hide()               'we never want to get rid of this window, since a lot of info is there and is expensive to setup
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            Me.Hide()               'we never want to get rid of this window, since a lot of info is there and is expensive to setup
+            e.Cancel = True
+        End If
     End Sub
 
     Private Sub frmYahooQuotes_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
