@@ -97,4 +97,22 @@ Public Class CalculatorTests
         Assert.Equal(0.9605, num(f, "lblImpStorage"), 4)
     End Sub
 
+    <Fact>
+    Public Sub TreasuryNoteCouponDaysAndAccrual()
+        ' Coupons every six months back from a maturity on 31 August: the last one is 31 August
+        ' 2025, 137 days before 15 January 2026, and the next 28 February 2026, 44 days after.
+        serverCultureInfo = Globalization.CultureInfo.InvariantCulture
+        Dim f As New frmTCalc
+        ctl(f, "dateNow").Text = "01/15/2026" : ctl(f, "dateFut").Text = "08/31/2030"
+        GetType(frmTCalc).GetMethod("btnTBDates_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {Nothing, EventArgs.Empty})
+        Assert.Equal("137", ctl(f, "tnDaysLast").Text)
+        Assert.Equal("44", ctl(f, "tnDaysNext").Text)
+        ' Without days around the coupon there is no accrual period; the note is not priced.
+        ctl(f, "tnDaysLast").Text = "" : ctl(f, "tnDaysNext").Text = ""
+        ctl(f, "lblTNPrice").Text = ""
+        GetType(frmTCalc).GetMethod("btnTNCalc_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {Nothing, EventArgs.Empty})
+        Assert.Equal("", ctl(f, "lblTNPrice").Text)
+        Assert.Contains("days since last", ctl(f, "lblStatus").Text)
+    End Sub
+
 End Class

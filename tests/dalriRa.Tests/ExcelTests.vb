@@ -98,6 +98,9 @@ Public Class ExcelTests
         Assert.Equal(1, iAutoTradesSent)
         Assert.EndsWith(",2", File.ReadAllLines(strFile)(1))
         Assert.EndsWith(",", File.ReadAllLines(strFile)(2))
+        ' A pass before the confirmation does not send the row again.
+        autoTrade()
+        Assert.Equal(1, iAutoTradesSent)
         ' The confirmation carries the row number back; the row is then skipped.
         updateAutoTrade("2")
         Assert.EndsWith(",executed", File.ReadAllLines(strFile)(1))

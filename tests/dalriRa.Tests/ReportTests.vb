@@ -65,6 +65,32 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub ProfitAndLossOfAllSecuritiesShowsTheCumulativeRealizedAmount()
+        login("trader1", "pass1")
+        Dim usd As clsTraderCurrency = CType(currencies.item("USD"), clsTraderCurrency)
+        For Each t As String() In {({"cashbuy", "100", "100"}), ({"cashsell", "50", "50"}), ({"cashsell", "50", "0"})}
+            sendMessageToServer(t(0), "IBM" & FS & t(0) & FS & t(1) & FS & "manual")
+            pump(Function() usd.getQty("IBM") = CSng(t(2)))
+        Next
+        Dim f As frmTraderHistory = Global.dalriRa.My.MyProject.Forms.frmTraderHistory
+        ' The window may still hold a history of an earlier test's server; this session asks anew.
+        f.boolHaveHistory = False
+        fc.TradingHistoryAndReportsToolStripMenuItem.PerformClick()
+        pump(Function() f.boolHaveHistory)
+        ' The report of IBM alone ends with the cumulative realized P/L of both sales.
+        f.cmbReport.SelectedIndex = 4
+        f.cmbSecurity.SelectedItem = f.cmbSecurity.Items.Cast(Of Object).First(Function(i) i.ToString = "IBM")
+        f.btnReport.PerformClick()
+        Dim last As DataGridViewRow = f.grdHistory.Rows.Cast(Of DataGridViewRow).Last(Function(r) CStr(r.Cells("Action").Value) = "cashsell")
+        Dim strCumulative As String = CStr(last.Cells("Cumulative P/L").Value)
+        Assert.NotEqual(strCumulative, CStr(last.Cells("Realized P/L").Value))
+        f.cmbReport.SelectedIndex = 3
+        f.btnReport.PerformClick()
+        Dim ibm As DataGridViewRow = f.grdHistory.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Security").Value) = "IBM")
+        Assert.Equal(strCumulative, CStr(ibm.Cells("Realized P/L").Value))
+    End Sub
+
+    <Fact>
     Public Sub PerformanceOfTradersOnlyOrOfEveryone()
         login("trader2", "pass2")
         fc.TradersOnlyToolStripMenuItem.PerformClick()

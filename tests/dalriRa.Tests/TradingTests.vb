@@ -11,6 +11,9 @@ Public Class TradingTests
         Assert.True(boolInitialized)
         Assert.True(boolTradeAllowed)
         Assert.Equal(1000000.0F, CType(currencies.item("USD"), clsTraderCurrency).getQty())
+        ' The chart list offers every displayed ticker, the one in the first ticker row included.
+        Dim f As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
+        Assert.Contains("EURUSD", f.cmbSecChart.Items.Cast(Of comboBoxItems).Select(Function(i) i.strItem))
     End Sub
 
     <Fact>
@@ -43,6 +46,19 @@ Public Class TradingTests
         Assert.Equal("News", f.dgvSupport(1, 1).Value)
         Assert.Equal("http://127.0.0.1:8080/support/company.news.htm?s=IBM", f.dgvSupport(1, 1).Tag)
         Assert.Equal(2, f.tvWebSupport.Nodes.Count)
+    End Sub
+
+    <Fact>
+    Public Sub TradingHistoryWithoutRowsShowsAnEmptyReport()
+        login("trader2", "pass2")
+        ' Before the first case day ends, the history the stand-in sends a new trader has no rows.
+        Dim f As frmTraderHistory = Global.dalriRa.My.MyProject.Forms.frmTraderHistory
+        f.Show()
+        f.setHistory("<NewDataSet></NewDataSet>")
+        Assert.True(f.boolHaveHistory)
+        Assert.Equal(0, f.grdHistory.RowCount)
+        ' Later tests ask their own server for a history.
+        f.deleteHistory()
     End Sub
 
     <Fact>
