@@ -413,10 +413,10 @@ Public Class clsTraderEquityFutureBase
         Dim mySLast As Single
         Dim myULLast As Single
         Dim myFwd As Single
-        Dim myDiscFactor As Single
+        Dim myImpliedUL As Single
         Dim myAnnualizedRet As Single
-        Dim myImpliedDiv As Single
-        Dim myRiskFreeUsed As Single
+        Dim myImpliedRiskFree As Single
+        Dim myImpliedDivYld As Single
 
         '0 SecurityName
         '1 Convention
@@ -426,9 +426,9 @@ Public Class clsTraderEquityFutureBase
         '5 Risk free rate
         '6 Dividend Yield
         '7 Forward
-        '8 Discount Factor
-        '9 Implied Dividend Yield
-        '10 Implied Risk Free Rate
+        '8 Implied Underlying
+        '9 Implied Risk Free Rate
+        '10 Implied Dividend Yield
         '11 Expiration Date
         aryReturn(0) = myName
         ' For an unknown security, only the name slot is filled.
@@ -496,28 +496,28 @@ Public Class clsTraderEquityFutureBase
         Select Case strMD
             Case "Actual/360"
                 myFwd = myULLast * (1 + ((myRiskFree - myDivYld) * daysToExp / 360))
-                myDiscFactor = mySLast / (1 + ((myRiskFree - myDivYld) * daysToExp / 360))
+                myImpliedUL = mySLast / (1 + ((myRiskFree - myDivYld) * daysToExp / 360))
                 ' The guard avoids dividing by a zero price or zero days. For example, a last of
                 ' 101, an underlying of 100 and 90 days give (1.01-1)*(360/90) = 0.04.
                 If myULLast > 0 And daysToExp > 0 Then
                     myAnnualizedRet = ((mySLast / myULLast) - 1) * (360 / daysToExp)
-                    myImpliedDiv = myAnnualizedRet + myDivYld
-                    myRiskFreeUsed = myRiskFree - myAnnualizedRet
+                    myImpliedRiskFree = myAnnualizedRet + myDivYld
+                    myImpliedDivYld = myRiskFree - myAnnualizedRet
                 End If
             Case "Actual/365"
                 myFwd = myULLast * (1 + ((myRiskFree - myDivYld) * daysToExp / 365))
-                myDiscFactor = mySLast / (1 + ((myRiskFree - myDivYld) * daysToExp / 365))
+                myImpliedUL = mySLast / (1 + ((myRiskFree - myDivYld) * daysToExp / 365))
                 If myULLast > 0 And daysToExp > 0 Then
                     myAnnualizedRet = ((mySLast / myULLast) - 1) * (365 / daysToExp)
-                    myImpliedDiv = myAnnualizedRet + myDivYld
-                    myRiskFreeUsed = myRiskFree - myAnnualizedRet
+                    myImpliedRiskFree = myAnnualizedRet + myDivYld
+                    myImpliedDivYld = myRiskFree - myAnnualizedRet
                 End If
             Case "Daily"
                 ' When the per-period growth is not positive, the fractional power is skipped, so
-                ' the forward and discount factor stay 0.
+                ' the forward and implied underlying stay 0.
                 If 1 + ((myRiskFree - myDivYld) / 365) > 0 Then
                     myFwd = myULLast * ((1 + ((myRiskFree - myDivYld) / 365)) ^ daysToExp)
-                    myDiscFactor = mySLast / ((1 + ((myRiskFree - myDivYld) / 365)) ^ daysToExp)
+                    myImpliedUL = mySLast / ((1 + ((myRiskFree - myDivYld) / 365)) ^ daysToExp)
                 End If
                 If mySLast > 0 And myULLast > 0 And daysToExp > 0 Then
                     ' The ratio is de-compounded per day, then scaled to a year. For example, a
@@ -525,49 +525,49 @@ Public Class clsTraderEquityFutureBase
                     myAnnualizedRet = mySLast / myULLast
                     myAnnualizedRet = myAnnualizedRet ^ (1 / daysToExp)
                     myAnnualizedRet = (myAnnualizedRet - 1) * 365
-                    myImpliedDiv = myAnnualizedRet + myDivYld
-                    myRiskFreeUsed = myRiskFree - myAnnualizedRet
+                    myImpliedRiskFree = myAnnualizedRet + myDivYld
+                    myImpliedDivYld = myRiskFree - myAnnualizedRet
                 End If
             Case "Weekly"
                 If 1 + ((myRiskFree - myDivYld) / 52) > 0 Then
                     myFwd = myULLast * ((1 + ((myRiskFree - myDivYld) / 52)) ^ (daysToExp / 7))
-                    myDiscFactor = mySLast / ((1 + ((myRiskFree - myDivYld) / 52)) ^ (daysToExp / 7))
+                    myImpliedUL = mySLast / ((1 + ((myRiskFree - myDivYld) / 52)) ^ (daysToExp / 7))
                 End If
                 If mySLast > 0 And myULLast > 0 And daysToExp > 0 Then
                     myAnnualizedRet = mySLast / myULLast
                     myAnnualizedRet = myAnnualizedRet ^ (7 / daysToExp)
                     myAnnualizedRet = (myAnnualizedRet - 1) * 52
-                    myImpliedDiv = myAnnualizedRet + myDivYld
-                    myRiskFreeUsed = myRiskFree - myAnnualizedRet
+                    myImpliedRiskFree = myAnnualizedRet + myDivYld
+                    myImpliedDivYld = myRiskFree - myAnnualizedRet
                 End If
             Case "Monthly"
                 If 1 + ((myRiskFree - myDivYld) / 12) > 0 Then
                     myFwd = myULLast * ((1 + ((myRiskFree - myDivYld) / 12)) ^ (daysToExp / 30.41667))
-                    myDiscFactor = mySLast / ((1 + ((myRiskFree - myDivYld) / 12)) ^ (daysToExp / 30.41667))
+                    myImpliedUL = mySLast / ((1 + ((myRiskFree - myDivYld) / 12)) ^ (daysToExp / 30.41667))
                 End If
                 If mySLast > 0 And myULLast > 0 And daysToExp > 0 Then
                     myAnnualizedRet = mySLast / myULLast
                     myAnnualizedRet = myAnnualizedRet ^ (30.41667 / daysToExp)
                     myAnnualizedRet = (myAnnualizedRet - 1) * 12
-                    myImpliedDiv = myAnnualizedRet + myDivYld
-                    myRiskFreeUsed = myRiskFree - myAnnualizedRet
+                    myImpliedRiskFree = myAnnualizedRet + myDivYld
+                    myImpliedDivYld = myRiskFree - myAnnualizedRet
                 End If
             Case "Quarterly"
                 If 1 + ((myRiskFree - myDivYld) / 4) > 0 Then
                     myFwd = myULLast * ((1 + ((myRiskFree - myDivYld) / 4)) ^ (daysToExp / 91.25))
-                    myDiscFactor = mySLast / ((1 + ((myRiskFree - myDivYld) / 4)) ^ (daysToExp / 91.25))
+                    myImpliedUL = mySLast / ((1 + ((myRiskFree - myDivYld) / 4)) ^ (daysToExp / 91.25))
                 End If
                 If mySLast > 0 And myULLast > 0 And daysToExp > 0 Then
                     myAnnualizedRet = mySLast / myULLast
                     myAnnualizedRet = myAnnualizedRet ^ (91.25 / daysToExp)
                     myAnnualizedRet = (myAnnualizedRet - 1) * 4
-                    myImpliedDiv = myAnnualizedRet + myDivYld
-                    myRiskFreeUsed = myRiskFree - myAnnualizedRet
+                    myImpliedRiskFree = myAnnualizedRet + myDivYld
+                    myImpliedDivYld = myRiskFree - myAnnualizedRet
                 End If
             Case "Annual"
                 If 1 + ((myRiskFree - myDivYld)) > 0 Then
                     myFwd = myULLast * ((1 + ((myRiskFree - myDivYld))) ^ (daysToExp / 365))
-                    myDiscFactor = mySLast / ((1 + ((myRiskFree - myDivYld))) ^ (daysToExp / 365))
+                    myImpliedUL = mySLast / ((1 + ((myRiskFree - myDivYld))) ^ (daysToExp / 365))
                 End If
                 If mySLast > 0 And myULLast > 0 And daysToExp > 0 Then
                     myAnnualizedRet = mySLast / myULLast
@@ -575,25 +575,25 @@ Public Class clsTraderEquityFutureBase
                     ' Annual compounding needs no rescaling after subtracting 1: a ratio of 1.01
                     ' over 365 days gives exactly 0.01.
                     myAnnualizedRet = myAnnualizedRet - 1
-                    myImpliedDiv = myAnnualizedRet + myDivYld
-                    myRiskFreeUsed = myRiskFree - myAnnualizedRet
+                    myImpliedRiskFree = myAnnualizedRet + myDivYld
+                    myImpliedDivYld = myRiskFree - myAnnualizedRet
                 End If
             Case "Continuous"
                 myFwd = myULLast * System.Math.Exp((myRiskFree - myDivYld) * daysToExp / 365)
-                myDiscFactor = mySLast / Math.Exp((myRiskFree - myDivYld) * daysToExp / 365)
+                myImpliedUL = mySLast / Math.Exp((myRiskFree - myDivYld) * daysToExp / 365)
                 If mySLast > 0 And myULLast > 0 And daysToExp > 0 Then
                     ' Continuous uses the log of the ratio: ln(1.01)*365/365 is about 0.00995.
                     myAnnualizedRet = Math.Log((mySLast) / myULLast) * (365 / daysToExp)
-                    myImpliedDiv = myAnnualizedRet + myDivYld
-                    myRiskFreeUsed = myRiskFree - myAnnualizedRet
+                    myImpliedRiskFree = myAnnualizedRet + myDivYld
+                    myImpliedDivYld = myRiskFree - myAnnualizedRet
                 End If
         End Select
         ' Four decimals, negatives in parentheses, no grouping.
         aryReturn(7) = FormatNumber(myFwd, NumDigitsAfterDecimal:=4, UseParensForNegativeNumbers:=TriState.True, GroupDigits:=TriState.False, IncludeLeadingDigit:=TriState.True)
-        aryReturn(8) = FormatNumber(myDiscFactor, NumDigitsAfterDecimal:=4, UseParensForNegativeNumbers:=TriState.True, GroupDigits:=TriState.False, IncludeLeadingDigit:=TriState.True)
+        aryReturn(8) = FormatNumber(myImpliedUL, NumDigitsAfterDecimal:=4, UseParensForNegativeNumbers:=TriState.True, GroupDigits:=TriState.False, IncludeLeadingDigit:=TriState.True)
         ' Rates are shown as percentages by multiplying by 100.
-        aryReturn(9) = FormatNumber(myImpliedDiv * 100, NumDigitsAfterDecimal:=4, UseParensForNegativeNumbers:=TriState.True, GroupDigits:=TriState.False, IncludeLeadingDigit:=TriState.True) & "%"
-        aryReturn(10) = FormatNumber(myRiskFreeUsed * 100, NumDigitsAfterDecimal:=4, UseParensForNegativeNumbers:=TriState.True, GroupDigits:=TriState.False, IncludeLeadingDigit:=TriState.True) & "%"
+        aryReturn(9) = FormatNumber(myImpliedRiskFree * 100, NumDigitsAfterDecimal:=4, UseParensForNegativeNumbers:=TriState.True, GroupDigits:=TriState.False, IncludeLeadingDigit:=TriState.True) & "%"
+        aryReturn(10) = FormatNumber(myImpliedDivYld * 100, NumDigitsAfterDecimal:=4, UseParensForNegativeNumbers:=TriState.True, GroupDigits:=TriState.False, IncludeLeadingDigit:=TriState.True) & "%"
         showAnalytics = aryReturn
 
     End Function
