@@ -500,7 +500,7 @@ Public Class clsGARRERIAExcel
             intEx = 0
         Catch ex As Exception
             If boolReportError Then
-                'See Case 648.  RPC_E_CALL_REJECTED probably occurs in the first three errors
+                'RPC_E_CALL_REJECTED probably occurs in the first three errors
                 ' and should be ignored.  A report is sent after the 3rd occurrence
                 If (Not ex.Message.Contains("RPC_E_CALL_REJECTED")) And (Not ex.Message.Contains("RPC_E_SYS_CALL_FAILED")) Then
                     sendErrorReport("RT Server Report" & strIPAddress, "Excel error on server", "Error Message: " & ex.Message)

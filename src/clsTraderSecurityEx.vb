@@ -456,7 +456,6 @@ Public Class clsTraderCommodityFuture
                 strSecKeyName = "hnone"
 #End If
 
-                '***** TICKET 689 *****
                 Dim iUnderLastRow As Integer
                 ' The underlying is chosen in this order: the key from column 7 if registered,
                 ' then shortestMaturity if it is non-empty, otherwise exit. Either source must
@@ -481,7 +480,6 @@ Public Class clsTraderCommodityFuture
                 ' Row 0 and an empty name are passed to the inherited getUnderlyingPrice, which
                 ' this class does not override.
                 Dim fUnderlyingPrice As Single = getUnderlyingPrice(iUnderLastRow, colLast, 0, "")
-                '********************************************
 
                 sAnalytics(3) = showLast(FormatNumber(fUnderlyingPrice, 2, TriState.True, TriState.False, TriState.True))
                 ' Rates come from columns 10, 11 and 14 of the security row before overrideSupport
