@@ -655,15 +655,15 @@ Public Class clsTraderCurrency
             If .Cols < iCol + 1 Then .Cols = iCol + 1
             If .Rows < 10 Then .Rows = 10
             .set_TextMatrix(0, iCol, myName)
-            .set_TextMatrix(1, iCol, "Cash Position")
-            .set_TextMatrix(2, iCol, "Cash Borrowed")
-            .set_TextMatrix(3, iCol, "Credit Remaining")
-            .set_TextMatrix(6, iCol, "Buy VWAP")
-            .set_TextMatrix(7, iCol, "Sell VWAP")
-            .set_TextMatrix(8, iCol, "Buy Volume")
-            .set_TextMatrix(9, iCol, "Sell Volume")
-            .set_TextMatrix(4, iCol, "Borrowing Rate")
-            .set_TextMatrix(5, iCol, "Lending Rate")
+            .set_TextMatrix(cGridCashPosition, iCol, "Cash Position")
+            .set_TextMatrix(cGridCashBorrowed, iCol, "Cash Borrowed")
+            .set_TextMatrix(cGridCreditLeft, iCol, "Credit Remaining")
+            .set_TextMatrix(cGridBuyVWAP, iCol, "Buy VWAP")
+            .set_TextMatrix(cGridSellVWAP, iCol, "Sell VWAP")
+            .set_TextMatrix(cGridBuyVolume, iCol, "Buy Volume")
+            .set_TextMatrix(cGridSellVolume, iCol, "Sell Volume")
+            .set_TextMatrix(cGridBorrRate, iCol, "Borrowing Rate")
+            .set_TextMatrix(cGridLendRate, iCol, "Lending Rate")
             ' Setting Col and then each Row selects one cell at a time, because CellBackColor
             ' applies to the current cell only.
             .Col = iCol
@@ -718,20 +718,20 @@ Public Class clsTraderCurrency
             If .Cols < iCol + 1 Then .Cols = iCol + 1
             If .Rows < 10 Then .Rows = 10
             .set_TextMatrix(0, iCol, myName)
-            .set_TextMatrix(1, iCol, FormatNumber(myCashPosition, 2))
-            .set_TextMatrix(2, iCol, FormatNumber(myCashBorrowed, 2))
-            .set_TextMatrix(3, iCol, FormatNumber(myCreditLeft, 2))
-            .set_TextMatrix(6, iCol, FormatNumber(myBuyVWAP, 5))
-            .set_TextMatrix(7, iCol, FormatNumber(mySellVWAP, 5))
-            .set_TextMatrix(8, iCol, FormatNumber(myBuyVolume, 2))
-            .set_TextMatrix(9, iCol, FormatNumber(mySellVolume, 2))
+            .set_TextMatrix(cGridCashPosition, iCol, FormatNumber(myCashPosition, 2))
+            .set_TextMatrix(cGridCashBorrowed, iCol, FormatNumber(myCashBorrowed, 2))
+            .set_TextMatrix(cGridCreditLeft, iCol, FormatNumber(myCreditLeft, 2))
+            .set_TextMatrix(cGridBuyVWAP, iCol, FormatNumber(myBuyVWAP, 5))
+            .set_TextMatrix(cGridSellVWAP, iCol, FormatNumber(mySellVWAP, 5))
+            .set_TextMatrix(cGridBuyVolume, iCol, FormatNumber(myBuyVolume, 2))
+            .set_TextMatrix(cGridSellVolume, iCol, FormatNumber(mySellVolume, 2))
             ' The borrowing and lending rates come from columns 6 and 7 of the security row
             ' and are stored as fractions. They are shown as percentages with 4 decimals, so
             ' 0.0525 becomes "5.2500%" and negatives are shown in parentheses.
             Dim fVal As Single = myToSingle(mtrxSecurity(tickerRow, 6))
-            .set_TextMatrix(4, iCol, FormatNumber(fVal * 100, 4, TriState.True, TriState.True, TriState.True) & "%")
+            .set_TextMatrix(cGridBorrRate, iCol, FormatNumber(fVal * 100, 4, TriState.True, TriState.True, TriState.True) & "%")
             fVal = myToSingle(mtrxSecurity(tickerRow, 7))
-            .set_TextMatrix(5, iCol, FormatNumber(fVal * 100, 4, TriState.True, TriState.True, TriState.True) & "%")
+            .set_TextMatrix(cGridLendRate, iCol, FormatNumber(fVal * 100, 4, TriState.True, TriState.True, TriState.True) & "%")
         End With
         Return myCashBorrowed
     End Function
@@ -749,15 +749,15 @@ Public Class clsTraderCurrency
             .Cols = 2
             .FixedRows = 0
             .Rows = 10
-            .set_TextMatrix(1, 0, "Cash Position")
-            .set_TextMatrix(2, 0, "Cash Borrowed")
-            .set_TextMatrix(3, 0, "Credit Remaining")
-            .set_TextMatrix(6, 0, "Buy VWAP")
-            .set_TextMatrix(7, 0, "Sell VWAP")
-            .set_TextMatrix(8, 0, "Buy Volume")
-            .set_TextMatrix(9, 0, "Sell Volume")
-            .set_TextMatrix(4, 0, "Borrowing Rate")
-            .set_TextMatrix(5, 0, "Lending Rate")
+            .set_TextMatrix(cGridCashPosition, 0, "Cash Position")
+            .set_TextMatrix(cGridCashBorrowed, 0, "Cash Borrowed")
+            .set_TextMatrix(cGridCreditLeft, 0, "Credit Remaining")
+            .set_TextMatrix(cGridBuyVWAP, 0, "Buy VWAP")
+            .set_TextMatrix(cGridSellVWAP, 0, "Sell VWAP")
+            .set_TextMatrix(cGridBuyVolume, 0, "Buy Volume")
+            .set_TextMatrix(cGridSellVolume, 0, "Sell Volume")
+            .set_TextMatrix(cGridBorrRate, 0, "Borrowing Rate")
+            .set_TextMatrix(cGridLendRate, 0, "Lending Rate")
             .Col = 0
             For Row = 0 To .Rows - 1
                 .Row = Row
@@ -766,19 +766,19 @@ Public Class clsTraderCurrency
                 .CellBackColor = getPieColor(cTypeCurrency)
             Next
             .set_TextMatrix(0, 1, myName)
-            .set_TextMatrix(1, 1, FormatNumber(myCashPosition, 2))
-            .set_TextMatrix(2, 1, FormatNumber(myCashBorrowed, 2))
-            .set_TextMatrix(3, 1, FormatNumber(myCreditLeft, 2))
-            .set_TextMatrix(6, 1, FormatNumber(myBuyVWAP, 5))
-            .set_TextMatrix(7, 1, FormatNumber(mySellVWAP, 5))
-            .set_TextMatrix(8, 1, FormatNumber(myBuyVolume, 2))
-            .set_TextMatrix(9, 1, FormatNumber(mySellVolume, 2))
+            .set_TextMatrix(cGridCashPosition, 1, FormatNumber(myCashPosition, 2))
+            .set_TextMatrix(cGridCashBorrowed, 1, FormatNumber(myCashBorrowed, 2))
+            .set_TextMatrix(cGridCreditLeft, 1, FormatNumber(myCreditLeft, 2))
+            .set_TextMatrix(cGridBuyVWAP, 1, FormatNumber(myBuyVWAP, 5))
+            .set_TextMatrix(cGridSellVWAP, 1, FormatNumber(mySellVWAP, 5))
+            .set_TextMatrix(cGridBuyVolume, 1, FormatNumber(myBuyVolume, 2))
+            .set_TextMatrix(cGridSellVolume, 1, FormatNumber(mySellVolume, 2))
             ' Rates come from secRow, the security row of the selected name. Column 3 of
             ' mtrxTickers, by contrast, is read through tickerRow.
             Dim fVal As Single = myToSingle(mtrxSecurity(secRow, 6))
-            .set_TextMatrix(4, 1, FormatNumber(fVal * 100, 4, TriState.True, TriState.True, TriState.True) & "%")
+            .set_TextMatrix(cGridBorrRate, 1, FormatNumber(fVal * 100, 4, TriState.True, TriState.True, TriState.True) & "%")
             fVal = myToSingle(mtrxSecurity(secRow, 7))
-            .set_TextMatrix(5, 1, FormatNumber(fVal * 100, 4, TriState.True, TriState.True, TriState.True) & "%")
+            .set_TextMatrix(cGridLendRate, 1, FormatNumber(fVal * 100, 4, TriState.True, TriState.True, TriState.True) & "%")
         End With
         ' Determine which other currencies can be traded
         Dim mktCode As String = mtrxTickers(tickerRow, 3)

@@ -6,8 +6,7 @@ Public Class clsTraderEquityFuture
 	Inherits clsTraderEquityFutureBase
 
     ''' <summary>
-    ''' Row indexes of the trade-window grid. Rows 1 to 9 are written below with literal numbers, so
-    ''' changing these constants does not move those rows.
+    ''' Row indexes of the trade-window grid.
     ''' </summary>
     Private Const cGridMktValue = 1
     Private Const cGridQtyPosition = 2
@@ -76,15 +75,15 @@ Public Class clsTraderEquityFuture
             .FixedRows = 0
             .Rows = 15
             .set_TextMatrix(0, 1, myName)
-            .set_TextMatrix(1, 0, "Position Value")
-            .set_TextMatrix(2, 0, "Position")
-            .set_TextMatrix(3, 0, "Futures Obligation")
-            .set_TextMatrix(4, 0, "Margin Deposit")
-            .set_TextMatrix(5, 0, "Percentage")
-            .set_TextMatrix(6, 0, "Gain/Loss")
-            .set_TextMatrix(7, 0, "Init. Margin Posted")
-            .set_TextMatrix(8, 0, "Margin Calls")
-            .set_TextMatrix(9, 0, "Buy VWAP")
+            .set_TextMatrix(cGridMktValue, 0, "Position Value")
+            .set_TextMatrix(cGridQtyPosition, 0, "Position")
+            .set_TextMatrix(cGridFutObligation, 0, "Futures Obligation")
+            .set_TextMatrix(cGridMarginDeposit, 0, "Margin Deposit")
+            .set_TextMatrix(cGridMarginPct, 0, "Percentage")
+            .set_TextMatrix(cGridGainLoss, 0, "Gain/Loss")
+            .set_TextMatrix(cGridInitMargin, 0, "Init. Margin Posted")
+            .set_TextMatrix(cGridMarginCalls, 0, "Margin Calls")
+            .set_TextMatrix(cGridBuyVWAP, 0, "Buy VWAP")
             .set_TextMatrix(cGridSellVWAP, 0, "Sell VWAP")
             .set_TextMatrix(cGridBuyVolume, 0, "Buy Volume")
             .set_TextMatrix(cGridSellVolume, 0, "Sell Volume")
@@ -95,10 +94,10 @@ Public Class clsTraderEquityFuture
             For ndx = 0 To .Rows - 1
                 .Row = ndx : .CellBackColor = secColor
             Next
-            .set_TextMatrix(1, 1, FormatNumber(getPositionValue, 2))
-            .set_TextMatrix(2, 1, FormatNumber(myQtyPosition, 0))
-            .set_TextMatrix(3, 1, FormatNumber(myFutObligation, 2))
-            .set_TextMatrix(4, 1, FormatNumber(myMarginDeposit, 2))
+            .set_TextMatrix(cGridMktValue, 1, FormatNumber(getPositionValue, 2))
+            .set_TextMatrix(cGridQtyPosition, 1, FormatNumber(myQtyPosition, 0))
+            .set_TextMatrix(cGridFutObligation, 1, FormatNumber(myFutObligation, 2))
+            .set_TextMatrix(cGridMarginDeposit, 1, FormatNumber(myMarginDeposit, 2))
             ' A zero obligation shows 0 instead of dividing by zero. For example, a deposit of
             ' 5,000 against an obligation of -50,000 gives 0.1, shown as 10.00.
             If myFutObligation <> 0 Then
@@ -106,11 +105,11 @@ Public Class clsTraderEquityFuture
             Else
                 marginPct = 0
             End If
-            .set_TextMatrix(5, 1, FormatNumber(marginPct * 100, 2))
-            .set_TextMatrix(6, 1, FormatNumber(myGainLoss, 2))
-            .set_TextMatrix(7, 1, FormatNumber(myInitMargin, 2))
-            .set_TextMatrix(8, 1, FormatNumber(myMarginCalls, 2))
-            .set_TextMatrix(9, 1, FormatNumber(myBuyVWAP, 2))
+            .set_TextMatrix(cGridMarginPct, 1, FormatNumber(marginPct * 100, 2))
+            .set_TextMatrix(cGridGainLoss, 1, FormatNumber(myGainLoss, 2))
+            .set_TextMatrix(cGridInitMargin, 1, FormatNumber(myInitMargin, 2))
+            .set_TextMatrix(cGridMarginCalls, 1, FormatNumber(myMarginCalls, 2))
+            .set_TextMatrix(cGridBuyVWAP, 1, FormatNumber(myBuyVWAP, 2))
             .set_TextMatrix(cGridSellVWAP, 1, FormatNumber(mySellVWAP, 2))
             .set_TextMatrix(cGridBuyVolume, 1, FormatNumber(myBuyVolume, 2))
             .set_TextMatrix(cGridSellVolume, 1, FormatNumber(mySellVolume, 2))

@@ -7,9 +7,7 @@ Public Class clsTraderStock
     Inherits clsTraderStockBase
 
     ''' <summary>
-    ''' Row indexes in the two-column trade grid built by setTradeWindow. Rows 1 to 9 are also
-    ''' written there with bare literals that equal these values, so renumbering a constant means
-    ''' changing those literals too.
+    ''' Row indexes in the two-column trade grid built by setTradeWindow.
     ''' </summary>
     Private Const cGridMktValue As Integer = 1
     Private Const cGridCashQty As Integer = 2
@@ -545,15 +543,15 @@ Public Class clsTraderStock
                 ' the stock name in column 1.
                 .Rows = 22
                 .set_TextMatrix(0, 1, Me.myName)
-                .set_TextMatrix(1, 0, "Position Value")
-                .set_TextMatrix(2, 0, "Cash Purchases")
-                .set_TextMatrix(3, 0, "Market Value")
-                .set_TextMatrix(4, 0, "Margin Purchases")
-                .set_TextMatrix(5, 0, " Market Value")
-                .set_TextMatrix(6, 0, " Loan")
-                .set_TextMatrix(7, 0, " Deposit")
-                .set_TextMatrix(8, 0, " Equity")
-                .set_TextMatrix(9, 0, " Percentage")
+                .set_TextMatrix(cGridMktValue, 0, "Position Value")
+                .set_TextMatrix(cGridCashQty, 0, "Cash Purchases")
+                .set_TextMatrix(cGridCashMktVal, 0, "Market Value")
+                .set_TextMatrix(cGridMarginQty, 0, "Margin Purchases")
+                .set_TextMatrix(cGridMarginMktVal, 0, " Market Value")
+                .set_TextMatrix(cGridMarginLoan, 0, " Loan")
+                .set_TextMatrix(cGridMarginDeposit, 0, " Deposit")
+                .set_TextMatrix(cGridMarginEquity, 0, " Equity")
+                .set_TextMatrix(cGridMarginPct, 0, " Percentage")
                 .set_TextMatrix(cGridShortQty, 0, "Short Sales")
                 .set_TextMatrix(cGridShortQtyMktVal, 0, " Market Value")
                 .set_TextMatrix(cGridCashShortSales, 0, " Cash Held")
@@ -574,15 +572,15 @@ Public Class clsTraderStock
                     .Row = i
                     .CellBackColor = secColor
                 Next
-                .set_TextMatrix(1, 1, FormatNumber(Me.getPositionValue, 2))
-                .set_TextMatrix(2, 1, FormatNumber(Me.myCashQty, 0))
-                .set_TextMatrix(3, 1, FormatNumber(Me.mktValueCash, 2))
-                .set_TextMatrix(4, 1, FormatNumber(Me.myMarginQty, 0))
-                .set_TextMatrix(5, 1, FormatNumber(Me.mktValueMargin, 2))
-                .set_TextMatrix(6, 1, FormatNumber(Me.myMarginLoan, 2))
-                .set_TextMatrix(7, 1, FormatNumber(Me.myMarginDeposit, 2))
-                .set_TextMatrix(8, 1, FormatNumber(Me.marginEquity, 2))
-                .set_TextMatrix(9, 1, FormatNumber(Me.marginPct, 2))
+                .set_TextMatrix(cGridMktValue, 1, FormatNumber(Me.getPositionValue, 2))
+                .set_TextMatrix(cGridCashQty, 1, FormatNumber(Me.myCashQty, 0))
+                .set_TextMatrix(cGridCashMktVal, 1, FormatNumber(Me.mktValueCash, 2))
+                .set_TextMatrix(cGridMarginQty, 1, FormatNumber(Me.myMarginQty, 0))
+                .set_TextMatrix(cGridMarginMktVal, 1, FormatNumber(Me.mktValueMargin, 2))
+                .set_TextMatrix(cGridMarginLoan, 1, FormatNumber(Me.myMarginLoan, 2))
+                .set_TextMatrix(cGridMarginDeposit, 1, FormatNumber(Me.myMarginDeposit, 2))
+                .set_TextMatrix(cGridMarginEquity, 1, FormatNumber(Me.marginEquity, 2))
+                .set_TextMatrix(cGridMarginPct, 1, FormatNumber(Me.marginPct, 2))
                 .set_TextMatrix(cGridShortQty, 1, FormatNumber(Me.myShortQty, 0))
                 .set_TextMatrix(cGridShortQtyMktVal, 1, FormatNumber(Me.mktValueShort, 2))
                 .set_TextMatrix(cGridShortQtyDeposit, 1, FormatNumber(Me.myShortDeposit, 2))
