@@ -20,10 +20,10 @@ Public Class clsOpTrinomial
     Private myUnderlyingPrice As Single
     Private myOptionPrice As Single
     ''' <summary>
-    ''' Set by optionType: +1 for a call, -1 for anything else, so cPutMinusOne * (S - K) is the
+    ''' Set by optionType: +1 for a call, -1 for anything else, so callPutSign * (S - K) is the
     ''' exercise value for either kind.
     ''' </summary>
-    Private cPutMinusOne As Integer
+    Private callPutSign As Integer
     Private myDelta As Single
     Private myGamma As Single
     Private myVega As Single
@@ -67,9 +67,9 @@ Public Class clsOpTrinomial
             myOptionType = value
             ' Any value other than cTypeCallOption is priced as a put.
             If optionType = cTypeCallOption Then
-                cPutMinusOne = 1
+                callPutSign = 1
             Else
-                cPutMinusOne = -1
+                callPutSign = -1
             End If
         End Set
     End Property
@@ -276,10 +276,10 @@ Public Class clsOpTrinomial
 
         'start back assignment of cash flow
         For I = 0 To Nodes - 1
-            ' Terminal nodes pay max(cPutMinusOne * (S - K), 0).
-            dummyval = cPutMinusOne * (sVec(I) - myStrikePrice)
+            ' Terminal nodes pay max(callPutSign * (S - K), 0).
+            dummyval = callPutSign * (sVec(I) - myStrikePrice)
             If dummyval > 0 Then
-                xVec(I) = cPutMinusOne * (sVec(I) - myStrikePrice)
+                xVec(I) = callPutSign * (sVec(I) - myStrikePrice)
             Else
                 xVec(I) = 0
             End If
@@ -294,10 +294,10 @@ Public Class clsOpTrinomial
                 ' Dividing by eu moves node J from its up child's price to its own price one step
                 ' earlier.
                 sVec(J) = sVec(J) / eu
-                dummyval = cPutMinusOne * (sVec(J) - myStrikePrice)
+                dummyval = callPutSign * (sVec(J) - myStrikePrice)
 
-                If cPutMinusOne * (sVec(J) - myStrikePrice) > xVec(J) Then
-                    xVec(J) = cPutMinusOne * (sVec(J) - myStrikePrice)
+                If callPutSign * (sVec(J) - myStrikePrice) > xVec(J) Then
+                    xVec(J) = callPutSign * (sVec(J) - myStrikePrice)
                 End If
             Next J
         Next I
@@ -309,7 +309,7 @@ Public Class clsOpTrinomial
             For J = 0 To (2 * I - 2)
                 xVec(J) = (pu * xVec(J) + pm * xVec(J + 1) + pd * xVec(J + 2)) * disc
                 sVec(J) = sVec(J) / eu
-                dummyval = cPutMinusOne * (sVec(J) - myStrikePrice)
+                dummyval = callPutSign * (sVec(J) - myStrikePrice)
 
                 If dummyval > xVec(J) Then
                     xVec(J) = dummyval
@@ -407,10 +407,10 @@ Public Class clsOpTrinomial
         c = a : fc = fa
         mflag = True
 
-        ' Stops when the pricing error is below tol or the bracket is narrower than 0.00000003,
+        ' Stops when the pricing error is below tol or the bracket is narrower than EPS,
         ' else after itmax steps, returning the current b.
         For I = 1 To itmax
-            If ((Math.Abs(fb) < tol) Or (Math.Abs(a - b) < 0.00000003)) Then
+            If ((Math.Abs(fb) < tol) Or (Math.Abs(a - b) < EPS)) Then
                 impVol = b
                 Exit Function
             End If
