@@ -111,15 +111,15 @@ Public Class clsTraderStock
     ''' </summary>
     Private Sub AltmanDetails(ByVal frm As frmSupport)
         frm.Text = Me.myName
-        Dim naa As Single
-        Dim nwc As Single
-        Dim re As Single
-        Dim ebit As Single
-        Dim eqy As Single
+        Dim x1 As Single
+        Dim x2 As Single
+        Dim x3 As Single
+        Dim x4 As Single
+        Dim x5 As Single
         Dim zScore As Single
         ' calcAltman fills the five ratio locals and zScore through its arguments. They start at
         ' zero, so anything it leaves unset is shown as 0.0000.
-        Me.calcAltman(zScore, naa, nwc, re, ebit, eqy)
+        Me.calcAltman(zScore, x1, x2, x3, x4, x5)
         ' Redraw is off while the 8x5 grid is rebuilt so it repaints once, when Redraw is set back
         ' to True after the column widths are fitted.
         frm.grdPortfolio.Redraw = False
@@ -158,11 +158,11 @@ Public Class clsTraderStock
             .set_TextMatrix(5, 1, FormatNumber(Me.myALT_SE, 4))
             .set_TextMatrix(6, 1, FormatNumber(Me.myALT_TL, 4))
             .set_TextMatrix(7, 1, FormatNumber(Me.myALT_S, 4))
-            .set_TextMatrix(1, 3, FormatNumber(naa, 4))
-            .set_TextMatrix(2, 3, FormatNumber(nwc, 4))
-            .set_TextMatrix(3, 3, FormatNumber(re, 4))
-            .set_TextMatrix(4, 3, FormatNumber(ebit, 4))
-            .set_TextMatrix(5, 3, FormatNumber(eqy, 4))
+            .set_TextMatrix(1, 3, FormatNumber(x1, 4))
+            .set_TextMatrix(2, 3, FormatNumber(x2, 4))
+            .set_TextMatrix(3, 3, FormatNumber(x3, 4))
+            .set_TextMatrix(4, 3, FormatNumber(x4, 4))
+            .set_TextMatrix(5, 3, FormatNumber(x5, 4))
             .set_TextMatrix(6, 3, FormatNumber(zScore, 4))
 
         End With
