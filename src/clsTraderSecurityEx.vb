@@ -2,7 +2,8 @@ Option Strict Off
 Option Explicit On
 ''' <summary>
 ''' Currency future analytics. It extends the equity future with a price inversion and computes fair
-''' value, discounted price, implied rate and carry under each compounding basis.
+''' value, implied underlying, implied risk-free rate and implied foreign rate under each compounding
+''' basis.
 ''' </summary>
 Public Class clsTraderCurrencyFuture
     Inherits clsTraderEquityFuture
@@ -86,11 +87,11 @@ Public Class clsTraderCurrencyFuture
         With mySecClass
 
             Dim myDayDiff As Single
-            Dim myMid As Single
-            Dim myPut As Single
-            Dim myCallEqv As Single
-            Dim myCarry As Single
-            Dim myImpyFXRate As Single
+            Dim myFwd As Single
+            Dim myImpliedUL As Single
+            Dim myImpliedForeignRate As Single
+            Dim myImpliedRiskFree As Single
+            Dim myAnnualizedRet As Single
             Dim fLast As Single
 
             ' A ticker row of zero or less means there is no market data, so only the name is
@@ -179,134 +180,134 @@ Public Class clsTraderCurrencyFuture
                 End If
 
                 ' Each basis does three things. It grows the underlying at the risk-free rate less
-                ' the dividend yield to get myMid. It discounts the future by the same factor to
-                ' get myPut. It inverts that growth from the observed ratio fLast/fULast to get
-                ' myImpyFXRate. An unmatched basis leaves all four values at 0, so slots 7 to 10
+                ' the dividend yield to get myFwd. It discounts the future by the same factor to
+                ' get myImpliedUL. It inverts that growth from the observed ratio fLast/fULast to get
+                ' myAnnualizedRet. An unmatched basis leaves all four values at 0, so slots 7 to 10
                 ' show zero.
                 Select Case strBasis
                     Case "Actual/360"
                         ' Simple interest. With fULast 1.25, rates 0.05 and 0.03 and 90 days: 1.25
                         ' * (1 + 0.02 * 90 / 360) = 1.25625.
-                        myMid = fULast * (1 + (myRiskFree - myDivYld) * myDayDiff / 360)
-                        myPut = fLast / (1 + (myRiskFree - myDivYld) * myDayDiff / 360)
+                        myFwd = fULast * (1 + (myRiskFree - myDivYld) * myDayDiff / 360)
+                        myImpliedUL = fLast / (1 + (myRiskFree - myDivYld) * myDayDiff / 360)
                         ' Guards the divisions. With zero days or no underlying price, the implied
-                        ' rate, carry and call-equivalent stay 0.
+                        ' return and implied rates stay 0.
                         If fULast > 0 And myDayDiff > 0 Then
                             ' Example: fLast 1.26, fULast 1.25 and 90 days give (1.008 - 1) * 4 =
-                            ' 0.032. Carry is then 0.032 + 0.03 = 0.062, and the call-equivalent
-                            ' is 0.05 - 0.032 = 0.018.
-                            myImpyFXRate = ((fLast / fULast) - 1) * (360 / myDayDiff)
-                            myCarry = myImpyFXRate + myDivYld
-                            myCallEqv = myRiskFree - myImpyFXRate
+                            ' 0.032. The implied risk-free rate is then 0.032 + 0.03 = 0.062, and the
+                            ' implied foreign rate 0.05 - 0.032 = 0.018.
+                            myAnnualizedRet = ((fLast / fULast) - 1) * (360 / myDayDiff)
+                            myImpliedRiskFree = myAnnualizedRet + myDivYld
+                            myImpliedForeignRate = myRiskFree - myAnnualizedRet
                         End If
                     Case "Actual/365"
-                        myMid = fULast * (1 + (myRiskFree - myDivYld) * myDayDiff / 365)
-                        myPut = fLast / (1 + (myRiskFree - myDivYld) * myDayDiff / 365)
+                        myFwd = fULast * (1 + (myRiskFree - myDivYld) * myDayDiff / 365)
+                        myImpliedUL = fLast / (1 + (myRiskFree - myDivYld) * myDayDiff / 365)
                         If fULast > 0 And myDayDiff > 0 Then
-                            myImpyFXRate = ((fLast / fULast) - 1) * (365 / myDayDiff)
-                            myCarry = myImpyFXRate + myDivYld
-                            myCallEqv = myRiskFree - myImpyFXRate
+                            myAnnualizedRet = ((fLast / fULast) - 1) * (365 / myDayDiff)
+                            myImpliedRiskFree = myAnnualizedRet + myDivYld
+                            myImpliedForeignRate = myRiskFree - myAnnualizedRet
                         End If
                     Case "Daily"
                         ' The growth factor must be positive before a fractional power is taken.
-                        ' Otherwise myMid and myPut stay 0.
+                        ' Otherwise myFwd and myImpliedUL stay 0.
                         If (1 + (myRiskFree - myDivYld) / 365) > 0 Then
-                            myMid = fULast * (1 + (myRiskFree - myDivYld) / 365) ^ myDayDiff
-                            myPut = fLast / (1 + (myRiskFree - myDivYld) / 365) ^ myDayDiff
+                            myFwd = fULast * (1 + (myRiskFree - myDivYld) / 365) ^ myDayDiff
+                            myImpliedUL = fLast / (1 + (myRiskFree - myDivYld) / 365) ^ myDayDiff
                         End If
                         If fLast > 0 And fULast > 0 And myDayDiff > 0 Then
                             ' Undoes the daily compounding. A ratio of 1.008 over 90 days gives
                             ' 1.008^(1/90), about 1.0000885, so the annualised rate is about
                             ' 0.0000885 * 365, roughly 0.0323.
-                            myImpyFXRate = fLast / fULast
-                            myImpyFXRate = myImpyFXRate ^ (1 / myDayDiff)
-                            myImpyFXRate = (myImpyFXRate - 1) * 365
-                            myCarry = myImpyFXRate + myDivYld
-                            myCallEqv = myRiskFree - myImpyFXRate
+                            myAnnualizedRet = fLast / fULast
+                            myAnnualizedRet = myAnnualizedRet ^ (1 / myDayDiff)
+                            myAnnualizedRet = (myAnnualizedRet - 1) * 365
+                            myImpliedRiskFree = myAnnualizedRet + myDivYld
+                            myImpliedForeignRate = myRiskFree - myAnnualizedRet
                         End If
                     Case "Weekly"
                         If (1 + (myRiskFree - myDivYld) / 52) > 0 Then
                             ' Same pattern, with the day count turned into a number of 7-day
                             ' periods and the rate split over 52 periods.
-                            myMid = fULast * (1 + (myRiskFree - myDivYld) / 52) ^ (myDayDiff / 7)
-                            myPut = fLast / (1 + (myRiskFree - myDivYld) / 52) ^ (myDayDiff / 7)
+                            myFwd = fULast * (1 + (myRiskFree - myDivYld) / 52) ^ (myDayDiff / 7)
+                            myImpliedUL = fLast / (1 + (myRiskFree - myDivYld) / 52) ^ (myDayDiff / 7)
                         End If
                         If fLast > 0 And fULast > 0 And myDayDiff > 0 Then
-                            myImpyFXRate = fLast / fULast
+                            myAnnualizedRet = fLast / fULast
                             ' The exponent 7 / myDayDiff is the reciprocal of the myDayDiff / 7
-                            ' used for myMid, so this recovers the per-period growth.
-                            myImpyFXRate = myImpyFXRate ^ (7 / myDayDiff)
-                            myImpyFXRate = (myImpyFXRate - 1) * 52
-                            myCarry = myImpyFXRate + myDivYld
-                            myCallEqv = myRiskFree - myImpyFXRate
+                            ' used for myFwd, so this recovers the per-period growth.
+                            myAnnualizedRet = myAnnualizedRet ^ (7 / myDayDiff)
+                            myAnnualizedRet = (myAnnualizedRet - 1) * 52
+                            myImpliedRiskFree = myAnnualizedRet + myDivYld
+                            myImpliedForeignRate = myRiskFree - myAnnualizedRet
                         End If
                     Case "Monthly"
                         If (1 + (myRiskFree - myDivYld) / 12) > 0 Then
                             ' Same pattern, with a period length of 30.41667 days and the rate
                             ' split over 12 periods.
-                            myMid = fULast * (1 + (myRiskFree - myDivYld) / 12) ^ (myDayDiff / 30.41667)
-                            myPut = fLast / (1 + (myRiskFree - myDivYld) / 12) ^ (myDayDiff / 30.41667)
+                            myFwd = fULast * (1 + (myRiskFree - myDivYld) / 12) ^ (myDayDiff / 30.41667)
+                            myImpliedUL = fLast / (1 + (myRiskFree - myDivYld) / 12) ^ (myDayDiff / 30.41667)
                         End If
                         If fLast > 0 And fULast > 0 And myDayDiff > 0 Then
-                            myImpyFXRate = fLast / fULast
-                            ' The exponent is the reciprocal of the one in myMid. The per-period
+                            myAnnualizedRet = fLast / fULast
+                            ' The exponent is the reciprocal of the one in myFwd. The per-period
                             ' excess is then scaled by 12.
-                            myImpyFXRate = myImpyFXRate ^ (30.41667 / myDayDiff)
-                            myImpyFXRate = (myImpyFXRate - 1) * 12
-                            myCarry = myImpyFXRate + myDivYld
-                            myCallEqv = myRiskFree - myImpyFXRate
+                            myAnnualizedRet = myAnnualizedRet ^ (30.41667 / myDayDiff)
+                            myAnnualizedRet = (myAnnualizedRet - 1) * 12
+                            myImpliedRiskFree = myAnnualizedRet + myDivYld
+                            myImpliedForeignRate = myRiskFree - myAnnualizedRet
                         End If
                     Case "Quarterly"
                         If (1 + (myRiskFree - myDivYld) / 4) > 0 Then
                             ' Same pattern, with a period length of 91.25 days and the rate split
                             ' over 4 periods.
-                            myMid = fULast * (1 + (myRiskFree - myDivYld) / 4) ^ (myDayDiff / 91.25)
-                            myPut = fLast / (1 + (myRiskFree - myDivYld) / 4) ^ (myDayDiff / 91.25)
+                            myFwd = fULast * (1 + (myRiskFree - myDivYld) / 4) ^ (myDayDiff / 91.25)
+                            myImpliedUL = fLast / (1 + (myRiskFree - myDivYld) / 4) ^ (myDayDiff / 91.25)
                         End If
                         If fLast > 0 And fULast > 0 And myDayDiff > 0 Then
-                            myImpyFXRate = fLast / fULast
-                            ' The exponent is the reciprocal of the one in myMid. The per-period
+                            myAnnualizedRet = fLast / fULast
+                            ' The exponent is the reciprocal of the one in myFwd. The per-period
                             ' excess is then scaled by 4.
-                            myImpyFXRate = myImpyFXRate ^ (91.25 / myDayDiff)
-                            myImpyFXRate = (myImpyFXRate - 1) * 4
-                            myCarry = myImpyFXRate + myDivYld
-                            myCallEqv = myRiskFree - myImpyFXRate
+                            myAnnualizedRet = myAnnualizedRet ^ (91.25 / myDayDiff)
+                            myAnnualizedRet = (myAnnualizedRet - 1) * 4
+                            myImpliedRiskFree = myAnnualizedRet + myDivYld
+                            myImpliedForeignRate = myRiskFree - myAnnualizedRet
                         End If
                     Case "Annual"
                         If (1 + (myRiskFree - myDivYld)) > 0 Then
                             ' One compounding period per 365 days, with the whole rate applied in
                             ' each period.
-                            myMid = fULast * (1 + (myRiskFree - myDivYld)) ^ (myDayDiff / 365)
-                            myPut = fLast / (1 + (myRiskFree - myDivYld)) ^ (myDayDiff / 365)
+                            myFwd = fULast * (1 + (myRiskFree - myDivYld)) ^ (myDayDiff / 365)
+                            myImpliedUL = fLast / (1 + (myRiskFree - myDivYld)) ^ (myDayDiff / 365)
                         End If
                         If fLast > 0 And fULast > 0 And myDayDiff > 0 Then
-                            myImpyFXRate = fLast / fULast
-                            myImpyFXRate = myImpyFXRate ^ (365 / myDayDiff)
+                            myAnnualizedRet = fLast / fULast
+                            myAnnualizedRet = myAnnualizedRet ^ (365 / myDayDiff)
                             ' No multiplier is needed because the period and the rate both span a
                             ' single year.
-                            myImpyFXRate = myImpyFXRate - 1
-                            myCarry = myImpyFXRate + myDivYld
-                            myCallEqv = myRiskFree - myImpyFXRate
+                            myAnnualizedRet = myAnnualizedRet - 1
+                            myImpliedRiskFree = myAnnualizedRet + myDivYld
+                            myImpliedForeignRate = myRiskFree - myAnnualizedRet
                         End If
                     Case "Continuous"
                         ' Exponential growth. With 1.25, a 0.02 spread and 90 days: 1.25 *
                         ' exp(0.0049315), about 1.25618.
-                        myMid = fULast * Math.Exp((myRiskFree - myDivYld) * myDayDiff / 365)
-                        myPut = fLast / Math.Exp((myRiskFree - myDivYld) * myDayDiff / 365)
+                        myFwd = fULast * Math.Exp((myRiskFree - myDivYld) * myDayDiff / 365)
+                        myImpliedUL = fLast / Math.Exp((myRiskFree - myDivYld) * myDayDiff / 365)
                         If fLast > 0 And fULast > 0 And myDayDiff > 0 Then
                             ' With a ratio of 1.008 over 90 days: ln(1.008), about 0.007968, times
                             ' 365 / 90 gives about 0.0323.
-                            myImpyFXRate = Math.Log(fLast / fULast) * (365 / myDayDiff)
-                            myCarry = myImpyFXRate + myDivYld
-                            myCallEqv = myRiskFree - myImpyFXRate
+                            myAnnualizedRet = Math.Log(fLast / fULast) * (365 / myDayDiff)
+                            myImpliedRiskFree = myAnnualizedRet + myDivYld
+                            myImpliedForeignRate = myRiskFree - myAnnualizedRet
                         End If
                 End Select
                 ' Four decimals with a leading digit and group separators. Slots 9 and 10 are
                 ' shown as percentages.
-                sAnalytics(7) = FormatNumber(myMid, 4, TriState.True, TriState.False, TriState.True)
-                sAnalytics(8) = FormatNumber(myPut, 4, TriState.True, TriState.False, TriState.True)
-                sAnalytics(9) = FormatNumber(myCarry * 100, 4, TriState.True, TriState.False, TriState.True) & "%"
-                sAnalytics(10) = FormatNumber(myCallEqv * 100, 4, TriState.True, TriState.False, TriState.True) & "%"
+                sAnalytics(7) = FormatNumber(myFwd, 4, TriState.True, TriState.False, TriState.True)
+                sAnalytics(8) = FormatNumber(myImpliedUL, 4, TriState.True, TriState.False, TriState.True)
+                sAnalytics(9) = FormatNumber(myImpliedRiskFree * 100, 4, TriState.True, TriState.False, TriState.True) & "%"
+                sAnalytics(10) = FormatNumber(myImpliedForeignRate * 100, 4, TriState.True, TriState.False, TriState.True) & "%"
             End If
         End With
         showAnalytics = sAnalytics
@@ -412,8 +413,8 @@ Public Class clsTraderCommodityFuture
     Private myStorageCost As Single
 
     ''' <summary>
-    ''' Fills twelve slots: 0 name, 1 basis, 2 last, 3 underlying, 4 to 6 rates, 7 mid, 8 put, 9
-    ''' carry, 10 call-equivalent and 11 put-equivalent. Unlike the currency future, the last price
+    ''' Fills twelve slots: 0 name, 1 basis, 2 last, 3 underlying, 4 to 6 rates, 7 forward, 8 implied
+    ''' underlying, 9 implied risk-free rate, 10 implied convenience yield and 11 implied storage cost. Unlike the currency future, the last price
     ''' is not scaled by a divider, and prices show two decimals.
     ''' </summary>
     Public Overrides Function showAnalytics() As String()
@@ -434,11 +435,11 @@ Public Class clsTraderCommodityFuture
 #End If
 
         With mySecClass
-            Dim fStockPrice As Single
+            Dim fLast As Single
             If .MMTickerRow > 0 Then
                 ' Raw last price from the market data, with no divider applied.
-                fStockPrice = myToSingle(mtrxMktData(.MMTickerRow, colLast))
-                sAnalytics(2) = showLast(FormatNumber(fStockPrice, 2, TriState.True, TriState.False, TriState.True))
+                fLast = myToSingle(mtrxMktData(.MMTickerRow, colLast))
+                sAnalytics(2) = showLast(FormatNumber(fLast, 2, TriState.True, TriState.False, TriState.True))
             Else
                 'do nothing
                 showAnalytics = sAnalytics
@@ -518,125 +519,125 @@ Public Class clsTraderCommodityFuture
                     Exit Function
                 End If
 
-                Dim myMid As Single
-                Dim myPut As Single
-                Dim myPutEqv As Single
-                Dim myCarry As Single
-                Dim myConv As Single
-                Dim myCallEqv As Single
+                Dim myFwd As Single
+                Dim myImpliedUL As Single
+                Dim myImpliedStorage As Single
+                Dim myImpliedRiskFree As Single
+                Dim myAnnualizedRet As Single
+                Dim myImpliedConvYield As Single
 
-                ' The growth rate here is the risk-free rate plus storage less the yield. myConv
-                ' is the rate implied by fStockPrice/fUnderlyingPrice. An unmatched basis returns
+                ' The growth rate here is the risk-free rate plus storage less the yield. myAnnualizedRet
+                ' is the rate implied by fLast/fUnderlyingPrice. An unmatched basis returns
                 ' before slots 7 to 11 are written.
                 Select Case strBasis
                     Case "Actual/360"
                         ' Example: underlying 50, risk-free 0.05, storage 0.01, yield 0.02 and 180
                         ' days give 50 * (1 + 0.04 * 180 / 360) = 51.
-                        myMid = fUnderlyingPrice *
+                        myFwd = fUnderlyingPrice *
                         (1 + (myRiskFree + myStorageCost - myDivYld) * _
                         myDayDiff / 360)
 
-                        ' myPut is computed only when the simple-interest divisor is non-zero.
+                        ' myImpliedUL is computed only when the simple-interest divisor is non-zero.
                         ' Otherwise it stays 0.
-                        If (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 360) <> 0 Then myPut = fStockPrice / _
+                        If (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 360) <> 0 Then myImpliedUL = fLast / _
                         (1 + (myRiskFree + myStorageCost - myDivYld) * _
                         myDayDiff / 360)
 
-                        ' With fStockPrice 51, fUnderlyingPrice 50 and 180 days: (1.02 - 1) * 2 =
-                        ' 0.04. With zero days or no underlying price, myConv stays 0.
-                        If fUnderlyingPrice > 0 And myDayDiff > 0 Then myConv = ((fStockPrice / fUnderlyingPrice) - 1) * (360 / myDayDiff)
+                        ' With fLast 51, fUnderlyingPrice 50 and 180 days: (1.02 - 1) * 2 =
+                        ' 0.04. With zero days or no underlying price, myAnnualizedRet stays 0.
+                        If fUnderlyingPrice > 0 And myDayDiff > 0 Then myAnnualizedRet = ((fLast / fUnderlyingPrice) - 1) * (360 / myDayDiff)
                     Case "Actual/365"
-                        myMid = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
+                        myFwd = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
 
-                        If (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365) <> 0 Then myPut = fStockPrice / (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
+                        If (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365) <> 0 Then myImpliedUL = fLast / (1 + (myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
 
-                        If fUnderlyingPrice > 0 And myDayDiff > 0 Then myConv = ((fStockPrice / fUnderlyingPrice) - 1) * (365 / myDayDiff)
+                        If fUnderlyingPrice > 0 And myDayDiff > 0 Then myAnnualizedRet = ((fLast / fUnderlyingPrice) - 1) * (365 / myDayDiff)
                     Case "Daily"
-                        ' myMid and myPut are set only when 1 + (risk-free - yield) / 365 is
+                        ' myFwd and myImpliedUL are set only when 1 + (risk-free - yield) / 365 is
                         ' positive. Otherwise both stay 0.
                         If (1 + (myRiskFree - myDivYld) / 365) > 0 Then
-                            myMid = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) / 365) ^ myDayDiff
-                            myPut = fStockPrice / (1 + (myRiskFree + myStorageCost - myDivYld) / 365) ^ myDayDiff
+                            myFwd = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) / 365) ^ myDayDiff
+                            myImpliedUL = fLast / (1 + (myRiskFree + myStorageCost - myDivYld) / 365) ^ myDayDiff
                         End If
-                        If fStockPrice > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then
+                        If fLast > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then
                             ' Inverts daily compounding from the price ratio, then annualises over
                             ' 365 days.
-                            myConv = fStockPrice / fUnderlyingPrice
-                            myConv = myConv ^ (1 / myDayDiff)
-                            myConv = (myConv - 1) * 365
+                            myAnnualizedRet = fLast / fUnderlyingPrice
+                            myAnnualizedRet = myAnnualizedRet ^ (1 / myDayDiff)
+                            myAnnualizedRet = (myAnnualizedRet - 1) * 365
                         End If
                     Case "Weekly"
                         If (1 + (myRiskFree - myDivYld) / 52) > 0 Then
-                            myMid = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) / 52) ^ (myDayDiff / 7)
-                            myPut = fStockPrice / (1 + (myRiskFree + myStorageCost - myDivYld) / 52) ^ (myDayDiff / 7)
+                            myFwd = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) / 52) ^ (myDayDiff / 7)
+                            myImpliedUL = fLast / (1 + (myRiskFree + myStorageCost - myDivYld) / 52) ^ (myDayDiff / 7)
                         End If
-                        If fStockPrice > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then
-                            myConv = fStockPrice / fUnderlyingPrice
-                            ' The exponent is the reciprocal of the myDayDiff / 7 used for myMid.
-                            myConv = myConv ^ (7 / myDayDiff)
-                            myConv = (myConv - 1) * 52
+                        If fLast > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then
+                            myAnnualizedRet = fLast / fUnderlyingPrice
+                            ' The exponent is the reciprocal of the myDayDiff / 7 used for myFwd.
+                            myAnnualizedRet = myAnnualizedRet ^ (7 / myDayDiff)
+                            myAnnualizedRet = (myAnnualizedRet - 1) * 52
                         End If
                     Case "Monthly"
                         If (1 + (myRiskFree - myDivYld) / 12) > 0 Then
-                            myMid = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) / 12) ^ (myDayDiff / 30.41667)
-                            myPut = fStockPrice / (1 + (myRiskFree + myStorageCost - myDivYld) / 12) ^ (myDayDiff / 30.41667)
+                            myFwd = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) / 12) ^ (myDayDiff / 30.41667)
+                            myImpliedUL = fLast / (1 + (myRiskFree + myStorageCost - myDivYld) / 12) ^ (myDayDiff / 30.41667)
                         End If
-                        If fStockPrice > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then
-                            myConv = fStockPrice / fUnderlyingPrice
+                        If fLast > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then
+                            myAnnualizedRet = fLast / fUnderlyingPrice
                             ' The exponent is the reciprocal of the myDayDiff / 30.41667 used for
-                            ' myMid. The per-period excess is then scaled by 12.
-                            myConv = myConv ^ (30.41667 / myDayDiff)
-                            myConv = (myConv - 1) * 12
+                            ' myFwd. The per-period excess is then scaled by 12.
+                            myAnnualizedRet = myAnnualizedRet ^ (30.41667 / myDayDiff)
+                            myAnnualizedRet = (myAnnualizedRet - 1) * 12
                         End If
                     Case "Quarterly"
                         If (1 + (myRiskFree - myDivYld) / 4) > 0 Then
-                            myMid = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) / 4) ^ (myDayDiff / 91.25)
-                            myPut = fStockPrice / (1 + (myRiskFree + myStorageCost - myDivYld) / 4) ^ (myDayDiff / 91.25)
+                            myFwd = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld) / 4) ^ (myDayDiff / 91.25)
+                            myImpliedUL = fLast / (1 + (myRiskFree + myStorageCost - myDivYld) / 4) ^ (myDayDiff / 91.25)
                         End If
-                        If fStockPrice > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then
-                            myConv = fStockPrice / fUnderlyingPrice
+                        If fLast > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then
+                            myAnnualizedRet = fLast / fUnderlyingPrice
                             ' The exponent is the reciprocal of the myDayDiff / 91.25 used for
-                            ' myMid. The per-period excess is then scaled by 4.
-                            myConv = myConv ^ (91.25 / myDayDiff)
-                            myConv = (myConv - 1) * 4
+                            ' myFwd. The per-period excess is then scaled by 4.
+                            myAnnualizedRet = myAnnualizedRet ^ (91.25 / myDayDiff)
+                            myAnnualizedRet = (myAnnualizedRet - 1) * 4
                         End If
                     Case "Annual"
                         If (1 + (myRiskFree - myDivYld)) > 0 Then
-                            myMid = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld)) ^ (myDayDiff / 365)
-                            myPut = fStockPrice / (1 + (myRiskFree + myStorageCost - myDivYld)) ^ (myDayDiff / 365)
+                            myFwd = fUnderlyingPrice * (1 + (myRiskFree + myStorageCost - myDivYld)) ^ (myDayDiff / 365)
+                            myImpliedUL = fLast / (1 + (myRiskFree + myStorageCost - myDivYld)) ^ (myDayDiff / 365)
                         End If
-                        If fStockPrice > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then
-                            myConv = fStockPrice / fUnderlyingPrice
+                        If fLast > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then
+                            myAnnualizedRet = fLast / fUnderlyingPrice
                             ' A single period per 365 days, so the excess over 1 is already the
                             ' rate.
-                            myConv = myConv ^ (365 / myDayDiff)
-                            myConv = myConv - 1
+                            myAnnualizedRet = myAnnualizedRet ^ (365 / myDayDiff)
+                            myAnnualizedRet = myAnnualizedRet - 1
                         End If
                     Case "Continuous"
-                        myMid = fUnderlyingPrice * Math.Exp((myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
-                        myPut = fStockPrice / Math.Exp((myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
+                        myFwd = fUnderlyingPrice * Math.Exp((myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
+                        myImpliedUL = fLast / Math.Exp((myRiskFree + myStorageCost - myDivYld) * myDayDiff / 365)
                         ' With a ratio of 51/50 over 180 days: ln(1.02), about 0.019803, times 365
                         ' / 180 gives about 0.0402.
-                        If fStockPrice > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then myConv = Math.Log(fStockPrice / fUnderlyingPrice) * (365 / myDayDiff)
+                        If fLast > 0 And fUnderlyingPrice > 0 And myDayDiff > 0 Then myAnnualizedRet = Math.Log(fLast / fUnderlyingPrice) * (365 / myDayDiff)
                     Case Else
                         showAnalytics = sAnalytics
                         Exit Function
                 End Select
-                ' All three values are built from myConv and the rates. With myConv 0.04, yield
-                ' 0.02, storage 0.01 and risk-free 0.05, carry is 0.05, the call-equivalent is
-                ' 0.02 and the put-equivalent is 0.01. When myConv stays 0, they still come out
-                ' non-zero from the rates alone.
-                myCarry = myConv + myDivYld - myStorageCost
-                myCallEqv = myRiskFree + myStorageCost - myConv
-                myPutEqv = myConv + myDivYld - myRiskFree
+                ' All three values are built from myAnnualizedRet and the rates. With myAnnualizedRet
+                ' 0.04, yield 0.02, storage 0.01 and risk-free 0.05, the implied risk-free rate is 0.05,
+                ' the implied convenience yield 0.02 and the implied storage cost 0.01. When
+                ' myAnnualizedRet stays 0, they still come out non-zero from the rates alone.
+                myImpliedRiskFree = myAnnualizedRet + myDivYld - myStorageCost
+                myImpliedConvYield = myRiskFree + myStorageCost - myAnnualizedRet
+                myImpliedStorage = myAnnualizedRet + myDivYld - myRiskFree
 
-                ' Mid and put are shown with two decimals. The three rates in slots 9 to 11 are
+                ' The forward and implied underlying are shown with two decimals. The three rates in slots 9 to 11 are
                 ' shown as percentages with four decimals.
-                sAnalytics(7) = FormatNumber(myMid, 2, TriState.True, TriState.False, TriState.True)
-                sAnalytics(8) = FormatNumber(myPut, 2, TriState.True, TriState.False, TriState.True)
-                sAnalytics(9) = FormatNumber(myCarry * 100, 4, TriState.True, TriState.False, TriState.True) & "%"
-                sAnalytics(10) = FormatNumber(myCallEqv * 100, 4, TriState.True, TriState.False, TriState.True) & "%"
-                sAnalytics(11) = FormatNumber(myPutEqv * 100, 4, TriState.True, TriState.False, TriState.True) & "%"
+                sAnalytics(7) = FormatNumber(myFwd, 2, TriState.True, TriState.False, TriState.True)
+                sAnalytics(8) = FormatNumber(myImpliedUL, 2, TriState.True, TriState.False, TriState.True)
+                sAnalytics(9) = FormatNumber(myImpliedRiskFree * 100, 4, TriState.True, TriState.False, TriState.True) & "%"
+                sAnalytics(10) = FormatNumber(myImpliedConvYield * 100, 4, TriState.True, TriState.False, TriState.True) & "%"
+                sAnalytics(11) = FormatNumber(myImpliedStorage * 100, 4, TriState.True, TriState.False, TriState.True) & "%"
 
             End If
         End With
