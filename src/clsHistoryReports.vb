@@ -694,13 +694,11 @@ Public Class clsHistoryReports
         End If
         grdHistory.Rows.Add(strRows)
 
-        Dim perfTreynor As Double
         strRows(0) = "Treynor"
         If volBMK > 0 Then
             ' Treynor divides the mean excess return by beta. With the benchmark's beta of 1, its
             ' own figure reduces to avgBMK - rRiskFree.
-            perfTreynor = covPort / volBMK
-            strRows(1) = FormatNumber((avgReturn - rRiskFree) / perfTreynor, 8, TriState.True, TriState.False, TriState.True)
+            strRows(1) = FormatNumber((avgReturn - rRiskFree) / perfBeta, 8, TriState.True, TriState.False, TriState.True)
             strRows(2) = FormatNumber(avgBMK - rRiskFree, 8, TriState.True, TriState.False, TriState.True)
         Else
             strRows(1) = "N/A"
@@ -826,15 +824,15 @@ Public Class clsHistoryReports
         Dim aList As New ArrayList
         Dim securityList As New ArrayList
         Dim paramList() As String
-        Dim mktValue As Single
-        Dim dgvSecurities As clsTraderCurrency
-        Dim dgvStocks As clsTraderStock
-        Dim dgvFutures As clsTraderEquityFuture
+        Dim xQty As Single
+        Dim tmpCurrency As clsTraderCurrency
+        Dim tmpStock As clsTraderStock
+        Dim tmpFuture As clsTraderEquityFuture
         Dim i, j As Integer
 
-        dgvSecurities = New clsTraderCurrency
-        dgvStocks = New clsTraderStock
-        dgvFutures = New clsTraderEquityFuture
+        tmpCurrency = New clsTraderCurrency
+        tmpStock = New clsTraderStock
+        tmpFuture = New clsTraderEquityFuture
 
         aList = New ArrayList
 
@@ -852,14 +850,14 @@ Public Class clsHistoryReports
                         secType = CType(securities.item(row.Item("Security")), clsTraderSecurity).secType
                         Select Case secType
                             Case cTypeCurrency
-                                dgvSecurities.setPortfolio(strPortfolio)
-                                mktValue = dgvSecurities.getQty()
+                                tmpCurrency.setPortfolio(strPortfolio)
+                                xQty = tmpCurrency.getQty()
                             Case cTypeStock, cTypeBond, cTypeEquityOption, cTypeCurrencyOption, cTypeCommodity, cTypeCommodityOption, cTypeIndex, cTypeETF
-                                dgvStocks.setPortfolio(strPortfolio)
-                                mktValue = dgvStocks.getQty()
+                                tmpStock.setPortfolio(strPortfolio)
+                                xQty = tmpStock.getQty()
                             Case cTypeEquityFuture, cTypeDepositFuture, cTypeFedFundFuture, cTypeCurrencyFuture, cTypeCommodityFuture 'futures assets
-                                dgvFutures.setPortfolio(strPortfolio)
-                                mktValue = dgvFutures.getQty()
+                                tmpFuture.setPortfolio(strPortfolio)
+                                xQty = tmpFuture.getQty()
                         End Select
 
                         ' Both branches compute the quantity the same way. This branch appends to
@@ -868,7 +866,7 @@ Public Class clsHistoryReports
 
                         Dim lngRecordNumber As Long = Long.Parse(CStr(row.Item("RecordNumber")))
 
-                        col.addItem(row.Item("Date"), mktValue, lngRecordNumber)
+                        col.addItem(row.Item("Date"), xQty, lngRecordNumber)
 
                     Else
                         Dim col As priceHistory
@@ -880,17 +878,17 @@ Public Class clsHistoryReports
                         secType = CType(securities.item(row.Item("Security")), clsTraderSecurity).secType
                         Select Case secType
                             Case cTypeCurrency
-                                dgvSecurities.setPortfolio(strPortfolio)
-                                mktValue = dgvSecurities.getQty()
+                                tmpCurrency.setPortfolio(strPortfolio)
+                                xQty = tmpCurrency.getQty()
                             Case cTypeStock, cTypeBond, cTypeEquityOption, cTypeCurrencyOption, cTypeCommodity, cTypeCommodityOption, cTypeIndex, cTypeETF
-                                dgvStocks.setPortfolio(strPortfolio)
-                                mktValue = dgvStocks.getQty()
+                                tmpStock.setPortfolio(strPortfolio)
+                                xQty = tmpStock.getQty()
                             Case cTypeEquityFuture, cTypeDepositFuture, cTypeFedFundFuture, cTypeCurrencyFuture, cTypeCommodityFuture 'futures assets
-                                dgvFutures.setPortfolio(strPortfolio)
-                                mktValue = dgvFutures.getQty()
+                                tmpFuture.setPortfolio(strPortfolio)
+                                xQty = tmpFuture.getQty()
                         End Select
                         Dim lngRecordNumber As Long = Long.Parse(CStr(row.Item("RecordNumber")))
-                        col.addItem(row.Item("Date"), mktValue, lngRecordNumber)
+                        col.addItem(row.Item("Date"), xQty, lngRecordNumber)
 
                         secHash.add(row.Item("Security"), col)
                         securityList.Add(row.Item("Security"))
