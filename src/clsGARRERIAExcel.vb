@@ -300,10 +300,10 @@ Public Class clsGARRERIAExcel
     Public Sub exportDataGridViewToExcel(ByVal wapp As Microsoft.Office.Interop.Excel.Application, _
                                          ByVal wSheet As Microsoft.Office.Interop.Excel.Worksheet, _
                                          ByVal grd As DataGridView)
-        Dim dctovCell As DataGridViewCell
+        Dim dgvCell As DataGridViewCell
         Dim c, r As Integer
         Dim mtrx(,) As Object
-        Dim dctovR As DataGridViewRow
+        Dim dgvRow As DataGridViewRow
         Dim excelRng As String
         Try
             ' One extra row holds the column headers, so data row r goes into matrix row r + 1.
@@ -313,13 +313,13 @@ Public Class clsGARRERIAExcel
             Next
             mtrx(0, 0) = "As of " & Now.ToShortDateString
             For r = 0 To grd.Rows.Count - 1
-                dctovR = grd.Rows(r)
-                For c = 0 To dctovR.Cells.Count - 1
-                    dctovCell = dctovR.Cells(c)
+                dgvRow = grd.Rows(r)
+                For c = 0 To dgvRow.Cells.Count - 1
+                    dgvCell = dgvRow.Cells(c)
                     ' Cells with no value stay Nothing in the matrix and are written to Excel as
                     ' blank cells.
-                    If Not dctovCell.Value Is Nothing Then
-                        mtrx(r + 1, c) = dctovCell.Value.ToString
+                    If Not dgvCell.Value Is Nothing Then
+                        mtrx(r + 1, c) = dgvCell.Value.ToString
                     End If
                 Next
             Next

@@ -24,7 +24,7 @@ Public Class clsSingleIndex
 
         Dim secName() As String '   security name
 
-        Dim explainedVolSq() As Single   'the explained volatility for security j
+        Dim residualVar() As Single   'the residual variance of security j
         Dim beta() As Single '  the known (estimated) beta for security j
         Dim er() As Single  '   the expected return for security j
         Dim n As Integer    '   number of securities in analysis
@@ -56,7 +56,7 @@ Public Class clsSingleIndex
         ReDim w(j)
         ReDim beta(j)
         ReDim er(j)
-        ReDim explainedVolSq(j)
+        ReDim residualVar(j)
         ReDim secName(j)
 
         ' init the arrays with values
@@ -75,7 +75,7 @@ Public Class clsSingleIndex
                     ' of sig2m.
                     beta(j) = 0.001
                     er(j) = rf
-                    explainedVolSq(j) = Math.Sqrt(sig2m)
+                    residualVar(j) = Math.Sqrt(sig2m)
                 Else
                     If Not boolCAPM Then
                         er(j) = stk.ER
@@ -85,14 +85,14 @@ Public Class clsSingleIndex
                     ' Residual variance of the index model: the stock's total variance minus the
                     ' part explained by the market. For example, vol 0.3, beta 1.2 and sig2m 0.04
                     ' give 0.09 − 0.0576 = 0.0324.
-                    explainedVolSq(j) = stk.vol * stk.vol - beta(j) * beta(j) * sig2m
+                    residualVar(j) = stk.vol * stk.vol - beta(j) * beta(j) * sig2m
                 End If
 
                 'avoid a negative error term due to datafeed error
-                If explainedVolSq(j) <= 0 Then
+                If residualVar(j) <= 0 Then
                     ' The floor keeps every division by the residual variance in tangencyPortfolio
                     ' finite.
-                    explainedVolSq(j) = 0.0001
+                    residualVar(j) = 0.0001
                 End If
 
             Else 'IsIndex or trade not Allowed
@@ -118,7 +118,7 @@ Public Class clsSingleIndex
         '   allow short sales
         boolShortSales = True
         'Calculate weights when short sales are allowed
-        tangencyPortfolio(n, w, beta, er, explainedVolSq, rf, sig2m)
+        tangencyPortfolio(n, w, beta, er, residualVar, rf, sig2m)
 
         '   store results in the stocks collection object
         For j = 1 To n
@@ -132,7 +132,7 @@ Public Class clsSingleIndex
         ReDim w(n)
         ReDim beta(n)
         ReDim er(n)
-        ReDim explainedVolSq(n)
+        ReDim residualVar(n)
         ReDim secName(n)
 
         j = 0
@@ -151,10 +151,10 @@ Public Class clsSingleIndex
                 Else 'estimate er from capm line:
                     er(j) = rf + beta(j) * eqPrem
                 End If
-                explainedVolSq(j) = stk.vol * stk.vol - beta(j) * beta(j) * sig2m
+                residualVar(j) = stk.vol * stk.vol - beta(j) * beta(j) * sig2m
                 'avoid a negative error term due to datafeed error
-                If explainedVolSq(j) <= 0 Then
-                    explainedVolSq(j) = 0.0001
+                If residualVar(j) <= 0 Then
+                    residualVar(j) = 0.0001
                 End If
             End If
         Next
@@ -164,7 +164,7 @@ Public Class clsSingleIndex
         boolShortSales = False
 
         'Calculate weights when short sales not allowed
-        tangencyPortfolio(n, w, beta, er, explainedVolSq, rf, sig2m)
+        tangencyPortfolio(n, w, beta, er, residualVar, rf, sig2m)
 
         '   store results in the stocks collection object
         For j = 1 To n

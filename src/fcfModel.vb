@@ -1646,15 +1646,15 @@ Public Class fcfModel
             n = 1
         End If
         Dim u As Integer
-        Dim g1b As Single
-        g1b = g2 + 0.0001
+        Dim rLow As Single
+        rLow = g2 + 0.0001
         If g1 < g2 Then
-            g1b = g1 + 0.0001
+            rLow = g1 + 0.0001
         End If
-        Dim g1a As Single
-        g1a = 100 * g1
+        Dim rHigh As Single
+        rHigh = 100 * g1
         If g2 > g1 Then
-            g1a = 3 * g2
+            rHigh = 3 * g2
         End If
         ' Dividing both flows by the share count turns company totals into per-share figures that
         ' can be compared with the price.
@@ -1662,11 +1662,11 @@ Public Class fcfModel
         f2 = f2 / n
         Dim v1 As Single
 
-        v1 = twoStage(f, g1, g1b, T1, g2, g1b, f2) - p
+        v1 = twoStage(f, g1, rLow, T1, g2, rLow, f2) - p
         Dim v2 As Single
-        v2 = twoStage(f, g1, g1a, T1, g2, g1a, f2) - p
+        v2 = twoStage(f, g1, rHigh, T1, g2, rHigh, f2) - p
         Dim midpt As Single
-        Dim mid As Single
+        Dim vMid As Single
         If v1 * v2 > 0 Then
             twoStageER = -999
             Exit Function
@@ -1676,17 +1676,17 @@ Public Class fcfModel
         ' midpoint's gap has the same sign as v1 it replaces the lower end, and otherwise the
         ' upper end. If the limit is reached, the last midpoint is returned.
         For u = 1 To 100
-            midpt = 0.5 * (g1b + g1a)
-            mid = twoStage(f, g1, midpt, T1, g2, midpt, f2) - p
-            If Abs(mid) < 0.00001 Then
+            midpt = 0.5 * (rLow + rHigh)
+            vMid = twoStage(f, g1, midpt, T1, g2, midpt, f2) - p
+            If Abs(vMid) < 0.00001 Then
                 Exit For
             End If
-            If v1 * mid > 0 Then
-                v1 = mid
-                g1b = midpt
+            If v1 * vMid > 0 Then
+                v1 = vMid
+                rLow = midpt
             Else
-                v2 = mid
-                g1a = midpt
+                v2 = vMid
+                rHigh = midpt
             End If
         Next u
 
