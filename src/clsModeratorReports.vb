@@ -179,7 +179,7 @@ Inherits clsBaseHistory
         strRowData(1) = FormatNumber(K, 0, TriState.True, TriState.False, TriState.True)
 
         If sumCheck > 0 Then
-            strRowData(2) = FormatNumber(CDbl(K * 100) / CDbl(sumCheck), 2, TriState.True, TriState.False, TriState.True)
+            strRowData(2) = FormatNumber(K * 100 / sumCheck, 2, TriState.True, TriState.False, TriState.True)
         Else
             strRowData(2) = "N/A"
         End If
@@ -446,7 +446,7 @@ Inherits clsBaseHistory
             previousVal = currentItem.getNearestEndOfDayValue(dateList.Item(0), 0)
             For JJ = 1 To dateList.Count - 1
                 currentVal = currentItem.getNearestEndOfDayValue(dateList.Item(JJ), JJ)
-                retItem.addItem(dateList.Item(JJ), CStr((CSng(currentVal / previousVal) - 1)), CStr(0))
+                retItem.addItem(dateList.Item(JJ), CStr(currentVal / previousVal - 1), "0")
                 previousVal = currentVal
             Next
             retHistory.add(strKey, retItem)

@@ -341,7 +341,7 @@ Public Class clsOpTrinomial
         Try
             tempSteps = Fix(steps)
         Catch ex As Exception
-            tempSteps = CInt(0)
+            tempSteps = 0
         End Try
 
         If tempSteps = 0 Then

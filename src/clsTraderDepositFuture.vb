@@ -67,7 +67,7 @@ Public Class clsTraderDepositFuture
 				xPrice = myToSingle(mtrxMktData(obj.MMTickerRow, cMktDataCol))
 				'alter by the term of the future: show the price of the deposit if it were to earn
 				'interest over the term of the future.
-				xPrice = 100# - (100# - xPrice) * (CDbl(myTerm) / 360#)
+				xPrice = 100# - (100# - xPrice) * (myTerm / 360#)
 				xPrice = xPrice / 100#
 				xPrice = xPrice * CDbl(mySize)
 				getPrice = xPrice : Exit Function

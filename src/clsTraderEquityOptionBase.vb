@@ -366,7 +366,7 @@ Public Class clsTraderEquityOptionBase
             XX = cStock.p1
             YY = cStock.p2
             XX = CType(delta * (YY - XX) + 0.5 * gamma * (YY - XX) ^ 2, Single)
-            i = CType(XX * xSize * curPos, Single)
+            i = XX * xSize * curPos
         Else
             i = 0
         End If
