@@ -65,7 +65,7 @@ Public Class tickDataSet
     ''' </summary>
     Public benchMark As tickDataSet
 
-    ' GARCHE Parameters
+    ' EWMA parameters
     Public vol, lambda As Single
     ''' <summary>
     ''' ma is the exponentially weighted average of price; bUp and bDown are price plus and minus

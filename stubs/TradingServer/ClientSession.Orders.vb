@@ -1,4 +1,4 @@
-' Stand-in for the trading server: the requests of limit, stop and trail orders and parked orders (issue 8).
+' Stand-in for the trading server: the requests of limit, stop and trail orders and parked orders.
 
 Partial Public Class ClientSession
     ''' <summary>

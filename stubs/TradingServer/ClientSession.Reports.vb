@@ -1,4 +1,4 @@
-' Stand-in for the trading server: the requests of trading history, performance, price history and parameters (issue 9).
+' Stand-in for the trading server: the requests of trading history, performance, price history and parameters.
 Imports System.IO
 Imports System.IO.Compression
 

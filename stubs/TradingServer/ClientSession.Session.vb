@@ -1,4 +1,4 @@
-' Stand-in for the trading server: the requests of moderator reports and the session window (issue 10).
+' Stand-in for the trading server: the requests of moderator reports and the session window.
 
 ''' <summary>
 ''' A moderator (Trader.isModerator) gets the other accounts, the history of one trader (as its

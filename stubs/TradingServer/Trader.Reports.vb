@@ -1,6 +1,6 @@
 ' Stand-in for the trading server's records behind the reports: each trader's history (trades,
 ' end-of-day market values), the price history of the served quotes, and the support parameters
-' each trader keeps on the server (issue 9).
+' each trader keeps on the server.
 Imports System.Data
 Imports System.IO
 

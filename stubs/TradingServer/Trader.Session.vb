@@ -1,5 +1,5 @@
 ' Stand-in for the trading server's trader accounts: what the session window and the moderator's
-' reports read of each trader besides the history of Trader.Reports.vb (issue 10): the marks to
+' reports read of each trader besides the history of Trader.Reports.vb: the marks to
 ' market taken while a session runs, the units held, the trade activity and a new account.
 Imports System.Data
 
