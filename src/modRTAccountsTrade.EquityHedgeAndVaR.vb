@@ -8,28 +8,28 @@ Partial Module modRTAccountsTrade
 
     ''' <summary>
     ''' Holds the simulated benchmark returns used by showEquityDerivVar, filled once at indices 1
-    ''' to am and reused by every later call; index 0 is never written.
+    ''' to nSimSteps and reused by every later call; index 0 is never written.
     ''' </summary>
-    Private ab() As Double
+    Private simBenchReturns() As Double
     ''' <summary>
     ''' Step length used in the return model, set to 0.004 on the first simulation run; it scales
     ''' both the drift terms and the risk-free term.
     ''' </summary>
-    Private ac As Single
+    Private stepYears As Single
     ''' <summary>
-    ''' Square root of ac, used to scale the random shock in each generated benchmark return.
+    ''' Square root of stepYears, used to scale the random shock in each generated benchmark return.
     ''' </summary>
-    Private ad As Single
+    Private sqrtStep As Single
     ''' <summary>
     ''' Busy flag for showEquityDerivVar: set True before the simulation starts and cleared after
     ''' the Try block, so a second call made while one is running returns at once.
     ''' </summary>
-    Private ag As Boolean
+    Private boolVarBusy As Boolean
     ''' <summary>
-    ''' Number of simulation steps; zero until the first run, which sets it to 500 and builds ab, so
+    ''' Number of simulation steps; zero until the first run, which sets it to 500 and builds simBenchReturns, so
     ''' later runs skip the setup.
     ''' </summary>
-    Private am As Integer
+    Private nSimSteps As Integer
 
     ''' <summary>
     ''' Sizes the benchmark future hedge from the weighted beta of the stock positions, lays out the
@@ -40,13 +40,13 @@ Partial Module modRTAccountsTrade
 
         Dim strBench As String
         Dim iStockWeightsTotal As Double
-        Dim bmBeta As Double
-        Dim vDeltaWeight As Single
+        Dim portBeta As Double
+        Dim undBeta As Single
         Dim cStock As clsTraderStock
-        Dim bmBeta1 As Double
+        Dim bmPrice As Double
         Dim cEqFut As clsTraderEquityFuture
         Dim iEqFutRow, i As Integer
-        Dim iVal As Single
+        Dim undPrice As Single
         Dim contractSize As Single
 
         ' The currency's benchmark name is the key used for every benchmark lookup below.
@@ -55,17 +55,17 @@ Partial Module modRTAccountsTrade
         ' Work proceeds only when stocks(strBench) evaluates true, which guards the
         ' stocks.item(strBench) lookup on the next line.
         If stocks(strBench) Then
-            ' bmBeta1 holds the benchmark's getPrice(13) value, not a beta; it is the index level
-            ' that the contract count is divided by.
-            bmBeta1 = CType(stocks.item(strBench), clsTraderStock).getPrice(13)
+            ' bmPrice is the benchmark's getPrice(13) value, the index level that the contract
+            ' count is divided by.
+            bmPrice = CType(stocks.item(strBench), clsTraderStock).getPrice(13)
 
             ' A zero or negative level would make the hedge division below meaningless, so in that
             ' case the grid is not touched at all.
-            If bmBeta1 > 0 Then
+            If bmPrice > 0 Then
 
                 'first, get the stock position values and weights and average weight
                 iStockWeightsTotal = 0
-                bmBeta = 0
+                portBeta = 0
                 ' First pass totals position values; the weights in the second pass need the full
                 ' total before any of them can be formed.
                 For Each cStock In stocks.values
@@ -82,21 +82,21 @@ Partial Module modRTAccountsTrade
                         ' Weight is the stock's share of the total, e.g. positions of 600 and 400
                         ' give weights of 0.6 and 0.4.
                         cStock.weight = cStock.getPositionValue() / iStockWeightsTotal
-                        ' Weighted portfolio beta: with betas 1.0 and 1.5 on those weights, bmBeta
+                        ' Weighted portfolio beta: with betas 1.0 and 1.5 on those weights, portBeta
                         ' = 0.6 + 0.6 = 1.2.
-                        bmBeta = bmBeta + (cStock.beta * cStock.weight)
+                        portBeta = portBeta + (cStock.beta * cStock.weight)
 
                     Next
 
                 Else 'if the equity position is zero for this particular currency
 
-                    ' With no stock value the weights are zeroed, so bmBeta stays 0 and every
+                    ' With no stock value the weights are zeroed, so portBeta stays 0 and every
                     ' computed hedge below comes out as 0.
                     For Each cStock In stocks.values
 
                         cStock.setSecurityParameters(0)
                         cStock.weight = 0
-                        bmBeta = bmBeta + (cStock.beta * cStock.weight)
+                        portBeta = portBeta + (cStock.beta * cStock.weight)
 
                     Next
                 End If
@@ -115,9 +115,9 @@ Partial Module modRTAccountsTrade
                     .set_TextMatrix(0, 2, "Beta")
                     .set_TextMatrix(1, 0, strBench)
                     .set_TextMatrix(2, 0, "Equity Portfolio")
-                    .set_TextMatrix(1, 1, FormatNumber(bmBeta1, 2, TriState.True, TriState.True, TriState.True))
+                    .set_TextMatrix(1, 1, FormatNumber(bmPrice, 2, TriState.True, TriState.True, TriState.True))
                     .set_TextMatrix(2, 1, FormatNumber(iStockWeightsTotal, 2, TriState.True, TriState.True, TriState.True))
-                    .set_TextMatrix(2, 2, FormatNumber(bmBeta, 4, TriState.True, TriState.True, TriState.True))
+                    .set_TextMatrix(2, 2, FormatNumber(portBeta, 4, TriState.True, TriState.True, TriState.True))
 
                     .set_TextMatrix(3, 1, "Underlying Index")
                     .set_TextMatrix(3, 2, "Index Value")
@@ -153,12 +153,12 @@ Partial Module modRTAccountsTrade
                             ' The underlying's getPrice(13) value is shown as the index value;
                             ' an underlying not present in stocks shows as 0.
                             If stocks(cEqFut.underlyingAsset) Then
-                                iVal = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).getPrice(13)
+                                undPrice = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).getPrice(13)
                             Else
-                                iVal = 0
+                                undPrice = 0
                             End If
 
-                            .set_TextMatrix(iEqFutRow, 2, FormatNumber(iVal, 4))
+                            .set_TextMatrix(iEqFutRow, 2, FormatNumber(undPrice, 4))
                             ' Contract size comes from the future's ticker row; zero or less
                             ' leaves the hedge column as N/A.
                             contractSize = getContractSize(cEqFut.getTickerRow())
@@ -172,25 +172,25 @@ Partial Module modRTAccountsTrade
                                     ' Contracts = value × beta / (size × index level), e.g.
                                     ' 1,000,000 × 1.2 / (50 × 4000) = 6, shown negated as -6.0000
                                     ' because the hedge is a short position.
-                                    contractSize = iStockWeightsTotal * bmBeta / (contractSize * bmBeta1)
+                                    contractSize = iStockWeightsTotal * portBeta / (contractSize * bmPrice)
                                     .set_TextMatrix(iEqFutRow, 4, FormatNumber((-contractSize), 4, TriState.True, TriState.False, TriState.True))
                                     .set_TextMatrix(iEqFutRow, 3, "1.0000")
                                 Else
                                     If stocks(cEqFut.underlyingAsset) Then
-                                        ' vDeltaWeight takes the underlying stock's beta; if the
+                                        ' undBeta takes the underlying stock's beta; if the
                                         ' underlying is not in stocks, columns 3 and 4 stay blank
                                         ' for this row.
-                                        vDeltaWeight = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).beta
+                                        undBeta = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).beta
 
                                         ' A zero beta would divide by zero in the rescaling, so it
                                         ' is shown as 0.0000 with N/A contracts.
-                                        If vDeltaWeight <> 0 Then
-                                            contractSize = iStockWeightsTotal * bmBeta / (contractSize * bmBeta1)
+                                        If undBeta <> 0 Then
+                                            contractSize = iStockWeightsTotal * portBeta / (contractSize * bmPrice)
                                             ' The benchmark-based count is divided by the
                                             ' underlying's beta, e.g. 6 / 1.5 = 4 contracts, shown
                                             ' as -4.0000.
-                                            contractSize = contractSize / vDeltaWeight
-                                            .set_TextMatrix(iEqFutRow, 3, FormatNumber(vDeltaWeight, 4, TriState.True, TriState.False, TriState.True))
+                                            contractSize = contractSize / undBeta
+                                            .set_TextMatrix(iEqFutRow, 3, FormatNumber(undBeta, 4, TriState.True, TriState.False, TriState.True))
                                             .set_TextMatrix(iEqFutRow, 4, FormatNumber(-contractSize, 4, TriState.True, TriState.False, TriState.True))
                                         Else
                                             .set_TextMatrix(iEqFutRow, 3, "0.0000")
@@ -221,26 +221,26 @@ Partial Module modRTAccountsTrade
 
         Dim strBench As String
         Dim iStockWeightsTotal As Double
-        Dim bmBeta, iFutWeightsTotal, bmPrice As Double
-        Dim vDeltaWeight As Single
+        Dim futBeta, iFutWeightsTotal, stockBeta As Double
+        Dim undBeta As Single
         Dim cStock As clsTraderStock
-        Dim bmBeta1 As Double
+        Dim bmPrice As Double
         Dim cEqFut As clsTraderEquityFuture
         Dim iEqFutRow, i As Integer
-        Dim u_Val As Single
+        Dim undPrice As Single
         Dim contractSize As Single
-        Dim bWt As Double
+        Dim futUndBeta As Double
 
         strBench = cCurrency.stockBenchMark
 
         If stocks(strBench) Then
-            bmBeta1 = CType(stocks.item(strBench), clsTraderStock).getPrice(13)
+            bmPrice = CType(stocks.item(strBench), clsTraderStock).getPrice(13)
 
-            If bmBeta1 > 0 Then
+            If bmPrice > 0 Then
 
                 'first, get the stock position values and weights and average weight
                 iStockWeightsTotal = 0
-                bmPrice = 0
+                stockBeta = 0
                 For Each cStock In stocks.values
                     ' The total uses absolute lastValue, but the beta sum below uses the signed
                     ' value, so short stocks lower the weighted beta: long 600 at beta 1.0 and
@@ -255,15 +255,15 @@ Partial Module modRTAccountsTrade
 
                         'setting and calculating position values
                         cStock.setSecurityParameters(0)
-                        ' bmPrice accumulates the stock book's weighted beta, despite its name; it
-                        ' stays 0 when the stock total is 0.
-                        bmPrice = bmPrice + (cStock.beta * cStock.lastValue / iStockWeightsTotal)
+                        ' stockBeta accumulates the stock book's weighted beta; it stays 0 when the
+                        ' stock total is 0.
+                        stockBeta = stockBeta + (cStock.beta * cStock.lastValue / iStockWeightsTotal)
                     Next
                 End If
 
                 'now, get the value and weighted beta for the futures portfolio
                 iFutWeightsTotal = 0
-                bmBeta = 0
+                futBeta = 0
                 ' Futures exposure is the sum of |getPrice(13) × quantity|, after each future's
                 ' parameters are refreshed.
                 For Each cEqFut In eqFuts.values
@@ -275,13 +275,13 @@ Partial Module modRTAccountsTrade
                         ' A future whose underlying is found in stocks uses that stock's beta; any
                         ' other counts with a beta of 1.
                         If stocks(cEqFut.underlyingAsset) Then
-                            bWt = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).beta
+                            futUndBeta = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).beta
                         Else
-                            bWt = 1
+                            futUndBeta = 1
                         End If
                         ' Signed exposure over the absolute total, so short futures subtract from
                         ' the futures beta in the same way as short stocks.
-                        bmBeta = bmBeta + bWt * cEqFut.getPrice(13) * cEqFut.getQty / iFutWeightsTotal
+                        futBeta = futBeta + futUndBeta * cEqFut.getPrice(13) * cEqFut.getQty / iFutWeightsTotal
                     Next
                 End If
 
@@ -296,13 +296,13 @@ Partial Module modRTAccountsTrade
                     .set_TextMatrix(0, 1, "Last Value")
                     .set_TextMatrix(0, 2, "Beta")
                     .set_TextMatrix(1, 0, strBench)
-                    .set_TextMatrix(1, 1, FormatNumber(bmBeta1, 2, TriState.True, TriState.True, TriState.True))
+                    .set_TextMatrix(1, 1, FormatNumber(bmPrice, 2, TriState.True, TriState.True, TriState.True))
                     .set_TextMatrix(2, 0, "Stock Portfolio")
                     .set_TextMatrix(2, 1, FormatNumber(iStockWeightsTotal, 2, TriState.True, TriState.True, TriState.True))
-                    .set_TextMatrix(2, 2, FormatNumber(bmPrice, 4, TriState.True, TriState.True, TriState.True))
+                    .set_TextMatrix(2, 2, FormatNumber(stockBeta, 4, TriState.True, TriState.True, TriState.True))
                     .set_TextMatrix(3, 0, "Futures Portfolio")
                     .set_TextMatrix(3, 1, FormatNumber(iFutWeightsTotal, 2, TriState.True, TriState.True, TriState.True))
-                    .set_TextMatrix(3, 2, FormatNumber(bmBeta, 4, TriState.True, TriState.True, TriState.True))
+                    .set_TextMatrix(3, 2, FormatNumber(futBeta, 4, TriState.True, TriState.True, TriState.True))
                     .set_TextMatrix(4, 0, "Stock and Futures Portfolio")
                     .set_TextMatrix(4, 1, FormatNumber(iStockWeightsTotal + iFutWeightsTotal, 2, TriState.True, TriState.True, TriState.True))
                     ' Both totals are sums of absolute values, so the combined value is zero only
@@ -314,7 +314,7 @@ Partial Module modRTAccountsTrade
                         iStockWeightsTotal = System.Math.Abs(iStockWeightsTotal) / System.Math.Abs(iStockWeightsTotal + iFutWeightsTotal)
                         iFutWeightsTotal = 1 - iStockWeightsTotal
                         ' Blended beta = stock beta × stock share + futures beta × futures share.
-                        .set_TextMatrix(4, 2, FormatNumber(bmPrice * iStockWeightsTotal + bmBeta * iFutWeightsTotal, 4, TriState.True, TriState.True, TriState.True))
+                        .set_TextMatrix(4, 2, FormatNumber(stockBeta * iStockWeightsTotal + futBeta * iFutWeightsTotal, 4, TriState.True, TriState.True, TriState.True))
                     Else
                         .set_TextMatrix(4, 2, "N/A")
                     End If
@@ -351,12 +351,12 @@ Partial Module modRTAccountsTrade
                             .set_TextMatrix(iEqFutRow, 1, cEqFut.underlyingAsset)
 
                             If stocks(cEqFut.underlyingAsset) Then
-                                u_Val = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).getPrice(13)
+                                undPrice = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).getPrice(13)
                             Else
-                                u_Val = 0
+                                undPrice = 0
                             End If
 
-                            .set_TextMatrix(iEqFutRow, 2, FormatNumber(u_Val, 4))
+                            .set_TextMatrix(iEqFutRow, 2, FormatNumber(undPrice, 4))
                             contractSize = getContractSize(cEqFut.getTickerRow())
                             .set_TextMatrix(iEqFutRow, 5, FormatNumber(contractSize, 2, TriState.True, TriState.False, TriState.True))
 
@@ -365,22 +365,22 @@ Partial Module modRTAccountsTrade
                                 If cEqFut.underlyingAsset = strBench Then
                                     ' iStockWeightsTotal here is the share from the summary step
                                     ' when the combined total was nonzero, so the count is share ×
-                                    ' bmPrice / (size × index level).
-                                    contractSize = iStockWeightsTotal * bmPrice / (contractSize * bmBeta1)
+                                    ' stockBeta / (size × index level).
+                                    contractSize = iStockWeightsTotal * stockBeta / (contractSize * bmPrice)
                                     .set_TextMatrix(iEqFutRow, 4, FormatNumber((-contractSize), 4, TriState.True, TriState.False, TriState.True))
                                     .set_TextMatrix(iEqFutRow, 3, "1.0000")
                                 Else
                                     If stocks(cEqFut.underlyingAsset) Then
-                                        vDeltaWeight = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).beta
+                                        undBeta = CType(stocks.item(cEqFut.underlyingAsset), clsTraderStock).beta
 
                                         ' A zero beta for the underlying is shown as 0.0000 with
                                         ' N/A contracts, which avoids dividing by zero.
-                                        If vDeltaWeight <> 0 Then
+                                        If undBeta <> 0 Then
 
-                                            contractSize = iStockWeightsTotal * bmPrice / (contractSize * bmBeta1)
-                                            contractSize = contractSize / vDeltaWeight
+                                            contractSize = iStockWeightsTotal * stockBeta / (contractSize * bmPrice)
+                                            contractSize = contractSize / undBeta
 
-                                            .set_TextMatrix(iEqFutRow, 3, FormatNumber(vDeltaWeight, 4, TriState.True, TriState.False, TriState.True))
+                                            .set_TextMatrix(iEqFutRow, 3, FormatNumber(undBeta, 4, TriState.True, TriState.False, TriState.True))
                                             .set_TextMatrix(iEqFutRow, 4, FormatNumber(-contractSize, 4, TriState.True, TriState.False, TriState.True))
                                         Else
                                             .set_TextMatrix(iEqFutRow, 3, "0.0000")
@@ -411,8 +411,8 @@ Partial Module modRTAccountsTrade
                                            ByVal eqFuts As clsGARRERIAHashList)
 
         'skip if a calculation is already running
-        If ag Then
-            ' Returns before any state changes, so an early exit never clears ag for the call that
+        If boolVarBusy Then
+            ' Returns before any state changes, so an early exit never clears boolVarBusy for the call that
             ' is still running.
             Exit Sub
         End If
@@ -479,31 +479,31 @@ Partial Module modRTAccountsTrade
 
             ' Setup runs only once, so the benchmark series keeps the r and stockVols from the
             ' first call even if they change later.
-            If am = 0 Then
+            If nSimSteps = 0 Then
                 Randomize() 'to start up random number
-                am = 500
-                ac = 0.004
-                ad = Math.Sqrt(ac)
-                ReDim ab(am)
-                For j = 1 To am
-                    ' Each benchmark return is drift r × ac plus a normRand draw scaled by vol ×
-                    ' √ac.
-                    ab(j) = r * ac + normRand() * stockVols * ad
+                nSimSteps = 500
+                stepYears = 0.004
+                sqrtStep = Math.Sqrt(stepYears)
+                ReDim simBenchReturns(nSimSteps)
+                For j = 1 To nSimSteps
+                    ' Each benchmark return is drift r × stepYears plus a normRand draw scaled by vol ×
+                    ' √stepYears.
+                    simBenchReturns(j) = r * stepYears + normRand() * stockVols * sqrtStep
                 Next
-                ag = False
+                boolVarBusy = False
             End If
 
             ' Set only after all early exits, and cleared again after the Try block.
-            ag = True
+            boolVarBusy = True
 
             secCollection = New Hashtable
             'reset the returns for all the stuff from the last time through
-            ReDim vStocks95(am)
+            ReDim vStocks95(nSimSteps)
             ' Every result array is reallocated on each call, so nothing carries over from an
             ' earlier run.
-            ReDim vStocksCallPuts95(am)
-            ReDim vFutsTrp95(am)
-            ReDim vTotals95(am)
+            ReDim vStocksCallPuts95(nSimSteps)
+            ReDim vFutsTrp95(nSimSteps)
+            ReDim vTotals95(nSimSteps)
 
             rf = cCurrency.getRiskFree
 
@@ -547,7 +547,7 @@ Partial Module modRTAccountsTrade
 
 
             'For each step, get a price relative, then compute the return of each position, recording the results
-            For i = 1 To am
+            For i = 1 To nSimSteps
 
 
                 ' Each step's sums are reset before accumulating.
@@ -558,9 +558,9 @@ Partial Module modRTAccountsTrade
 
                 For Each cStock In stocks.values
 
-                    ' One-factor move, e.g. p1 100, rf 0.05, ac 0.004, beta 1.2 and ab(i) 0.0102:
+                    ' One-factor move, e.g. p1 100, rf 0.05, stepYears 0.004, beta 1.2 and simBenchReturns(i) 0.0102:
                     ' 100 × (1 + 0.0002 + 1.2 × 0.01) = 101.22.
-                    cStock.p2 = cStock.p1 * (1 + rf * ac + cStock.beta * (ab(i) - rf * ac))
+                    cStock.p2 = cStock.p1 * (1 + rf * stepYears + cStock.beta * (simBenchReturns(i) - rf * stepYears))
                     ' Position profit is the price change times quantity, e.g. 1.22 × 10 = 12.2.
                     vReturnOnPos = (cStock.p2 - cStock.p1) * cStock.getQty()
                     CType(secCollection(cStock.secName), ArrayList).Add(vReturnOnPos)
@@ -617,7 +617,7 @@ Partial Module modRTAccountsTrade
 
             ' CInt(500 × 0.05) = 25 picks the 95% point; the sign is dropped so a loss shows as a
             ' positive figure.
-            iPointInArray = CInt(am * 0.05)
+            iPointInArray = CInt(nSimSteps * 0.05)
             frmClient.grdSupport.set_TextMatrix(0, 1, "95%")
             frmClient.grdSupport.set_TextMatrix(1, 1, FormatNumber(Math.Abs(vTotals95(iPointInArray)), 2, TriState.True, TriState.True, TriState.True))
             frmClient.grdSupport.set_TextMatrix(2, 1, FormatNumber(Math.Abs(vStocks95(iPointInArray)), 2, TriState.True, TriState.True, TriState.True))
@@ -625,7 +625,7 @@ Partial Module modRTAccountsTrade
             frmClient.grdSupport.set_TextMatrix(4, 1, FormatNumber(Math.Abs(vFutsTrp95(iPointInArray)), 2, TriState.True, TriState.True, TriState.True))
 
             ' CInt(500 × 0.01) = 5 picks the 99% point from the same sorted arrays.
-            iPointInArray = CInt(am * 0.01)
+            iPointInArray = CInt(nSimSteps * 0.01)
             frmClient.grdSupport.set_TextMatrix(0, 2, "99%")
             frmClient.grdSupport.set_TextMatrix(1, 2, FormatNumber(Math.Abs(vTotals95(iPointInArray)), 2, TriState.True, TriState.True, TriState.True))
             frmClient.grdSupport.set_TextMatrix(2, 2, FormatNumber(Math.Abs(vStocks95(iPointInArray)), 2, TriState.True, TriState.True, TriState.True))
@@ -657,17 +657,17 @@ Partial Module modRTAccountsTrade
                 ' Securities without a position are skipped, though their returns were still
                 ' simulated.
                 If cStock.hasPosition Then
-                    ' Each list holds am results; after an ascending sort, indices 25 and 5 give
+                    ' Each list holds nSimSteps results; after an ascending sort, indices 25 and 5 give
                     ' the same 95% and 99% points used for the totals.
                     CType(secCollection(cStock.secName), ArrayList).Sort()
                     iRow = iRow + 1
                     frmClient.grdSupport.set_TextMatrix(iRow, 0, cStock.secName)
-                    iPointInArray = CInt(am * 0.05)
+                    iPointInArray = CInt(nSimSteps * 0.05)
                     ' CSng unboxes the Single stored when the return was added to the list.
                     vReturnOnPos = CSng(CType(secCollection(cStock.secName), ArrayList)(iPointInArray))
                     vReturnOnPos = Math.Abs(vReturnOnPos)
                     frmClient.grdSupport.set_TextMatrix(iRow, 1, FormatNumber(vReturnOnPos, 2, TriState.True, TriState.True, TriState.True))
-                    iPointInArray = CInt(am * 0.01)
+                    iPointInArray = CInt(nSimSteps * 0.01)
                     vReturnOnPos = CSng(CType(secCollection(cStock.secName), ArrayList)(iPointInArray))
                     vReturnOnPos = Math.Abs(vReturnOnPos)
                     frmClient.grdSupport.set_TextMatrix(iRow, 2, FormatNumber(vReturnOnPos, 2, TriState.True, TriState.True, TriState.True))
@@ -683,11 +683,11 @@ Partial Module modRTAccountsTrade
                         CType(secCollection(cEqOpt.secName), ArrayList).Sort()
                         iRow = iRow + 1
                         frmClient.grdSupport.set_TextMatrix(iRow, 0, cEqOpt.secName)
-                        iPointInArray = CInt(am * 0.05)
+                        iPointInArray = CInt(nSimSteps * 0.05)
                         vReturnOnPos = CSng(CType(secCollection(cEqOpt.secName), ArrayList)(iPointInArray))
                         vReturnOnPos = Math.Abs(vReturnOnPos)
                         frmClient.grdSupport.set_TextMatrix(iRow, 1, FormatNumber(vReturnOnPos, 2, TriState.True, TriState.True, TriState.True))
-                        iPointInArray = CInt(am * 0.01)
+                        iPointInArray = CInt(nSimSteps * 0.01)
                         vReturnOnPos = CSng(CType(secCollection(cEqOpt.secName), ArrayList)(iPointInArray))
                         vReturnOnPos = Math.Abs(vReturnOnPos)
                         frmClient.grdSupport.set_TextMatrix(iRow, 2, FormatNumber(vReturnOnPos, 2, TriState.True, TriState.True, TriState.True))
@@ -704,12 +704,12 @@ Partial Module modRTAccountsTrade
                         CType(secCollection(cEqFut.secName), ArrayList).Sort()
                         iRow = iRow + 1
                         frmClient.grdSupport.set_TextMatrix(iRow, 0, cEqFut.secName)
-                        iPointInArray = CInt(am * 0.05)
+                        iPointInArray = CInt(nSimSteps * 0.05)
                         vReturnOnPos = CSng(CType(secCollection(cEqFut.secName), ArrayList)(iPointInArray))
                         vReturnOnPos = Math.Abs(vReturnOnPos)
                         frmClient.grdSupport.set_TextMatrix(iRow, 1, FormatNumber(vReturnOnPos, 2, TriState.True, TriState.True, TriState.True))
 
-                        iPointInArray = CInt(am * 0.01)
+                        iPointInArray = CInt(nSimSteps * 0.01)
                         vReturnOnPos = CSng(CType(secCollection(cEqFut.secName), ArrayList)(iPointInArray))
                         vReturnOnPos = Math.Abs(vReturnOnPos)
                         frmClient.grdSupport.set_TextMatrix(iRow, 2, FormatNumber(vReturnOnPos, 2, TriState.True, TriState.True, TriState.True))
@@ -717,14 +717,14 @@ Partial Module modRTAccountsTrade
                 Next
             End If
         Catch ex As Exception
-            ' Any exception shows the full error text and then falls through, so ag is still
+            ' Any exception shows the full error text and then falls through, so boolVarBusy is still
             ' cleared below.
             traderMsgBox("Error in Equity Derivatives Var.  Please report this to GARRERIA at support@example.com. The error is: " & ex.ToString, System.Drawing.Color.LightSkyBlue)
         End Try
 
         ' Clearing the flag here, after the Try block, lets the next call run whether this one
         ' finished or failed.
-        ag = False
+        boolVarBusy = False
 
     End Sub
 

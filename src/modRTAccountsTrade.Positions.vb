@@ -33,13 +33,13 @@ Partial Module modRTAccountsTrade
         End If
         Dim iRow As Integer
         Dim Stock As clsTraderStock
-        Dim iCellQty As Single, iQty As Integer
+        Dim dMarMV As Single, iQty As Integer
         Dim index As Integer
         Dim sngPrice As Single, sngPreviousPrice As Single
         Dim sngPositionValue As Single, sngPreviousValue As Single
-        Dim dMarQty As Single, dMarMV As Single, dMarLoan As Single, dMarDeposit As Single
-        Dim dCashHeld As Single, dShortQty As Single, dShortMV As Single
-        Dim dShortProceeds As Single
+        Dim dMarQty As Single, dMarEquity As Single, dMarLoan As Single, dMarDeposit As Single
+        Dim dCashHeld As Single, dShortQty As Single, dShortEquity As Single
+        Dim dShortMV As Single
         Dim dShortDeposit As Single
         Dim sngVWAPBuy As Single
         Dim sngVWAPSell As Single
@@ -48,7 +48,7 @@ Partial Module modRTAccountsTrade
         Dim sngTotalCost As Single
         ' Sum of getPositionValue over the shown stocks, used later to turn each value into a
         ' percentage weight.
-        Dim sngTotalWeight As Single = 0.0#
+        Dim sngTotalValue As Single = 0.0#
 
         iRow = iRowStart
 
@@ -122,7 +122,7 @@ Partial Module modRTAccountsTrade
                 ' The weight total and the pie both use getPositionValue; the variable is then
                 ' reused for lastValue, which drives the Last Value, gain/loss and today's
                 ' columns.
-                sngTotalWeight = sngTotalWeight + sngPositionValue
+                sngTotalValue = sngTotalValue + sngPositionValue
                 sngPositionValue = Stock.lastValue()
                 frmClient.grdDisplay.set_TextMatrix(iRow, 3, FormatNumber(sngPositionValue, 2))
 
@@ -168,8 +168,8 @@ Partial Module modRTAccountsTrade
                 ' These three calls fill the local variables through their arguments. Their
                 ' results overwrite the values left by the previous stock, so every column below
                 ' is always rewritten for each row.
-                Stock.getMarginInfo(dMarQty, dMarDeposit, dMarLoan, dMarMV, iCellQty)
-                Stock.getShortInfo(dShortQty, dShortDeposit, dCashHeld, dShortMV, dShortProceeds)
+                Stock.getMarginInfo(dMarQty, dMarDeposit, dMarLoan, dMarEquity, dMarMV)
+                Stock.getShortInfo(dShortQty, dShortDeposit, dCashHeld, dShortEquity, dShortMV)
                 Stock.getVWAPInfo(sngVWAPBuy, lBuyVolume, sngVWAPSell, lSellVolume)
 
                 ' Cash quantity is total quantity minus margin quantity plus short quantity. For
@@ -178,13 +178,13 @@ Partial Module modRTAccountsTrade
                 frmClient.grdDisplay.set_TextMatrix(iRow, 14, FormatNumber(dMarQty, 0))
                 frmClient.grdDisplay.set_TextMatrix(iRow, 15, FormatNumber(dMarDeposit, 2))
                 frmClient.grdDisplay.set_TextMatrix(iRow, 16, FormatNumber(dMarLoan, 2))
-                frmClient.grdDisplay.set_TextMatrix(iRow, 17, FormatNumber(dMarMV, 2))
-                frmClient.grdDisplay.set_TextMatrix(iRow, 18, FormatNumber(iCellQty, 2))
+                frmClient.grdDisplay.set_TextMatrix(iRow, 17, FormatNumber(dMarEquity, 2))
+                frmClient.grdDisplay.set_TextMatrix(iRow, 18, FormatNumber(dMarMV, 2))
                 frmClient.grdDisplay.set_TextMatrix(iRow, 19, FormatNumber(dShortQty, 0))
                 frmClient.grdDisplay.set_TextMatrix(iRow, 20, FormatNumber(dShortDeposit, 2))
                 frmClient.grdDisplay.set_TextMatrix(iRow, 21, FormatNumber(dCashHeld, 2))
-                frmClient.grdDisplay.set_TextMatrix(iRow, 22, FormatNumber(dShortMV, 2))
-                frmClient.grdDisplay.set_TextMatrix(iRow, 23, FormatNumber(dShortProceeds, 2))
+                frmClient.grdDisplay.set_TextMatrix(iRow, 22, FormatNumber(dShortEquity, 2))
+                frmClient.grdDisplay.set_TextMatrix(iRow, 23, FormatNumber(dShortMV, 2))
                 frmClient.grdDisplay.set_TextMatrix(iRow, 24, FormatNumber(Stock.getDividends(), 2))
                 frmClient.grdDisplay.set_TextMatrix(iRow, 25, FormatNumber(Stock.getPositionValue(), 2))
                 frmClient.grdDisplay.set_TextMatrix(iRow, 26, FormatNumber(sngVWAPBuy, 2))
@@ -196,13 +196,13 @@ Partial Module modRTAccountsTrade
         ' This second pass must walk the list in the same order and with the same hasPosition test
         ' as the first pass, so that iRow lands on the same rows. If the total is not positive, no
         ' weights are written, and every stock's weight field keeps whatever it held before.
-        If sngTotalWeight > 0.0# Then
+        If sngTotalValue > 0.0# Then
             iRow = iRowStart
             For Each Stock In stocks.values()
                 If Stock.hasPosition() Then
                     ' Weight is the stock's share of the summed position values. For example, 250
                     ' out of a total of 1000 gives 0.25, shown as 25.00.
-                    Stock.weight = Stock.getPositionValue / sngTotalWeight
+                    Stock.weight = Stock.getPositionValue / sngTotalValue
                     iRow = iRow + 1
                     frmClient.grdDisplay.set_TextMatrix(iRow, 4, FormatNumber(Stock.weight * 100.0F, 2))
                 Else

@@ -490,20 +490,20 @@ Partial Module modRTAccountsTrade
     ''' fields go through myToSingle and myToInteger.
     ''' </summary>
     Friend Sub tradeConfirmMessage(ByVal strMsg() As String)
-        Dim xPrice As Single, volatility As Single
-        Dim confirmMsg, xsecName, xtradeAction As String, xMaxTrades As Integer
+        Dim xPrice As Single, xQty As Single
+        Dim confirmMsg, xsecName, xtradeAction As String, xTradesLeft As Integer
 
         xsecName = strMsg(2).ToUpper
         xtradeAction = strMsg(3)
         xPrice = myToSingle(strMsg(4))
-        volatility = myToSingle(strMsg(5))
-        xMaxTrades = myToInteger(strMsg(6))
-        tradesLeft = xMaxTrades
+        xQty = myToSingle(strMsg(5))
+        xTradesLeft = myToInteger(strMsg(6))
+        tradesLeft = xTradesLeft
 
         ' Field 7 is passed unchanged to updateAutoTrade.
         updateAutoTrade(strMsg(7))
 
-        confirmMsg = xsecName & " of " & volatility & " of " & xtradeAction
+        confirmMsg = xsecName & " of " & xQty & " of " & xtradeAction
         confirmMsg = confirmMsg & " at " & FormatNumber(xPrice, 4)
 
         strTradeConfirmMessage = "Trade Confirmation: " & confirmMsg
@@ -513,7 +513,7 @@ Partial Module modRTAccountsTrade
         frmSessionHistory.grdPortfolio.Rows = nHistory + 1
         frmSessionHistory.grdPortfolio.set_TextMatrix(nHistory, 0, strServerTime)
         frmSessionHistory.grdPortfolio.set_TextMatrix(nHistory, 1, confirmMsg)
-        frmSessionHistory.grdPortfolio.set_TextMatrix(nHistory, 2, "Trades left today: " & xMaxTrades)
+        frmSessionHistory.grdPortfolio.set_TextMatrix(nHistory, 2, "Trades left today: " & xTradesLeft)
     End Sub
 
     ''' <summary>

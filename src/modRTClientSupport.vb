@@ -690,26 +690,26 @@ Module modRTClientSupport
             If strTradeStatus = "executed" OrElse strTradeStatus = CStr(iAutoTradeRow) Then Continue For
             Dim strTicker As String = myToString(mtrxAutoTrade(iAutoTradeRow, 1))
             'makes sure that this title is in the display list and is in the ticker table
-            Dim strName, strCurrency, strActionName As String
+            Dim strCurrency, strSecName, strActionName As String
             Dim iTicker As Integer
             Dim Qty, marketQuote As Single
             Dim bValidTrade As Boolean
             bValidTrade = False
             For iTicker = 2 To nMaxTickers
                 ' Matching is case-insensitive and only displayed tickers qualify. Column 3 of the
-                ' ticker row is used as the name and column 2 as the currency. Every path inside a
+                ' ticker row is the currency and column 2 the security. Every path inside a
                 ' match leaves the loop, so only the first match counts.
                 If tickerDisplay(iTicker) > 0 And mtrxTickers(iTicker, 1).ToLower = strTicker.ToLower Then
-                    strName = mtrxTickers(iTicker, 3)
-                    strCurrency = mtrxTickers(iTicker, 2)
+                    strCurrency = mtrxTickers(iTicker, 3)
+                    strSecName = mtrxTickers(iTicker, 2)
                     strActionName = myToString(mtrxAutoTrade(iAutoTradeRow, 2))
                     'checks that this is a valid order
-                    If currencies(strName) And currencies(strCurrency) Then
+                    If currencies(strCurrency) And currencies(strSecName) Then
+                        bValidTrade = CType(currencies.item(strSecName), clsTraderCurrency).checkValidAutoTradeOrder( _
+                                       strActionName, strSecName)
+                    ElseIf currencies(strCurrency) Then
                         bValidTrade = CType(currencies.item(strCurrency), clsTraderCurrency).checkValidAutoTradeOrder( _
-                                       strActionName, strCurrency)
-                    ElseIf currencies(strName) Then
-                        bValidTrade = CType(currencies.item(strName), clsTraderCurrency).checkValidAutoTradeOrder( _
-                                        strActionName, strCurrency)
+                                        strActionName, strSecName)
                     End If
                     If Not bValidTrade Then Exit For
                     Dim strCompare As String = myToString(mtrxAutoTrade(iAutoTradeRow, 3))
