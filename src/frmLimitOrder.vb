@@ -288,10 +288,10 @@ Public Class frmLimitOrder
         If strTic = "" Then Return
         Dim strType As String = getOrderType()
         If strType = "" Then Return
-        Dim decPrice, decQty As Double
+        Dim dblPrice, dblQty As Double
 
-        decQty = myToDouble(txtQty.Text)
-        If decQty <= 0 Then
+        dblQty = myToDouble(txtQty.Text)
+        If dblQty <= 0 Then
             traderMsgBox("Please enter a positive quantity", Color.Red)
             Return
         End If
@@ -299,12 +299,12 @@ Public Class frmLimitOrder
         Dim strPrice As String
 
         If rdMktOrder.Checked = False Then
-            decPrice = myToDouble(txtPrice.Text)
-            If decPrice <= 0 Then
+            dblPrice = myToDouble(txtPrice.Text)
+            If dblPrice <= 0 Then
                 traderMsgBox("Please enter a positive limit/stop price or trail amount", Color.Red)
                 Return
             End If
-            strPrice = "/" & decPrice.ToString("F4", serverCultureInfo)
+            strPrice = "/" & dblPrice.ToString("F4", serverCultureInfo)
 
 
         Else
@@ -313,7 +313,7 @@ Public Class frmLimitOrder
 
         ' After submitting, a get_po request is sent so the parked list can be refreshed with the
         ' new order.
-        sendMessageToServer("submit_po", strTic & ChrW(28) & strType & strPrice & ChrW(28) & decQty.ToString("F4", serverCultureInfo) & ChrW(28), True)
+        sendMessageToServer("submit_po", strTic & ChrW(28) & strType & strPrice & ChrW(28) & dblQty.ToString("F4", serverCultureInfo) & ChrW(28), True)
         'send get_po
         sendMessageToServer("get_po", "get_po", True)
     End Sub
@@ -387,9 +387,9 @@ Public Class frmLimitOrder
         Dim ChkCell As DataGridViewCheckBoxCell
         Dim dgr As DataGridViewRow
         Dim intCounter As Integer = 0
-        Dim strOrderType As String
+        Dim strOrderLabel As String
         Dim strParams As String
-        Dim strTicker As String
+        Dim strOrderType As String
         ' Each checked row is sent as its own message. A check box that was never touched has a
         ' Value of Nothing, so it is tested before the comparison with True.
         For Each dgr In dg1.Rows
@@ -402,19 +402,18 @@ Public Class frmLimitOrder
                     ' empty fourth field.
                     If String.IsNullOrEmpty(CStr(dgr.Cells(cPriceCol).Value)) Then
                         strParams = dgr.Cells(cQtyCol).Value
-                        strOrderType = "manual"
+                        strOrderLabel = "manual"
 
                     Else
                         strParams = dgr.Cells(cPriceCol).Value & ChrW(31) & dgr.Cells(cQtyCol).Value
-                        strOrderType = ""
+                        strOrderLabel = ""
                     End If
                     
-                    ' strTicker actually receives the OrderType cell. That value becomes both the
-                    ' message type and the second field, while the ticker itself comes from
-                    ' cTickerCol.
-                    strTicker = dgr.Cells(cOrderTypeCol).Value
-                    sendMessageToServer(strTicker, dgr.Cells(cTickerCol).Value & ChrW(28) & strTicker & ChrW(28) _
-                                        & strParams & ChrW(28) & strOrderType, True)
+                    ' The OrderType cell becomes both the message type and the second field, while
+                    ' the ticker itself comes from cTickerCol.
+                    strOrderType = dgr.Cells(cOrderTypeCol).Value
+                    sendMessageToServer(strOrderType, dgr.Cells(cTickerCol).Value & ChrW(28) & strOrderType & ChrW(28) _
+                                        & strParams & ChrW(28) & strOrderLabel, True)
                     intCounter += 1
                 End If
             End If
@@ -729,17 +728,17 @@ Public Class frmLimitOrder
         ' serverCultureInfo. This is a reference comparison, not a comparison of settings.
         If CultureInfo.CurrentCulture Is serverCultureInfo Then Return
 
-        Dim decQty As Decimal
+        Dim decPrice As Decimal
 
         ' The text is parsed in the user's culture and echoed in the server's culture with four
         ' decimals. This shows how sendLimitOrder will format it, for example "12,5" in a
         ' comma-decimal locale becoming 12.5.
-        If Decimal.TryParse(txtPrice.Text, decQty) = False Then
+        If Decimal.TryParse(txtPrice.Text, decPrice) = False Then
             ToolTip1.SetToolTip(txtPrice, "This is not a number")
             Return
         End If
 
-        ToolTip1.SetToolTip(txtPrice, "The server will interpret this as " & decQty.ToString("F4", serverCultureInfo))
+        ToolTip1.SetToolTip(txtPrice, "The server will interpret this as " & decPrice.ToString("F4", serverCultureInfo))
 
     End Sub
 
