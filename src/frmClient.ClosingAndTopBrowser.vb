@@ -27,7 +27,7 @@ Partial Public Class frmClient
     Public Sub displayTopBrowser()
         ' iDisplay is set before the visibility changes, so any code that reads it sees the new
         ' value. Other methods can check it to tell which top view was last chosen.
-        iDisplay = 2
+        iDisplay = cDisplayBrowser
         ' The logo is hidden before the browser is shown, so at no point are both visible at once.
         lblLogo.Visible = False
         browserTop.Visible = True

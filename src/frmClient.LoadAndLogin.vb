@@ -149,7 +149,7 @@ Partial Public Class frmClient
 
             ' Timer1_Tick only auto-closes the logo when iDisplay is 2, so that behaviour is off
             ' at startup.
-            iDisplay = 1 '1 is main trading page
+            iDisplay = cDisplayLogo
             ' This Graphics object is created once and reused by both column-width routines to
             ' measure text in pixels.
             gph = Me.CreateGraphics
@@ -517,7 +517,7 @@ Partial Public Class frmClient
 
             ' While iDisplay is 2 and the top browser is hidden, the logo is closed through
             ' btnLogoClose at most every 5 seconds, and logoTime restarts the wait.
-            If iDisplay = 2 And browserTop.Visible = False Then
+            If iDisplay = cDisplayBrowser And browserTop.Visible = False Then
                 If Now.Subtract(logoTime).TotalSeconds >= 5 Then
                     btnLogoClose.PerformClick()
                     logoTime = Now()

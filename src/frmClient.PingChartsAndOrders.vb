@@ -129,7 +129,7 @@ Partial Public Class frmClient
             ' The first check is scheduled before the label is written, because the label shows
             ' dtPing.
             setPingFreq()
-            iDisplay = 1
+            iDisplay = cDisplayLogo
             browserTop.Visible = False
             lblLogo.Visible = True
             lblLogo.BackColor = Color.Navy

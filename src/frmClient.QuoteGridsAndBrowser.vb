@@ -487,7 +487,7 @@ Partial Public Class frmClient
     ''' lblLogo depending on iDisplay.
     ''' </summary>
     Private Sub btnLogoClose_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogoClose.Click
-        If iDisplay = 2 Then
+        If iDisplay = cDisplayBrowser Then
             browserTop.Visible = True
         Else
             lblLogo.Visible = True

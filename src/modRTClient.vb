@@ -317,13 +317,12 @@ Module modRTClient
         End If
     End Function
     ''' <summary>
-    ''' Handles one message whose fields are separated by cX: field 0 is the header, field 1 the
-    ''' packet number, and the payload follows. Messages whose header starts with "compressed_" take
-    ''' their own path. Any exception in either path ends the handling of that message with no
-    ''' notice.
+    ''' Handles one message whose fields are separated by messageDelimiter: field 0 is the header,
+    ''' field 1 the packet number, and the payload follows. Messages whose header starts with
+    ''' "compressed_" take their own path. Any exception in either path ends the handling of that
+    ''' message with no notice.
     ''' </summary>
     Public Sub processServerMessage(ByVal strServerMsg As String)
-        Const cX As String = ChrW(28)
         If strServerMsg Is Nothing Then Exit Sub
 
         Dim s() As String
@@ -332,8 +331,8 @@ Module modRTClient
             ' For compressed messages only the first two separators are located. Everything after
             ' the second one is the compressed payload, which may contain any characters.
             If strServerMsg.StartsWith("compressed_") Then
-                Dim k As Integer = strServerMsg.IndexOf(cX)
-                Dim k2 As Integer = strServerMsg.IndexOf(cX, k + 1)
+                Dim k As Integer = strServerMsg.IndexOf(messageDelimiter)
+                Dim k2 As Integer = strServerMsg.IndexOf(messageDelimiter, k + 1)
                 ' s is given four slots: header, packet number, and up to two payload parts.
                 ReDim s(3)
                 s(0) = strServerMsg.Substring(0, k)
@@ -374,7 +373,7 @@ Module modRTClient
                         traderMsgBox("History received, processing...", Color.Blue)
                         ' Student histories carry one more field: s(2) is the student name, found
                         ' before the third separator, and s(3) is the compressed history after it.
-                        Dim k3 As Integer = strServerMsg.IndexOf(cX, k2 + 1)
+                        Dim k3 As Integer = strServerMsg.IndexOf(messageDelimiter, k2 + 1)
                         s(2) = strServerMsg.Substring(k2 + 1, k3 - k2 - 1)
                         s(3) = strServerMsg.Substring(k3 + 1)
                         s(3) = s(3).Substring(0, s(3).Length - 1)
@@ -456,7 +455,7 @@ Module modRTClient
 
         ' Plain messages are split on every separator, so s(2), s(3) and s(4) are the payload
         ' fields that the cases below read.
-        s = Split(strServerMsg, cX)
+        s = Split(strServerMsg, messageDelimiter)
         If s Is Nothing Then
             Exit Sub
         End If
