@@ -58,17 +58,17 @@ Public Class mcpmModel
 		grd.Clear()
 		grd.Cols = 2
 		grd.Rows = 5
-		grd.set_TextMatrix(0, 0, cTextPrice)
-		grd.set_TextMatrix(1, 0, cTextDivYield)
-		grd.set_TextMatrix(2, 0, cTextBondYield)
-		grd.set_TextMatrix(3, 0, cTextTerm)
-		grd.set_TextMatrix(4, 0, cTextVolatility)
+		grd.set_TextMatrix(cPrice, 0, cTextPrice)
+		grd.set_TextMatrix(cDivYield, 0, cTextDivYield)
+		grd.set_TextMatrix(cBondYield, 0, cTextBondYield)
+		grd.set_TextMatrix(cTerm, 0, cTextTerm)
+		grd.set_TextMatrix(cVolatility, 0, cTextVolatility)
 
-		grd.set_TextMatrix(0, 1, FormatNumber(myPrice, 2, TriState.True, TriState.True, TriState.True))
-		grd.set_TextMatrix(1, 1, FormatNumber(myDivYield, 4, TriState.True, TriState.True, TriState.True))
-		grd.set_TextMatrix(2, 1, FormatNumber(myBondYield, 4, TriState.True, TriState.True, TriState.True))
-		grd.set_TextMatrix(3, 1, FormatNumber(myTerm, 2, TriState.True, TriState.True, TriState.True))
-		grd.set_TextMatrix(4, 1, FormatNumber(myVolatility, 4, TriState.True, TriState.True, TriState.True))
+		grd.set_TextMatrix(cPrice, 1, FormatNumber(myPrice, 2, TriState.True, TriState.True, TriState.True))
+		grd.set_TextMatrix(cDivYield, 1, FormatNumber(myDivYield, 4, TriState.True, TriState.True, TriState.True))
+		grd.set_TextMatrix(cBondYield, 1, FormatNumber(myBondYield, 4, TriState.True, TriState.True, TriState.True))
+		grd.set_TextMatrix(cTerm, 1, FormatNumber(myTerm, 2, TriState.True, TriState.True, TriState.True))
+		grd.set_TextMatrix(cVolatility, 1, FormatNumber(myVolatility, 4, TriState.True, TriState.True, TriState.True))
 
 		grd.Redraw = True
 
@@ -122,17 +122,14 @@ Public Class mcpmModel
 	End Function
 
 	Public Sub calcMCPM(ByVal frmFCFCalc As System.Windows.Forms.Form, ByVal grd As AxMSFlexGridLib.AxMSFlexGrid, ByVal grdCalc As AxMSFlexGridLib.AxMSFlexGrid)
-		Dim pr As Object
-
 		' If a cell's text is not numeric, CSng throws, and nothing below runs.
-		pr = CSng(grd.get_TextMatrix(0, 1))
-		myPrice = CSng(pr)
-		myDivYield = CSng(grd.get_TextMatrix(1, 1))
-		myBondYield = CSng(grd.get_TextMatrix(2, 1))
-		myTerm = CSng(grd.get_TextMatrix(3, 1))
-		myVolatility = CSng(grd.get_TextMatrix(4, 1))
+		myPrice = CSng(grd.get_TextMatrix(cPrice, 1))
+		myDivYield = CSng(grd.get_TextMatrix(cDivYield, 1))
+		myBondYield = CSng(grd.get_TextMatrix(cBondYield, 1))
+		myTerm = CSng(grd.get_TextMatrix(cTerm, 1))
+		myVolatility = CSng(grd.get_TextMatrix(cVolatility, 1))
 
-		myER = getMCPMER(pr, myDivYield, myBondYield, myTerm, myVolatility)
+		myER = getMCPMER(myPrice, myDivYield, myBondYield, myTerm, myVolatility)
 
 		' This relies on lastrow having been set by showMCPM.
 		grd.Rows = lastrow + 1
