@@ -626,7 +626,7 @@ Public Class frmCAPMTutor
         Dim y As Single
         ' The targets span effScale's return range in nPoints - 1 steps; for a range of 0.045 to
         ' 0.15, dx = 0.105 / 9, about 0.0117.
-        Dim x As Single, dx As Single = (effScale.yMax - effScale.yMin) / (CInt(nPoints) - 1)
+        Dim x As Single, dx As Single = (effScale.yMax - effScale.yMin) / (nPoints - 1)
         'Start the display grid
         Grid1.Redraw = False
         Grid1.Clear()
@@ -634,7 +634,7 @@ Public Class frmCAPMTutor
         ' Grid layout: row 0 holds point headers, row 1 returns, row 2 volatilities and rows 3
         ' onward one weight per stock; column 1 is left free for the point that pBox_MouseUp
         ' writes.
-        Grid1.Cols = CInt(nPoints) + 2
+        Grid1.Cols = nPoints + 2
         Grid1.Rows = nSelected + 3
         Grid1.set_TextMatrix(1, 0, "Exp Return")
         Grid1.set_TextMatrix(2, 0, "Volatility")
@@ -752,8 +752,8 @@ Public Class frmCAPMTutor
         cWolfe.initialize(nSelected, 2, Me)
 
         ' Start far outside any realistic return so the first stock replaces both bounds.
-        wolfeMumin = CSng(CDbl(1000000))
-        wolfeMumax = CSng(-CDbl(1000000))
+        wolfeMumin = 1000000.0F
+        wolfeMumax = -1000000.0F
         wolfeImax = 1
         wolfeImin = wolfeImax
         Dim i As Integer, j As Integer
@@ -783,7 +783,7 @@ Public Class frmCAPMTutor
         Grid1.Redraw = False
         Grid1.Clear()
 
-        Grid1.Cols = CInt(nPoints) + 2
+        Grid1.Cols = nPoints + 2
         Grid1.Rows = nSelected + 3
         Grid1.set_TextMatrix(1, 0, "Exp Return")
         Grid1.set_TextMatrix(2, 0, "Volatility")
@@ -792,7 +792,7 @@ Public Class frmCAPMTutor
         Next i
 
         ' For returns from 0.05 to 0.15, dx = 0.1 / 9, about 0.0111.
-        dx = (wolfeMumax - wolfeMumin) / (CInt(nPoints) - 1)
+        dx = (wolfeMumax - wolfeMumin) / (nPoints - 1)
 
         cWolfe.setBvector(1, 1) 'Set the constraint vector
         cDraw.initializePlotData()

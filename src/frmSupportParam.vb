@@ -535,7 +535,7 @@ Public Class frmSupportParam
         'make sure that it is recalculated:
         If frmClient.cmbAnalytics.SelectedIndex <> 0 Then
             analyticComboBoxItem = CType(frmClient.cmbAnalytics.SelectedItem, comboBoxItems)
-            Call showAnalyticsMain(CType(frmClient.cmbAnalyticCurrency.Text, String), analyticComboBoxItem.strItem, analyticComboBoxItem.itemData)
+            Call showAnalyticsMain(frmClient.cmbAnalyticCurrency.Text, analyticComboBoxItem.strItem, analyticComboBoxItem.itemData)
         End If
 
         For Each obj In currencies.values

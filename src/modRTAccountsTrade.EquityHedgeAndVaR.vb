@@ -514,7 +514,7 @@ Partial Module modRTAccountsTrade
                 cStock.setSecurityParameters(0)
                 ' p1 fixes the starting price for every step, so each step is an independent move
                 ' from the same level.
-                cStock.p1 = CType(cStock, clsTraderStock).getPrice(13)
+                cStock.p1 = cStock.getPrice(13)
                 vCollect = New ArrayList
                 secCollection.Add(cStock.secName, vCollect)
 

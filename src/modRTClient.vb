@@ -2123,13 +2123,13 @@ Module modRTClient
         ' Out-of-range columns are clamped. Example: on a five-column grid, start -3 becomes 0 and
         ' end 9999 becomes 4.
         If colStart < 0 Then colStart = 0
-        If colStart > CInt(grd.Cols - 1) Then colStart = CInt(grd.Cols - 1)
+        If colStart > grd.Cols - 1 Then colStart = grd.Cols - 1
         If colEnd < 0 Then colEnd = 0
-        If colEnd > CInt(grd.Cols - 1) Then colEnd = CInt(grd.Cols - 1)
+        If colEnd > grd.Cols - 1 Then colEnd = grd.Cols - 1
 
         If strFound = "" Then Return ""
         ' The search starts below the fixed rows, so header text never matches.
-        For i = grd.FixedRows To CInt(grd.Rows - 1)
+        For i = grd.FixedRows To grd.Rows - 1
             For k = colStart To colEnd
                 If grd.get_TextMatrix(i, k).ToLower.Contains(strFound.ToLower) Then
                     ' The matching row is scrolled to the top and selected across all columns.
@@ -2137,7 +2137,7 @@ Module modRTClient
                     grd.Row = i
                     grd.RowSel = i
                     grd.Col = 0
-                    grd.ColSel = CInt(grd.Cols - 1)
+                    grd.ColSel = grd.Cols - 1
                     Return strFound
                 End If
             Next k

@@ -377,7 +377,7 @@ Public Class tickDataSet
         Next
 
         If bottomBorder <= textHeight + 2 Then
-            bottomBorder = CInt(textHeight + 2)
+            bottomBorder = textHeight + 2
         End If
 
         ' Horizontal thickness of one vertical time label, used below to space the time labels so
@@ -460,15 +460,15 @@ Public Class tickDataSet
 
         pen1.Dispose()
         pen1 = New Pen(color1)
-        pen1.Width = CInt(Me.penWidth)
+        pen1.Width = Me.penWidth
 
 
         redPen = New Pen(Color.Red)
-        redPen.Width = CInt(Me.penWidth)
+        redPen.Width = Me.penWidth
         Dim bupPen As Pen = New Pen(Color.Cyan)
-        bupPen.Width = CInt(Me.penWidth)
+        bupPen.Width = Me.penWidth
         Dim bdPen As Pen = New Pen(Color.LightGreen)
-        bdPen.Width = CInt(Me.penWidth)
+        bdPen.Width = Me.penWidth
 
         ' Without dots, the outline pens take the background colour at width 1; the fill ellipses
         ' below still use the series colours.
@@ -483,13 +483,13 @@ Public Class tickDataSet
             downDotPen.Width = 1
         Else
             gPen = New Pen(color1)
-            gPen.Width = CInt(Me.penWidth)
+            gPen.Width = Me.penWidth
             maDotPen = New Pen(Color.Red)
-            maDotPen.Width = CInt(Me.penWidth)
+            maDotPen.Width = Me.penWidth
             upDotPen = New Pen(Color.Cyan)
-            upDotPen.Width = CInt(Me.penWidth)
+            upDotPen.Width = Me.penWidth
             downDotPen = New Pen(Color.LightGreen)
-            downDotPen.Width = CInt(Me.penWidth)
+            downDotPen.Width = Me.penWidth
         End If
 
         gBrush = New SolidBrush(color1)
@@ -643,7 +643,7 @@ Public Class tickDataSet
         Next
 
         If bottomBorder <= textHeight + 2 Then
-            bottomBorder = CInt(textHeight + 2)
+            bottomBorder = textHeight + 2
         End If
 
         textWidth = CInt(g.MeasureString(myTimes(1).ToString("HH:mm:ss"), f, pbox.Height, newFormat1).Width)
@@ -717,14 +717,14 @@ Public Class tickDataSet
 
         pen1.Dispose()
         pen1 = New Pen(color1)
-        pen1.Width = CInt(Me.penWidth)
+        pen1.Width = Me.penWidth
 
         If drawDots = False Then
             gPen = New Pen(Me.bkColor)
             gPen.Width = 1
         Else
             gPen = New Pen(color1)
-            gPen.Width = CInt(Me.penWidth)
+            gPen.Width = Me.penWidth
         End If
 
         gBrush = New SolidBrush(color1)
