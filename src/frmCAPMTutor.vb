@@ -478,13 +478,12 @@ Public Class frmCAPMTutor
             Next i
             If rdRandom.Checked Then
                 'Randomly permute the stocks
-                Dim rndx As System.Random = m_Rnd
                 Dim temp As Integer
                 Randomize()
                 For i = 1 To nStocks
                     ' Swaps each position with one drawn from 1..nStocks (Next excludes its upper
                     ' bound); the first nSelected entries form the random sample.
-                    newR = rndx.Next(1, nStocks + 1)
+                    newR = m_Rnd.Next(1, nStocks + 1)
                     temp = indx(i)
                     indx(i) = indx(newR)
                     indx(newR) = temp
