@@ -12,7 +12,7 @@ Partial Public Class frmClient
     ''' Application.Exit or Windows shutdown. It never sets e.Cancel, so nothing here stops the
     ''' window from closing.
     ''' </summary>
-    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmClient_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' The server connection is dropped first, so disConnectFromServer runs before quitProgram
         ' and while the form and its controls still exist.
         cClientSocket.disConnectFromServer()

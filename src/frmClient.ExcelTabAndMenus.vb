@@ -156,7 +156,7 @@ Partial Public Class frmClient
 		End If
 	End Sub
 	
-	Private Sub ToolStripButton2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
+	Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
 		browserTrader.Navigate(modLanguage.browserTranslate(garreriaCommon.strGARRERIAPath & "public/modules/ftsrt/textbook/rtftsindex.htm"))
 		tabBrowsers.SelectTab("tabTraderBrowser")
 	End Sub
@@ -493,7 +493,7 @@ Partial Public Class frmClient
 	''' Shows the announcement page only when the server-supplied address is non-empty; otherwise it
 	''' tells the user there is none.
 	''' </summary>
-	Private Sub ToolStripMenuItem6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AnnouncementToolStripMenuItem.Click
+	Private Sub AnnouncementToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AnnouncementToolStripMenuItem.Click
 		If modRTClient.strAnnouncePage <> "" Then
 			browserTrader.Navigate(modLanguage.browserTranslate(modRTClient.strAnnouncePage))
 			tabBrowsers.SelectTab("tabTraderBrowser")

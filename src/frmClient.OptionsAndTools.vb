@@ -299,15 +299,15 @@ Partial Public Class frmClient
     ''' Each tutor entry passes the text of its own combo box as the second argument.
     ''' They run when the list closes: Mono raises no Click for a menu combo box.
     ''' </summary>
-    Private Sub cmbFCFModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFCFModel.DropDownClosed
+    Private Sub cmbFCFModel_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFCFModel.DropDownClosed
         showTutors("FCFEModel", cmbFCFModel.Text, "")
     End Sub
 
-    Private Sub cmbDivModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDivModel.DropDownClosed
+    Private Sub cmbDivModel_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDivModel.DropDownClosed
         showTutors("DivModel", cmbDivModel.Text, "")
     End Sub
 
-    Private Sub cmbDiversModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDiversModel.DropDownClosed
+    Private Sub cmbDiversModel_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDiversModel.DropDownClosed
         showTutors("CAPMTutor", cmbDiversModel.Text, "")
     End Sub
 

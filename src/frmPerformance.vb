@@ -211,7 +211,7 @@ Public Class frmPerformance
 
     End Sub
 
-    Private Sub pBoxGraph_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBoxPlot.MouseDown
+    Private Sub pBoxPlot_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBoxPlot.MouseDown
         Dim i, j As Integer
         Dim myRed As Single, x As Single
         If grdPlot.Tag = "" Then Exit Sub
@@ -241,12 +241,12 @@ Public Class frmPerformance
         Next i
     End Sub
 
-    Private Sub pBoxGraph_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pBoxPlot.MouseLeave
+    Private Sub pBoxPlot_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pBoxPlot.MouseLeave
         lblStatus.Text = ""
         lblStatus.BackColor = Color.LightYellow
     End Sub
 
-    Private Sub pBoxGraph_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBoxPlot.MouseUp
+    Private Sub pBoxPlot_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBoxPlot.MouseUp
         lblStatus.Text = ""
         lblStatus.BackColor = Color.LightYellow
     End Sub

@@ -634,12 +634,12 @@ Public Class frmSession
 
     End Sub
     '
-    Private Sub pBoxGraph_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pBoxPlot.MouseLeave
+    Private Sub pBoxPlot_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pBoxPlot.MouseLeave
         ' Clears the trader details that a click on the graph put into lblSession.
         lblSession.Text = ""
         lblSession.BackColor = Color.LightYellow
     End Sub
-    Private Sub pBoxGraph_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBoxPlot.MouseUp
+    Private Sub pBoxPlot_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBoxPlot.MouseUp
         lblSession.Text = ""
         lblSession.BackColor = Color.LightYellow
     End Sub
@@ -647,7 +647,7 @@ Public Class frmSession
     ''' <summary>
     ''' Exits when no graph has been drawn or the picture box is under 20 pixels wide.
     ''' </summary>
-    Private Sub pBoxGraph_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBoxPlot.MouseDown
+    Private Sub pBoxPlot_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBoxPlot.MouseDown
         If grdPlot.Tag = "" Then Exit Sub
         If pBoxPlot.Width < 20 Then Exit Sub
 

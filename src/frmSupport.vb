@@ -201,7 +201,7 @@ Public Class frmSupport
         frmClient.tabBrowsers.SelectTab("tabTraderBrowser")
     End Sub
 
-    Private Sub frmQuotes_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub frmSupport_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         resizeMe()
     End Sub
 
@@ -240,7 +240,7 @@ Public Class frmSupport
     ''' 27-high label puts the grid at 53. dgQuotes is placed on the grid's corner so the two can be
     ''' swapped by visibility alone.
     ''' </summary>
-    Private Sub frmQuotes_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSupport_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         grdPortfolio.Left = 0
         Label1.Left = 0
         Label1.Top = MenuStrip1.Top + MenuStrip1.Height + 1

@@ -448,8 +448,8 @@ Public Class frmSupportParam
     End Sub
 
     ''' <summary>
-    ''' A row must be chosen first: txtValue.Tag holds its record number, set by Grid1_CellClick and
-    ''' emptied after each send or cancel.
+    ''' A row must be chosen first: txtValue.Tag holds its record number, set by
+    ''' DataGrid1_CellClick and emptied after each send or cancel.
     ''' </summary>
     Private Sub cmdModifyExisting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdModifyExisting.Click
         Dim strMsg As String  'modifies an exisiting order
@@ -485,8 +485,8 @@ Public Class frmSupportParam
             Exit Sub
         End If
 
-        ' The row's own values were loaded into the controls by Grid1_CellClick, so they normally
-        ' pass unless the user has edited them.
+        ' The row's own values were loaded into the controls by DataGrid1_CellClick, so they
+        ' normally pass unless the user has edited them.
         If Not checkEntries() Then Exit Sub
 
         Call sendMessageToServer("delpar", Me.txtValue.Tag, True)
@@ -632,7 +632,7 @@ Public Class frmSupportParam
     ''' types, and selecting a type reloads cmbField through setFields. Only after that can the
     ''' field be matched in cmbField.
     ''' </summary>
-    Private Sub Grid1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGrid1.CellClick
+    Private Sub DataGrid1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGrid1.CellClick
         'want to match security, field and value to controls so that you ca modify or delete this value
 
         'if double click on a cell, display the security, parameter field and field value in values fields

@@ -77,7 +77,7 @@ Public Class frmSupportRequest
     ''' myWebProxy, otherwise a new default-credential proxy stored in myProxy so later loads reuse
     ''' it.
     ''' </summary>
-    Private Sub frmSupport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSupportRequest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Label1.Text = "For immediate support:" & Environment.NewLine & "US clients: call 1-800-555-0100" & Environment.NewLine & "International clients: call +1-555-555-0199 "
         Dim properties As System.Net.NetworkInformation.IPGlobalProperties = System.Net.NetworkInformation.IPGlobalProperties.GetIPGlobalProperties()
         Dim wc As New System.Net.WebClient
