@@ -213,7 +213,7 @@ Public Class frmPerformance
 
     Private Sub pBoxPlot_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBoxPlot.MouseDown
         Dim i, j As Integer
-        Dim myRed As Single, x As Single
+        Dim grayIntensity As Single, x As Single
         If grdPlot.Tag = "" Then Exit Sub
         If pBoxPlot.Width < 20 Then Exit Sub
 
@@ -230,8 +230,8 @@ Public Class frmPerformance
                 lblStatus.BackColor = grdPlot(1, j).Style.BackColor
                 ' Dark backgrounds (intensity below 128) get white text so the label stays
                 ' readable.
-                myRed = getGrayIntensity(lblStatus.BackColor)
-                If myRed < 128 Then
+                grayIntensity = getGrayIntensity(lblStatus.BackColor)
+                If grayIntensity < 128 Then
                     lblStatus.ForeColor = Color.White
                 Else
                     lblStatus.ForeColor = Color.Black

@@ -116,14 +116,14 @@ Public Class frmSupportRequest
         gr.TranslateTransform(-x, -y, MatrixOrder.Append)
 
         gr.RotateTransform(angle_degrees, MatrixOrder.Append)
-        Dim radians_degrees As Double = angle_degrees * 3.141592653589793 / 180.0
+        Dim angle_radians As Double = angle_degrees * 3.141592653589793 / 180.0
         ' Scale in y.
         gr.ScaleTransform(1.0, y_scale, MatrixOrder.Append)
         ' Unrotates by the angle the stretched baseline ends at, so horizontal lines stay
         ' horizontal and the text is sheared, not tilted; for 45 degrees and y_scale 2, atan(2·tan
         ' 45°) ≈ 63.43°, giving a baseline about 1.58 times longer.
-        radians_degrees = Math.Atan(y_scale * Math.Tan(radians_degrees))
-        angle_degrees = radians_degrees * 180.0 / 3.141592653589793
+        angle_radians = Math.Atan(y_scale * Math.Tan(angle_radians))
+        angle_degrees = angle_radians * 180.0 / 3.141592653589793
         gr.RotateTransform(-angle_degrees, MatrixOrder.Append)
         gr.TranslateTransform(x, y, MatrixOrder.Append)
         gr.TextRenderingHint = TextRenderingHint.AntiAliasGridFit

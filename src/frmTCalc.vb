@@ -242,10 +242,10 @@ Public Class frmTCalc
       'solve for yield
       Dim nCurrentPrice As Single = myToSingle(tnQuote.Text)   'get price
       'get price portion beyond 32nds
-      Dim nDirtyPrice As Single = Fix(nCurrentPrice) + 100 * (nCurrentPrice - Fix(nCurrentPrice)) / nTick
+      Dim nCleanPrice As Single = Fix(nCurrentPrice) + 100 * (nCurrentPrice - Fix(nCurrentPrice)) / nTick
       ' Scales the quote to the face and adds accrued interest, so the defaults give about 2.2072
       ' + 106.5625 = 108.7697, the price the yield solver must match.
-      currentPrice = accrued + nFace / 100.0 * nDirtyPrice
+      currentPrice = accrued + nFace / 100.0 * nCleanPrice
       ' The yield label shows bondYTM times 100 to five decimals, so the solver's -999 no-solution
       ' result appears as a large negative number.
       lblTNPrice.Text = FormatNumber(currentPrice, 4, TriState.True, TriState.True, TriState.False)   'display price

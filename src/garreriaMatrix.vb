@@ -221,7 +221,7 @@ Public Class garreriaMatrix
         Dim aijk As Object 'Temp variable used to remember the element value
         Dim jtemp As Object 'Temp variable used to remember the n
         Dim itemp As Object 'Temp variable used to remember the i
-        Dim dif As Object 'Represents the factor that a(row,col) is
+        Dim pivot As Object 'Represents the factor that a(row,col) is
         itemp = 0
         jtemp = 0
         ' Each pass picks one pivot and clears its column. After n passes every column has been
@@ -289,10 +289,10 @@ Public Class garreriaMatrix
 
             'The next step is to make the pivot element a 1 by dividing the entire row
             ' by it.  This will also change the smatriX(,), b vector.
-            dif = aInverse(jtemp, jtemp)
+            pivot = aInverse(jtemp, jtemp)
 
             ' And we can accumulate the vector determinant
-            nDet = nDet * dif
+            nDet = nDet * pivot
 
             ' Setting the pivot to 1 before dividing the row leaves 1/pivot in that spot, which is
             ' the inverse's entry there. For n = 1 and a = [4], the row becomes 1/4 = 0.25,
@@ -300,13 +300,13 @@ Public Class garreriaMatrix
             aInverse(jtemp, jtemp) = 1.0
 
             For nnn = 1 To n
-                aInverse(jtemp, nnn) = aInverse(jtemp, nnn) / dif
+                aInverse(jtemp, nnn) = aInverse(jtemp, nnn) / pivot
             Next nnn
 
             'Do the same on the smatriX(,) matrix
             If nBvect >= 1 Then
                 For nnn = 1 To nBvect
-                    smatriX(jtemp, nnn) = smatriX(jtemp, nnn) / dif
+                    smatriX(jtemp, nnn) = smatriX(jtemp, nnn) / pivot
                 Next nnn
             End If
 

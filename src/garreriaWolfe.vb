@@ -107,7 +107,7 @@ Public Class garreriaWolfe
     Public Function solve() As Double
 
         Dim i As Integer
-        Dim xNorm As Double
+        Dim dNorm As Double
         Dim fNew As Double
         Dim fOld As Double
         Dim xx() As Double
@@ -145,8 +145,8 @@ Public Class garreriaWolfe
                 Call setBN()
                 Call setGradients()
                 Call setR()
-                xNorm = setD()
-                If (xNorm < tol) Then
+                dNorm = setD()
+                If (dNorm < tol) Then
                     solve = 0.0#
                     solve = fOld
                     Exit Function
@@ -244,7 +244,7 @@ Public Class garreriaWolfe
     ''' basic index, because B⁻¹ maps each basic column to a unit vector.
     ''' </summary>
     Private Sub setR()
-        Dim Mtype As Integer
+        Dim gjStatus As Integer
         Dim mtrxT(,) As Double
         Dim ipvt(,) As Integer
         Dim i, j As Integer
@@ -252,8 +252,8 @@ Public Class garreriaWolfe
         ReDim ipvt(m, 4)
         ReDim mtrxT(m, m)
         ReDim bInverse(m, m)
-        Mtype = GauJor(m, mtrxB, bInverse, mtrxT, ipvt)
-        If (Mtype <> 0) Then Throw New ArithmeticException("Basis matrix is singular.")
+        gjStatus = GauJor(m, mtrxB, bInverse, mtrxT, ipvt)
+        If (gjStatus <> 0) Then Throw New ArithmeticException("Basis matrix is singular.")
         ' mtrxT is reallocated in the m-by-n shape needed to hold B⁻¹·A.
         ReDim mtrxT(m, n)
         Call MatMatMult(bInverse, a, mtrxT, m, m, n)
