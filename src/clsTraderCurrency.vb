@@ -47,8 +47,7 @@ Public Class clsTraderCurrency
     ''' <summary>
     ''' The cGrid constants equal the row indices used in the trade grid. Row 1 is cash
     ''' position, rows 4 and 5 are borrowing and lending rates, and rows 6 to 9 are VWAPs and
-    ''' volumes. cGridCashPosition also serves as itemData for the currency entry in
-    ''' addPositionItems.
+    ''' volumes.
     ''' </summary>
     Const cGridCashPosition = 1
     Const cGridCashBorrowed = 2
@@ -1438,10 +1437,9 @@ Public Class clsTraderCurrency
     Public Sub addPositionItems()
         ' Add the currency position to the item list
         Dim cPopupItem As New comboBoxItems
-        ' The cash entry always appears, even before any security is added, and its itemData
-        ' is the cash-position grid row constant rather than a type constant.
+        ' The cash entry always appears, even before any security is added.
         cPopupItem.strItem = strSecNames(cTypeCurrency)
-        cPopupItem.itemData = cGridCashPosition
+        cPopupItem.itemData = cTypeCurrency
         frmClient.cmbPosition.Items.Add(cPopupItem)
         If portfolio Is Nothing Then Exit Sub
         Dim secType As Integer
