@@ -51,7 +51,7 @@ Public Class TradingTests
     <Fact>
     Public Sub TradingHistoryWithoutRowsShowsAnEmptyReport()
         login("trader2", "pass2")
-        ' Before the first case day ends, the history the stand-in sends a new trader has no rows.
+        ' A history without rows, as a server sends it for a trader with no records at all.
         Dim f As frmTraderHistory = Global.dalriRa.My.MyProject.Forms.frmTraderHistory
         f.Show()
         f.setHistory("<NewDataSet></NewDataSet>")
