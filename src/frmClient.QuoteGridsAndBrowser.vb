@@ -9,10 +9,10 @@ Partial Public Class frmClient
     ''' Rebuilds a quote grid in the compact layout: ticker, bid, ask, last, previous, change, two
     ''' ticker fields and an optional third. The grid row for ticker i comes from tickerDisplay(i);
     ''' zero or less means the ticker is hidden. The current and last-drawn values go to
-    ''' setGridTextColor, and then the drawn values are stored in mtrxMktDataOld for the next
-    ''' refresh.
+    ''' setGridTextColor. With boolStoreOld, the grid drawn last in a refresh then stores the drawn
+    ''' values in mtrxMktDataOld for the next refresh and adds the tick.
     ''' </summary>
-    Private Sub updateMktDataGridSimple(ByVal grd As AxMSFlexGridLib.AxMSFlexGrid)
+    Private Sub updateMktDataGridSimple(ByVal grd As AxMSFlexGridLib.AxMSFlexGrid, ByVal boolStoreOld As Boolean)
         grd.Redraw = False
         Dim nCurrentCellRow, nCurrentCellCol, nCurrentCellRowSel, nCurrentCellColSel As Integer
         With grd
@@ -81,16 +81,18 @@ Partial Public Class frmClient
                     setGridTextColor(grd, j, 5, plossPct)
                     ' The current prices become the old prices only after they are drawn. Moving
                     ' this above the setGridTextColor calls would make every cell compare a value
-                    ' with itself.
-                    mtrxMktDataOld(i, 2) = mtrxMktData(i, 2)
-                    mtrxMktDataOld(i, 4) = mtrxMktData(i, 4)
-                    mtrxMktDataOld(i, 6) = mtrxMktData(i, 6)
-                    mtrxMktDataOld(i, 8) = mtrxMktData(i, 8)
+                    ' with itself, and so would storing them before the second grid is drawn.
+                    If boolStoreOld Then
+                        mtrxMktDataOld(i, 2) = mtrxMktData(i, 2)
+                        mtrxMktDataOld(i, 4) = mtrxMktData(i, 4)
+                        mtrxMktDataOld(i, 6) = mtrxMktData(i, 6)
+                        mtrxMktDataOld(i, 8) = mtrxMktData(i, 8)
 
-                    ' Only tickers that tickData reports an entry for get their bid, ask and last
-                    ' appended to their tickDataSet.
-                    If tickData(mtrxMktData(i, 1)) = True Then
-                        CType(tickData.Item(mtrxMktData(i, 1)), tickDataSet).addTick(mtrxMktData(i, 2), mtrxMktData(i, 4), mtrxMktData(i, 6))
+                        ' Only tickers that tickData reports an entry for get their bid, ask and
+                        ' last appended to their tickDataSet.
+                        If tickData(mtrxMktData(i, 1)) = True Then
+                            CType(tickData.Item(mtrxMktData(i, 1)), tickDataSet).addTick(mtrxMktData(i, 2), mtrxMktData(i, 4), mtrxMktData(i, 6))
+                        End If
                     End If
                 Catch ex As Exception
 
@@ -136,7 +138,7 @@ Partial Public Class frmClient
     ''' from the odd columns of mtrxMktData are written as plain text without the old-value
     ''' comparison.
     ''' </summary>
-    Private Sub updateMktDataGridFull(ByVal grd As AxMSFlexGridLib.AxMSFlexGrid)
+    Private Sub updateMktDataGridFull(ByVal grd As AxMSFlexGridLib.AxMSFlexGrid, ByVal boolStoreOld As Boolean)
         grd.Redraw = False
 
         Dim nCurrentCellRow, nCurrentCellCol, nCurrentCellRowSel, nCurrentCellColSel As Integer
@@ -197,13 +199,15 @@ Partial Public Class frmClient
                     If l >= 15 Then
                         grd.TextMatrix(j, 11) = mtrxTickers(i, 15)
                     End If
-                    mtrxMktDataOld(i, 2) = mtrxMktData(i, 2)
-                    mtrxMktDataOld(i, 4) = mtrxMktData(i, 4)
-                    mtrxMktDataOld(i, 6) = mtrxMktData(i, 6)
-                    mtrxMktDataOld(i, 8) = mtrxMktData(i, 8)
+                    If boolStoreOld Then
+                        mtrxMktDataOld(i, 2) = mtrxMktData(i, 2)
+                        mtrxMktDataOld(i, 4) = mtrxMktData(i, 4)
+                        mtrxMktDataOld(i, 6) = mtrxMktData(i, 6)
+                        mtrxMktDataOld(i, 8) = mtrxMktData(i, 8)
 
-                    If tickData(mtrxMktData(i, 1)) = True Then
-                        CType(tickData.Item(mtrxMktData(i, 1)), tickDataSet).addTick(mtrxMktData(i, 2), mtrxMktData(i, 4), mtrxMktData(i, 6))
+                        If tickData(mtrxMktData(i, 1)) = True Then
+                            CType(tickData.Item(mtrxMktData(i, 1)), tickDataSet).addTick(mtrxMktData(i, 2), mtrxMktData(i, 4), mtrxMktData(i, 6))
+                        End If
                     End If
                 Catch ex As Exception
 
@@ -249,11 +253,11 @@ Partial Public Class frmClient
             frmDisplay.updateWebQuote()
         Else
             If ViewPricesAndQuantities.Checked = False Then
-                updateMktDataGridSimple(frmDisplay.grdPortfolio)
-                updateMktDataGridSimple(frmDisplay1.grdPortfolio)
+                updateMktDataGridSimple(frmDisplay.grdPortfolio, False)
+                updateMktDataGridSimple(frmDisplay1.grdPortfolio, True)
             Else
-                updateMktDataGridFull(frmDisplay.grdPortfolio)
-                updateMktDataGridFull(frmDisplay1.grdPortfolio)
+                updateMktDataGridFull(frmDisplay.grdPortfolio, False)
+                updateMktDataGridFull(frmDisplay1.grdPortfolio, True)
             End If
         End If
     End Sub
