@@ -221,6 +221,7 @@ Module modGARRERIAFileNames
                     lblFileName.Refresh()
 
                     Dim download As Boolean = True
+                    Dim boolFailed As Boolean = False
                     If System.IO.File.Exists(localFile) And (chkDownLoadAgain.Checked = False) Then
                         Dim request As System.Net.HttpWebRequest = Nothing
                         Dim response As System.Net.HttpWebResponse = Nothing
@@ -263,8 +264,8 @@ Module modGARRERIAFileNames
                         End If
                         AddHandler webclient.DownloadProgressChanged, AddressOf DownloadProgress
                         Try
-                            webclient.DownloadFileAsync(New System.Uri(webFile), localFile)
-                            Do While (webclient.IsBusy)
+                            Dim downloadTask As System.Threading.Tasks.Task = webclient.DownloadFileTaskAsync(New System.Uri(webFile), localFile)
+                            Do Until downloadTask.IsCompleted
                                 System.Windows.Forms.Application.DoEvents()
                                 If boolStop = True Then
                                     webclient.CancelAsync()
@@ -277,15 +278,17 @@ Module modGARRERIAFileNames
                                     Return False
                                 End If
                             Loop
+                            ' A failed download ends the task with its error instead of throwing.
+                            If downloadTask.IsFaulted Then Throw New WebException(downloadTask.Exception.InnerException.Message, downloadTask.Exception.InnerException)
 
                         Catch e As WebException
-
+                            boolFailed = True
                             MsgBox("Unable to download : " & localFile & ".  If the program does not launch, please go to www.productsite.example or www.downloadsite.example", MsgBoxStyle.Information)
                         Finally
                             webclient.Dispose()
                         End Try
                     End If
-                    If file = exeName Then
+                    If file = exeName And Not boolFailed Then
                         boolExeDownloaded = True
                     End If
                 Next
