@@ -29,6 +29,13 @@ Public Class clsSettings
     ''' The mail server of the support requests.
     ''' </summary>
     Public smtpHost As String = "smtp.gmail.com"
+    ''' <summary>
+    ''' The passwords of the mail accounts that send the server-problem text, the support requests
+    ''' and the alerts. They are kept here, not in the program, and are "" until set.
+    ''' </summary>
+    Public helpdeskMailPassword As String = ""
+    Public supportMailPassword As String = ""
+    Public alertsMailPassword As String = ""
 
     Private values As New Dictionary(Of String, String)
 
@@ -51,6 +58,9 @@ Public Class clsSettings
         defFont = stringToFont(getValue("defFont", fontToString(defFont)))
         webHost = getValue("webHost", webHost)
         smtpHost = getValue("smtpHost", smtpHost)
+        helpdeskMailPassword = getValue("helpdeskMailPassword", helpdeskMailPassword)
+        supportMailPassword = getValue("supportMailPassword", supportMailPassword)
+        alertsMailPassword = getValue("alertsMailPassword", alertsMailPassword)
     End Sub
 
     Public Sub save()
@@ -61,6 +71,9 @@ Public Class clsSettings
         values("defFont") = fontToString(defFont)
         values("webHost") = webHost
         values("smtpHost") = smtpHost
+        values("helpdeskMailPassword") = helpdeskMailPassword
+        values("supportMailPassword") = supportMailPassword
+        values("alertsMailPassword") = alertsMailPassword
 
         Directory.CreateDirectory(Path.GetDirectoryName(fileName()))
         File.WriteAllLines(fileName(), values.Select(Function(kv) kv.Key & "=" & kv.Value).ToArray())

@@ -196,7 +196,7 @@ Partial Public Class frmClient
                 Using mySmtp As New SmtpClient(strSMTPHost)
 
 
-                    Dim SMTPUserInfo As New System.Net.NetworkCredential("helpdesk@mail.example", "<smtp-password>")
+                    Dim SMTPUserInfo As New System.Net.NetworkCredential("helpdesk@mail.example", mySettings.helpdeskMailPassword)
                     mySmtp.UseDefaultCredentials = False
                     mySmtp.Credentials = SMTPUserInfo
                     mySmtp.EnableSsl = True
@@ -682,6 +682,10 @@ Partial Public Class frmClient
         ' run the selected application
         If Not cClientSocket.getConnectedState Then
             traderMsgBox("You have to login to run the modules", Color.Red)
+            Exit Sub
+        End If
+        If tvModules.SelectedNode Is Nothing Then
+            traderMsgBox("Select the module to run", Color.Red)
             Exit Sub
         End If
 

@@ -48,9 +48,9 @@ Public Class frmSupportRequest
                 Using smtp As New System.Net.Mail.SmtpClient(mSMTPserver)
                     Dim nc As System.Net.NetworkCredential
                     If mTo.ToLower().Contains("helpdeskuser") Then
-                        nc = New System.Net.NetworkCredential("<SMTP_USERNAME>", "<SMTP_PASSWORD>")
+                        nc = New System.Net.NetworkCredential("<SMTP_USERNAME>", mySettings.supportMailPassword)
                     Else
-                        nc = New System.Net.NetworkCredential("<SMTP_USERNAME>", "<SMTP_PASSWORD>")
+                        nc = New System.Net.NetworkCredential("<SMTP_USERNAME>", mySettings.supportMailPassword)
                     End If
                     smtp.UseDefaultCredentials = False
                     smtp.Credentials = nc

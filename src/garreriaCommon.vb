@@ -870,7 +870,7 @@ Module garreriaCommon
                 msg.Attachments.Add(attachment)
             End If
             client = New SmtpClient(mSMTP)
-            Dim n As New NetworkCredential("alerts@mailer.example", "<SMTP_PASSWORD>")
+            Dim n As New NetworkCredential("alerts@mailer.example", mySettings.alertsMailPassword)
             client.UseDefaultCredentials = False
             client.Credentials = n
             client.EnableSsl = True
@@ -924,7 +924,7 @@ Module garreriaCommon
 
             Using msg As New MailMessage(mFrom, mTo, mSubject, mMsg)
                 Using client As New SmtpClient(mSMTP)
-                    Dim n As New NetworkCredential("alerts@mailer.example", "<SMTP_PASSWORD>")
+                    Dim n As New NetworkCredential("alerts@mailer.example", mySettings.alertsMailPassword)
                     client.UseDefaultCredentials = False
                     client.Credentials = n
                     client.EnableSsl = True
