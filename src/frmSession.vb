@@ -72,7 +72,7 @@ Public Class frmSession
     ''' Raw Chr(31)-separated list as received; until the first list arrives it is Nothing, which
     ''' VB's "=" treats as equal to "".
     ''' </summary>
-    Private myConnectedList As String  'list of connected traders
+    Private myConnectedList As String = ""  'list of connected traders
 
     ''' <summary>
     ''' Cancels the close and hides the form instead, so the form object and all parsed data stay
@@ -489,7 +489,7 @@ Public Class frmSession
         End If
 
         'make space for the data to be entered
-        nT = N / 2
+        nT = (N + 1) \ 2
         ReDim xValues(nT)
         ReDim strNames(nT)
         k = 0
@@ -606,9 +606,8 @@ Public Class frmSession
                 If xValues(i) >= xValues(j) And i <> j Then
                     'Ranking is against everyone or connected traders only
                     If ToolStripMenuItemConnectedOnly.CheckState = CheckState.Checked Then
-                        ' Contains searches the raw separated string, so this is a substring test
-                        ' on names, not a lookup of whole entries.
-                        If myConnectedList.Contains(strNames(i)) And myConnectedList.Contains(strNames(j)) Then
+                        ' Whole entries of the list count, so a name within another's is not taken.
+                        If myConnectedList.Split(Chr(31)).Contains(strNames(i)) And myConnectedList.Split(Chr(31)).Contains(strNames(j)) Then
                             r(i) = r(i) - 1 'rank in decending order.
                         End If
                     Else
@@ -621,7 +620,7 @@ Public Class frmSession
             ' number.
             If ToolStripMenuItemConnectedOnly.CheckState = CheckState.Checked Then
                 'if the trader is connected, put the rank
-                If myConnectedList.Contains(strNames(i)) Then
+                If myConnectedList.Split(Chr(31)).Contains(strNames(i)) Then
                     grdPlot("Rank", i).Value = r(i)
                 Else
                     grdPlot("Rank", i).Value = ""
