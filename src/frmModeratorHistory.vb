@@ -246,11 +246,10 @@ Public Class frmModeratorHistory
             If lngRowIndex > lngAccountRows Then GoTo ReturnToSub
             aCurrentTrader(6) = aAccountRows(lngRowIndex)
             lngRowIndex = lngRowIndex + 1
-            If lngRowIndex > lngAccountRows Then GoTo ReturnToSub
 
-            ' A row is added only after all seven fields were read and at least one more element
-            ' remains.
+            ' A row is added once all seven fields were read, also for the last record.
             If boolShow Then grdModerator.Rows.Add(aCurrentTrader)
+            If lngRowIndex > lngAccountRows Then GoTo ReturnToSub
         Loop
 
 ReturnToSub:
