@@ -1610,7 +1610,8 @@ Public Class clsHistoryReports
             ' Other securities are priced by their own currency's object when that currency is
             ' registered. Otherwise the price comes straight from the market-data cell at column
             ' cMarginActivity of the ticker row, scaled by contract size, so 2.5 with size 100
-            ' gives 250.
+            ' gives 250. The last quote itself is shown as "Last".
+            lastPrice = myToSingle(mtrxMktData(currentSecurity.MMTickerRow, colLast))
             If currencies(currentSecurity.Currency) Then
                 price = CType(currencies.item(currentSecurity.Currency), clsTraderCurrency).getSecurityPrice(currentSecurity.secType, currentSecurity.secName, cMarginActivity)
             Else
