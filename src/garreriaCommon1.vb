@@ -37,7 +37,7 @@ Module garreriaCommon1
                     maxlen = temp
                 End If
             Next I
-            If maxlen <= 3 Then Exit For   ' this prevents empty col
+            If maxlen <= 3 Then Continue For   ' this prevents empty col
             ' MeasureString gives pixels; e.g. a 50-pixel string gives 51, and at 15 twips per pixel
             ' the width becomes 51*15+10 = 775 twips.
             grd.ColWidth(J) = VB6.TwipsPerPixelX() * maxlen + 10   ' MUST set col0 width for the for next col loop
@@ -62,9 +62,9 @@ Module garreriaCommon1
                     maxlen = temp
                 End If
             Next
-            ' The first column whose widest text is 3 pixels or less ends the loop, so that column
-            ' and all later ones keep their current width.
-            If maxlen <= 3 Then Exit For   ' this prevents empty col
+            ' A column whose widest text is 3 pixels or less keeps its current width, and the later
+            ' columns are still fitted.
+            If maxlen <= 3 Then Continue For   ' this prevents empty col
             grd.ColWidth(J) = VB6.TwipsPerPixelX() * maxlen + 10   ' MUST set col0 width for the for next col loop
         Next
         g.Dispose()
