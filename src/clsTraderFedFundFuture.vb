@@ -3,7 +3,8 @@ Public Class clsTraderFedFundFuture
 
     ''' <summary>
     ''' Element 0 holds the name or "expired", 1 the formatted last value, 2 that value taken from
-    ''' 100, 3 the stub rate, 4 and 5 dates, and 6 and 7 percentages from 0 to 100.
+    ''' 100, 3 the stub rate, 4 and 5 dates, and 6 and 7 percentages from 0 to 100 ("." without a
+    ''' price).
     ''' </summary>
     Public Overrides Function showAnalytics() As String()
         Dim finalArray(7) As String
@@ -34,6 +35,7 @@ Public Class clsTraderFedFundFuture
             finalArray(4) = strDate
 
             'transform the rate to the price (assuming futures price is 100 - yield)
+            Dim boolPrice As Boolean = tmpF > 0
             If tmpF > 0 Then tmpF = 100 - tmpF
 
             If myIsDate(strDate, serverCultureInfo) Then
@@ -72,6 +74,11 @@ Public Class clsTraderFedFundFuture
             If f1 > 1 Then f1 = 1
             If f1 < 0 Then f1 = 0
             finalArray(7) = FormatNumber(f1 * 100, 2, TriState.True, TriState.True, TriState.True)
+            ' Without a price there is no gap to show.
+            If Not boolPrice Then
+                finalArray(6) = "."
+                finalArray(7) = "."
+            End If
         Else
             finalArray(4) = "."
             finalArray(5) = "."
