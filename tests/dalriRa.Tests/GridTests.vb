@@ -22,15 +22,17 @@ Public Class GridTests
     End Function
 
     <Fact>
-    Public Sub GridColWidthFitsWidestTextUpToFirstEmptyColumn()
+    Public Sub GridColWidthFitsWidestTextAndLeavesEmptyColumns()
         Using frm As New Form
             Dim grd As AxMSFlexGrid = NewGrid(frm, {"Total Assets", "1.5", "", "A long label"}, {"EBIT", "12.25", "", "x"})
-            Dim oldWidth As Integer = grd.ColWidth(3)
-            Dim textWidth As Single = frm.CreateGraphics.MeasureString("Total Assets", frm.Font).Width
+            Dim oldWidth As Integer = grd.ColWidth(2)
+            Dim width = Function(s As String) frm.CreateGraphics.MeasureString(s, frm.Font).Width
             gridColWidth(frm, grd)
-            Assert.InRange(grd.ColWidth(0) / 15.0, textWidth, textWidth + 2)
+            Assert.InRange(grd.ColWidth(0) / 15.0, width("Total Assets"), width("Total Assets") + 2)
             Assert.True(grd.ColWidth(1) < grd.ColWidth(0))
-            Assert.Equal(oldWidth, grd.ColWidth(3))
+            Assert.Equal(oldWidth, grd.ColWidth(2))
+            ' The columns after an empty one are fitted too.
+            Assert.InRange(grd.ColWidth(3) / 15.0, width("A long label"), width("A long label") + 2)
         End Using
     End Sub
 

@@ -84,6 +84,8 @@ Public Class ReportTests
         Dim last As DataGridViewRow = f.grdHistory.Rows.Cast(Of DataGridViewRow).Last(Function(r) CStr(r.Cells("Action").Value) = "cashsell")
         Dim strCumulative As String = CStr(last.Cells("Cumulative P/L").Value)
         Assert.NotEqual(strCumulative, CStr(last.Cells("Realized P/L").Value))
+        ' Its summary gives IBM's last quote.
+        Assert.NotEqual(0.0, CDbl(f.grdHistory.Rows.Cast(Of DataGridViewRow).Last(Function(r) Not r.IsNewRow).Cells("Quote").Value))
         f.cmbReport.SelectedIndex = 3
         f.btnReport.PerformClick()
         Dim ibm As DataGridViewRow = f.grdHistory.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Security").Value) = "IBM")

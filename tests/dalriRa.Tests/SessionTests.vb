@@ -1,3 +1,5 @@
+Imports System.Reflection
+
 ''' <summary>
 ''' The moderator's reports and the session window, through the menus and windows of the program
 ''' and its own handling of the answers of the trading-server stand-in.
@@ -36,6 +38,30 @@ Public Class SessionTests
         Dim d As frmTraderHistory = CType(studentHistory.item("trader1"), frmTraderHistory)
         pump(Function() d.grdHistory.RowCount > 0)
         Assert.Equal("cashbuy", d.grdHistory("Action", 0).Value)
+        ' A list whose last field has no separator after it still shows its last student.
+        With Global.dalriRa.My.MyProject.Forms.frmModeratorHistory
+            .setStudentAccounts(String.Join(ChrW(31), {"ann", "pw", "student", "", "Case", "Ann", "yes", "bob", "pw", "student", "", "Case", "Bob", "no"}))
+            .cmbReport.SelectedItem = "Student Account Information"
+            .btnGenerateReport.PerformClick()
+            Assert.Equal({"Ann", "Bob"}, .grdModerator.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(5).Value))
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub PerformanceRanksOnlyTheConnectedTradersWhenAsked()
+        login("session", "sesspass")
+        Dim show = Sub(strMV As String) GetType(frmSession).GetMethod("showPerformanceReport", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fSession, {strMV})
+        ' Ranking connected traders only asks for their list; a report that comes first is
+        ' plotted, here one without a separator after its last value.
+        fSession.ToolStripMenuItemConnectedOnly.PerformClick()
+        lastMessage = ""
+        show(String.Join(ChrW(31), {"trader1", "5", "trader10", "3", "trader2", "4"}))
+        Assert.Equal("", lastMessage)
+        Assert.Equal({"trader1", "trader10", "trader2"}, fSession.grdPlot.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value))
+        ' Only trader10 is connected: trader1, whose name lies within trader10's, gets no rank.
+        fSession.TabControl1.SelectedTab = fSession.tbPerformance
+        fSession.sessionConnectedList("trader10" & ChrW(31))
+        Assert.Equal({"", "1", ""}, fSession.grdPlot.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Rank").Value)))
     End Sub
 
     <Fact>

@@ -17,6 +17,34 @@ Public Class TradingTests
     End Sub
 
     <Fact>
+    Public Sub QuoteRefreshColoursChangedPricesInTheDuplicateTickerWindowToo()
+        login("trader1", "pass1")
+        ' A rise is lime and a fall red, against the prices the refresh before drew.
+        Dim coloured = Function(grd As AxMSFlexGridLib.AxMSFlexGrid)
+                           For r As Integer = 1 To grd.Rows - 1
+                               For c As Integer = 1 To 4
+                                   grd.Row = r : grd.Col = c
+                                   If grd.CellBackColor = Color.Lime Or grd.CellBackColor = Color.Red Then Return True
+                               Next
+                           Next
+                           Return False
+                       End Function
+        pump(Function() coloured(frmDisplay1.grdPortfolio))
+        Assert.True(coloured(frmDisplay1.grdPortfolio))
+    End Sub
+
+    <Fact>
+    Public Sub RunApplicationWithoutASelectedModuleAsksForOne()
+        login("trader1", "pass1")
+        Dim f As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
+        f.Show()
+        f.tabBrowsers.SelectedTab = f.tabModules
+        f.tvModules.SelectedNode = Nothing
+        f.cmdRunApplication.PerformClick()
+        Assert.Equal("Select the module to run", lastMessage)
+    End Sub
+
+    <Fact>
     Public Sub MarketOrderEndsInNewPosition()
         login("trader2", "pass2")
         Dim f As frmClient = Global.dalriRa.My.MyProject.Forms.frmClient
